@@ -530,6 +530,8 @@ namespace StdFormat
         public virtual extern void Remove([global::System.Runtime.InteropServices.In, global::System.Runtime.InteropServices.MarshalAs(global::System.Runtime.InteropServices.UnmanagedType.Struct)] object Index);
         [global::System.Runtime.InteropServices.DispId(4)]
         public virtual extern void Clear();
+        [DispId(1)]
+        public virtual extern int get_Count();
     }
 
     [global::System.Runtime.InteropServices.Guid("99FF4677-FFC3-11D0-BD02-00C04FC2FB86"), global::System.Runtime.InteropServices.ClassInterface((short)0), global::System.Runtime.InteropServices.TypeLibType((short)2), global::System.Runtime.InteropServices.ComImport]
@@ -547,6 +549,8 @@ namespace StdFormat
         public virtual extern void Remove([global::System.Runtime.InteropServices.In, global::System.Runtime.InteropServices.MarshalAs(global::System.Runtime.InteropServices.UnmanagedType.Struct)] object Index);
         [global::System.Runtime.InteropServices.DispId(4)]
         public virtual extern void Clear();
+        [DispId(1)]
+        public virtual extern int get_Count();
     }
 
     /// <summary>
@@ -571,6 +575,26 @@ namespace StdFormat
         public virtual extern object get_NullValue();
         [global::System.Runtime.InteropServices.DispId(5)]
         public virtual extern void set_NullValue([global::System.Runtime.InteropServices.In, global::System.Runtime.InteropServices.MarshalAs(global::System.Runtime.InteropServices.UnmanagedType.Struct)] ref object pvar);
+        [DispId(1)]
+        [return: MarshalAs(UnmanagedType.BStr)]
+        public virtual extern string get_Format();
+        [DispId(1)]
+        public virtual extern void set_Format([In, MarshalAs(UnmanagedType.BStr)] string pbstr);
+        [DispId(2)]
+        public virtual extern FormatType get_Type();
+        [DispId(2)]
+        public virtual extern void set_Type([In] FormatType pType);
+        [DispId(6)]
+        public virtual extern FirstDayOfWeek get_FirstDayOfWeek();
+        [DispId(6)]
+        public virtual extern void set_FirstDayOfWeek([In] FirstDayOfWeek pDay);
+        [DispId(7)]
+        public virtual extern FirstWeekOfYear get_FirstWeekOfYear();
+        [DispId(7)]
+        public virtual extern void set_FirstWeekOfYear([In] FirstWeekOfYear pWeek);
+        public virtual extern event IStdDataFormatEvents_FormatEventHandler Format;
+        public virtual extern event IStdDataFormatEvents_UnFormatEventHandler UnFormat;
+        public virtual extern event IStdDataFormatEvents_ChangedEventHandler Changed;
     }
 
     /// <summary>
@@ -595,6 +619,26 @@ namespace StdFormat
         public virtual extern object get_NullValue();
         [global::System.Runtime.InteropServices.DispId(5)]
         public virtual extern void set_NullValue([global::System.Runtime.InteropServices.In, global::System.Runtime.InteropServices.MarshalAs(global::System.Runtime.InteropServices.UnmanagedType.Struct)] ref object pvar);
+        [DispId(1)]
+        [return: MarshalAs(UnmanagedType.BStr)]
+        public virtual extern string get_Format();
+        [DispId(1)]
+        public virtual extern void set_Format([In, MarshalAs(UnmanagedType.BStr)] string pbstr);
+        [DispId(2)]
+        public virtual extern FormatType get_Type();
+        [DispId(2)]
+        public virtual extern void set_Type([In] FormatType pType);
+        [DispId(6)]
+        public virtual extern FirstDayOfWeek get_FirstDayOfWeek();
+        [DispId(6)]
+        public virtual extern void set_FirstDayOfWeek([In] FirstDayOfWeek pDay);
+        [DispId(7)]
+        public virtual extern FirstWeekOfYear get_FirstWeekOfYear();
+        [DispId(7)]
+        public virtual extern void set_FirstWeekOfYear([In] FirstWeekOfYear pWeek);
+        public virtual extern event IStdDataFormatEvents_FormatEventHandler Format;
+        public virtual extern event IStdDataFormatEvents_UnFormatEventHandler UnFormat;
+        public virtual extern event IStdDataFormatEvents_ChangedEventHandler Changed;
     }
 
     /// <summary>
