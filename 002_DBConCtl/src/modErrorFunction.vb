@@ -46,7 +46,7 @@ Module modErrorFunction
 
     End Sub
 
-    Public Sub SetLastError(ByVal ErrorCode As Integer, ByRef ErrorMessage() As String)
+    Public Sub SetLastError(ByVal ErrorCode As Integer, ByVal ParamArray ErrorMessage() As String)
         Dim i As Integer
 
         ' Clearing first means messages from an earlier error never survive, and code 0 leaves the

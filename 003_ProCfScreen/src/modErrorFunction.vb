@@ -64,7 +64,7 @@ Module modErrorFunction
         ReDim m_strErrMessages(0)
     End Sub
 
-    Public Sub SetLastError(ByVal ErrorCode As Integer, ByRef ErrorMessage() As String)
+    Public Sub SetLastError(ByVal ErrorCode As Integer, ByVal ParamArray ErrorMessage() As String)
         Dim iLoop As Integer
         Lock()
         Call ErrorClear()

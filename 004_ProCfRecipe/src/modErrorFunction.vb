@@ -94,7 +94,7 @@ Module modErrorFunction
 	''' <summary>
 	''' Takes the mutex and keeps it until the error is read. A code of 0 only clears the error.
 	''' </summary>
-	Public Sub SetLastError(ByVal ErrorCode As Integer, ByRef ErrorMessage() As String)
+	Public Sub SetLastError(ByVal ErrorCode As Integer, ByVal ParamArray ErrorMessage() As String)
 		'----------------------------------------------------------------
 		' 機能説明 : エラーのセット
 		' 戻り値   : なし

@@ -1,0 +1,25 @@
+#!/bin/bash
+# Builds the whole suite (native stand-ins, every part in Suite.slnx, the tests), starts MariaDB and
+# runs every test under Mono inside Xvfb. Prints "N passed, N failed" last; exits non-zero on failure.
+set -euo pipefail
+cd "$(dirname "$0")"
+export MONO_IOMAP=all
+for lib in stubs/ProEasy stubs/Win32; do
+  [ -f "$lib/Makefile" ] && make -s -C "$lib"
+done
+dotnet build Suite.slnx -v q -nologo
+bash stubs/mariadb/start.sh
+runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
+dlls=$(ls tests/*/bin/Debug/*.Tests.dll)
+rm -f TestResults.xml
+status=0
+xvfb-run -a mono "$runner" $dlls -noshadow -parallel none -xml TestResults.xml || status=$?
+python3 - <<'PY'
+import xml.etree.ElementTree as ET
+r = ET.parse("TestResults.xml").getroot()
+p = sum(int(a.get("passed", 0)) for a in r.iter("assembly"))
+f = sum(int(a.get("failed", 0)) + int(a.get("errors", 0)) for a in r.iter("assembly"))
+s = sum(int(a.get("skipped", 0)) for a in r.iter("assembly"))
+print(f"{p} passed, {f} failed, {s} skipped")
+PY
+exit $status
