@@ -173,6 +173,31 @@ Friend Class clsDBAccessCfRecipe
 
       LoadParameter = 0
    End Function
+   ''' <summary>
+   ''' Replaces the rows of m_strActionID with one row per entry of cNodeManagement(1 to UBound).
+   ''' Returns 0 on success and -1 on failure. Uses the connection already held by modDbAccess.
+   ''' </summary>
+   Public Function SaveParameter(ByRef cNodeManagement() As clsNodeManagement) As Short
+      Dim strErrInfo As String = ""
+      Dim lngI As Integer
+      Dim clsA_Table As New clsA_Table
+
+      SaveParameter = -1
+      clsA_Table.Con = Me.modDbAccess.Con
+      clsA_Table.TableName = m_strDBTableName
+      clsA_Table.Field(constActionLabel, True) = m_strActionID
+      ' -2 (no rows saved yet) is not an error.
+      If clsA_Table.DbDelete(strErrInfo, m_lngSQLTimeout) = -1 Then Exit Function
+      For lngI = 1 To UBound(cNodeManagement)
+         clsA_Table.FieldClear()
+         clsA_Table.Field(constActionLabel, True) = m_strActionID
+         clsA_Table.Field(constNodeLabel, True) = cNodeManagement(lngI).NodeName
+         clsA_Table.Field(constRecipeNumberLabel, True) = cNodeManagement(lngI).RecipeNumber
+         clsA_Table.Field(constFileNumberLabel, False) = cNodeManagement(lngI).CsvFileNumber
+         If clsA_Table.DbUpdateInsert(strErrInfo, m_lngSQLTimeout) = -1 Then Exit Function
+      Next
+      SaveParameter = 0
+   End Function
    '***************************************************************************
    '*  [機能説明]  アクション本体                                             *
    '*  [戻り値]    エラーコード -1=中断                                       *

@@ -247,7 +247,7 @@ FormInitialize_Err:
         Me.Hide()
 
         'フォームshow
-        Call ShowForm(objFormProCfRecipeSetting, vbModal, Me)
+        Call ShowForm(objFormProCfRecipeSetting, FormShowConstants.Modal, Me)
 
         ' This form's result takes the settings screen's result unchanged.
         bProCfRecipeSheetResult = objFormProCfRecipeSetting.SheetResult '工程仕掛り画面の結果

@@ -150,6 +150,11 @@ Partial Class frmCfRecipeSetting
         '
         'lvRecipeList
         '
+        Me.lvRecipeList.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {New System.Windows.Forms.ColumnHeader() With {.Width = 140}, New System.Windows.Forms.ColumnHeader() With {.Width = 80}})
+        Me.lvRecipeList.FullRowSelect = True
+        Me.lvRecipeList.HideSelection = False
+        Me.lvRecipeList.MultiSelect = False
+        Me.lvRecipeList.View = System.Windows.Forms.View.Details
         Me.lvRecipeList.Location = New System.Drawing.Point(16, 64)
         Me.lvRecipeList.Name = "lvRecipeList"
         Me.lvRecipeList.OcxState = CType(resources.GetObject("lvRecipeList.OcxState"), System.Windows.Forms.AxHost.State)
@@ -158,6 +163,11 @@ Partial Class frmCfRecipeSetting
         '
         'lvCfWriteRecipe
         '
+        Me.lvCfWriteRecipe.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {New System.Windows.Forms.ColumnHeader() With {.Width = 130}, New System.Windows.Forms.ColumnHeader() With {.Width = 90}, New System.Windows.Forms.ColumnHeader() With {.Width = 95}})
+        Me.lvCfWriteRecipe.FullRowSelect = True
+        Me.lvCfWriteRecipe.HideSelection = False
+        Me.lvCfWriteRecipe.MultiSelect = False
+        Me.lvCfWriteRecipe.View = System.Windows.Forms.View.Details
         Me.lvCfWriteRecipe.Location = New System.Drawing.Point(376, 64)
         Me.lvCfWriteRecipe.Name = "lvCfWriteRecipe"
         Me.lvCfWriteRecipe.OcxState = CType(resources.GetObject("lvCfWriteRecipe.OcxState"), System.Windows.Forms.AxHost.State)

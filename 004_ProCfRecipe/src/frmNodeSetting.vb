@@ -67,6 +67,11 @@ Friend Class frmNodeSetting
     ''' <remarks></remarks>
     Const CANCEL_CAPTION As Short = 123
 
+    ''' <summary>
+    ''' Node type of the server node itself, which is not offered as a station.
+    ''' </summary>
+    Const NodeType_Supervisor As ProEasyNodeType = ProEasyNodeType.NPX_NodeType_ProServer
+
 	''' <summary>
 	''' 局名
 	''' </summary>

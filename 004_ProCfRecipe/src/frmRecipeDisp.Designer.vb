@@ -53,6 +53,8 @@ Partial Class frmRecipeDisp
         '
         'gdRecipeDisp
         '
+        Me.gdRecipeDisp.Cols = 3
+        Me.gdRecipeDisp.Rows = 2
         Me.gdRecipeDisp.Location = New System.Drawing.Point(16, 32)
         Me.gdRecipeDisp.Name = "gdRecipeDisp"
         Me.gdRecipeDisp.OcxState = CType(resources.GetObject("gdRecipeDisp.OcxState"), System.Windows.Forms.AxHost.State)
