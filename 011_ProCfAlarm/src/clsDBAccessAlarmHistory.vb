@@ -162,6 +162,74 @@ Friend Class clsDBAccessAlarmHistory
 		
 	End Function
 	
+	''' <summary>
+	''' Replaces the action's rows in DBTableName by one row per selected block of each station
+	''' (ActionID, StationName, Block, Synchronize). Returns E_NOERR, or -1 with the error set.
+	''' </summary>
+	Public Function SaveParameter(ByRef cNode() As clsNodeManagement) As Short
+		Dim cTable As New clsA_Table
+		Dim sMsg As String = ""
+		Dim i As Integer
+		Dim b As Short
+		cTable.DbConnection = modDbAccess.Con
+		cTable.TableName = m_strDBTableName
+		cTable.FieldClear()
+		cTable.Field(constActionLabel, True) = m_strActionID
+		If cTable.DbDelete(sMsg, m_lngSQLTimeout) = -1 Then Return -1
+		For i = 1 To UBound(cNode)
+			For b = constStartBlock To constEndBlock
+				If cNode(i).Checked And cNode(i).Item(b) Then
+					cTable.FieldClear()
+					cTable.Field(constActionLabel, True) = m_strActionID
+					cTable.Field(constNodeLabel, True) = cNode(i).NodeName
+					cTable.Field(constBlockLabel, True) = b
+					cTable.Field(constTBFldSync, False) = cNode(i).CheckSync
+					If cTable.DbUpdateInsert(sMsg, m_lngSQLTimeout) = -1 Then Return -1
+				End If
+			Next
+		Next
+		Return CfAlarmErr.E_NOERR
+	End Function
+
+	''' <summary>
+	''' Reads the action's rows back into cNode (from index 1, one entry per station, checked),
+	''' taking each station's type from the NPX project. Returns E_NOERR, or -1 with the error set.
+	''' </summary>
+	Public Function LoadParameter(ByRef cNode() As clsNodeManagement) As Short
+		Dim cTable As New clsA_Table
+		Dim cNPX As New clsNPXInformation
+		Dim cInfos() As clsNodeInformation = {Nothing}
+		Dim sMsg As String = ""
+		Dim sName As String
+		Dim r, i, n As Integer
+		ReDim cNode(0)
+		If cNPX.GetInformation() = 0 Then cInfos = cNPX.GetNodeInfos()
+		cTable.DbConnection = modDbAccess.Con
+		cTable.TableName = m_strDBTableName
+		If cTable.DbActionRead(m_strActionID, sMsg, m_lngSQLTimeout) <> 0 Then Return -1
+		For r = 0 To cTable.ReadCount - 1
+			sName = cTable.ReadValue(r, constNodeLabel)
+			n = 0
+			For i = 1 To UBound(cNode)
+				If cNode(i).NodeName = sName Then n = i
+			Next
+			If n = 0 Then
+				n = UBound(cNode) + 1
+				ReDim Preserve cNode(n)
+				cNode(n) = New clsNodeManagement
+				cNode(n).NodeName = sName
+				cNode(n).Checked = True
+				For i = 1 To UBound(cInfos)
+					If cInfos(i).Name = sName Then cNode(n).NodeType = cInfos(i).NodeType
+				Next
+			End If
+			cNode(n).Item(cTable.ReadValue(r, constBlockLabel)) = True
+			cNode(n).CheckSync = cTable.ReadValue(r, constTBFldSync)
+		Next
+		cTable.DbActionClose()
+		Return CfAlarmErr.E_NOERR
+	End Function
+
 	Public Property SQLServerName() As String
 		Get
 			

@@ -237,6 +237,63 @@ LoadErrorHandler:
 		GetTreeViewNodeKey = constActionName & NodeName
 	End Function
 
+	'データベースの設定値をツリービューに反映する(初回設定時は読まない)
+	Private Sub SetTreeViewNodeData()
+		Dim loopDB, loopNPX As Integer
+		Dim objBlockCnt As Short
+		Dim objTnode As System.Windows.Forms.TreeNode
+		Dim errno As Integer
+		Dim aryErrorParameter(0) As String
+
+		Call SetDBAccessProperty()
+		If m_bIsFirstSetup = True Then
+			ReDim m_cCfAlarmDB(0)
+			m_bIsFirstSetup = False
+		ElseIf m_cDBAccess.DbOpen() = CfAlarmErr.E_NOERR Then
+			If m_cDBAccess.LoadParameter(m_cCfAlarmDB) <> CfAlarmErr.E_NOERR Then
+				Call GetLastError(errno, aryErrorParameter)
+				MsgBox(GetProEasyMessage(errno, aryErrorParameter), MsgBoxStyle.Exclamation + MsgBoxStyle.OKOnly, Me.Text)
+			End If
+			m_cDBAccess.DbClose()
+		Else
+			Call GetLastError(errno, aryErrorParameter)
+			MsgBox(GetProEasyMessage(errno, aryErrorParameter), MsgBoxStyle.Exclamation + MsgBoxStyle.OKOnly, Me.Text)
+			Exit Sub
+		End If
+
+		' Stations are matched by name; a saved station the project no longer has is not shown.
+		For loopDB = 1 To UBound(m_cCfAlarmDB)
+			For loopNPX = 1 To UBound(m_cCfAlarmNPX)
+				If m_cCfAlarmNPX(loopNPX).NodeName = m_cCfAlarmDB(loopDB).NodeName Then
+					m_cCfAlarmDB(loopDB).NodeType = m_cCfAlarmNPX(loopNPX).NodeType
+					m_cCfAlarmNPX(loopNPX) = m_cCfAlarmDB(loopDB)
+					objTnode = treNodeList.Nodes(GetTreeViewNodeKey(m_cCfAlarmDB(loopDB).NodeName))
+					objTnode.Checked = m_cCfAlarmDB(loopDB).Checked
+					For objBlockCnt = constStartBlock To constEndBlock
+						objTnode.Nodes(GetTreeViewNodeKey(m_cCfAlarmDB(loopDB).NodeName) & "|" & objBlockCnt).Checked = m_cCfAlarmDB(loopDB).Item(objBlockCnt)
+					Next objBlockCnt
+					chkSync.Checked = m_cCfAlarmDB(loopDB).CheckSync
+				End If
+			Next
+		Next
+	End Sub
+
+	'ツリービューのチェック状態を保存用ノード情報へ写す
+	Private Sub CheckDBSaveData()
+		Dim objCnt As Integer
+		Dim objBlockCnt As Short
+		Dim objTnode As System.Windows.Forms.TreeNode
+
+		For objCnt = 1 To UBound(m_cCfAlarmNPX)
+			objTnode = treNodeList.Nodes(GetTreeViewNodeKey(m_cCfAlarmNPX(objCnt).NodeName))
+			m_cCfAlarmNPX(objCnt).Checked = objTnode.Checked
+			m_cCfAlarmNPX(objCnt).CheckSync = chkSync.Checked
+			For objBlockCnt = constStartBlock To constEndBlock
+				m_cCfAlarmNPX(objCnt).Item(objBlockCnt) = objTnode.Nodes(GetTreeViewNodeKey(m_cCfAlarmNPX(objCnt).NodeName) & "|" & objBlockCnt).Checked
+			Next objBlockCnt
+		Next
+	End Sub
+
     'データベースへのアクセス情報をプロパティから取得
     Private Sub GetDBAccessProperty()
 
