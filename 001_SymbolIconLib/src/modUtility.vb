@@ -56,7 +56,7 @@ Module modUtility
 	Declare Function GetWindowRect Lib "user32" (ByVal hWnd As Integer, ByRef lpRect As RECT) As Integer
 	Declare Sub OutputDebugString Lib "kernel32" Alias "OutputDebugStringA" (ByVal lpOutputString As String)
 
-	Private Declare Sub ZeroMemory Lib "kernel32.dll" Alias "RtlZeroMemory" (ByRef Destination As Object, ByVal Length As Integer)
+	Private Declare Sub ZeroMemory Lib "kernel32.dll" Alias "RtlZeroMemory" (<MarshalAs(UnmanagedType.Struct)> ByRef Destination As Object, ByVal Length As Integer)
 	Private Declare Sub CopyMemory Lib "kernel32" Alias "RtlMoveMemory" (ByRef Destination As Byte, ByRef Source As Byte, ByVal Length As Integer)
 	Private Declare Sub CopyMemoryInt Lib "kernel32" Alias "RtlMoveMemory" (ByRef Destination As Integer, ByRef Source As Short, ByVal Length As Integer)
 

@@ -273,7 +273,7 @@ Module modProEasy
 	Declare Function WriteDeviceFloatDM Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByRef sNodeName As String, ByRef sDeviceName As String, ByRef pflData As Single, ByVal wCount As Short) As Integer ' ＰＬＣ（演算を行う CPU）の単精度実数型デバイスに対して書き込みを行います。 
 	Declare Function WriteDeviceDoubleDM Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByRef sNodeName As String, ByRef sDeviceName As String, ByRef pdbData As Double, ByVal wCount As Short) As Integer ' ＰＬＣ（演算を行う CPU）の倍精度実数型デバイスに対して書き込みを行います。 
 	Declare Function WriteDeviceStrDM Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByRef sNodeName As String, ByRef sDeviceName As String, ByRef psData As String, ByVal wCount As Short) As Integer ' ＰＬＣ（演算を行う CPU）の文字列型デバイスに対して書き込みを行います。 
-	Declare Function WriteDeviceVariantDM Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByRef sNodeName As String, ByRef sDeviceName As String, ByRef pvData As Object, ByVal wCount As Short, ByVal wAppKind As Short) As Integer ' ＰＬＣ（演算を行う CPU）のデバイスに対して書き込みを行います。 
+	Declare Function WriteDeviceVariantDM Lib "ProEasy.DLL" (ByVal hProServer As Integer, <MarshalAs(UnmanagedType.LPStr)> ByRef sNodeName As String, <MarshalAs(UnmanagedType.LPStr)> ByRef sDeviceName As String, <MarshalAs(UnmanagedType.Struct)> ByRef pvData As Object, ByVal wCount As Short, ByVal wAppKind As Short) As Integer ' ＰＬＣ（演算を行う CPU）のデバイスに対して書き込みを行います。 
 	Declare Function ReadDeviceBitM Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByRef sNodeName As String, ByRef sDeviceName As String, ByRef pwData As Short, ByVal wCount As Short) As Integer ' ＰＬＣ（演算を行う CPU）のビット型デバイスに対して読み込みを行います。 
 	Declare Function ReadDevice16M Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByRef sNodeName As String, ByRef sDeviceName As String, ByRef pwData As Short, ByVal wCount As Short) As Integer ' ＰＬＣ（演算を行う CPU）の１６ビット型デバイスに対して読み込みを行います。 
 	Declare Function ReadDevice32M Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByRef sNodeName As String, ByRef sDeviceName As String, ByRef pdwData As Integer, ByVal wCount As Short) As Integer ' ＰＬＣ（演算を行う CPU）の３２ビット型デバイスに対して読み込みを行います。 
@@ -282,7 +282,8 @@ Module modProEasy
 	Declare Function ReadDeviceFloatM Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByRef sNodeName As String, ByRef sDeviceName As String, ByRef pflData As Single, ByVal wCount As Short) As Integer ' ＰＬＣ（演算を行う CPU）の単精度実数型デバイスに対して読み込みを行います。 
 	Declare Function ReadDeviceDoubleM Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByRef sNodeName As String, ByRef sDeviceName As String, ByRef pdbData As Double, ByVal wCount As Short) As Integer ' ＰＬＣ（演算を行う CPU）の倍精度実数型デバイスに対して読み込みを行います。 
 	Declare Function ReadDeviceStrM Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByRef sNodeName As String, ByRef sDeviceName As String, ByRef psData As String, ByVal wCount As Short) As Integer ' ＰＬＣ（演算を行う CPU）の文字列型デバイスに対して読み込みを行います。 
-	Declare Function ReadDeviceVariantM Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByRef sNodeName As String, ByRef sDeviceName As String, ByRef pvData As Object, ByVal wCount As Short, ByVal wAppKind As Short) As Integer ' ＰＬＣ（演算を行う CPU）のデバイスに対して読み込みを行います。 
+	Declare Function ReadDeviceVariantM Lib "ProEasy.DLL" (ByVal hProServer As Integer, <MarshalAs(UnmanagedType.LPStr)> ByRef sNodeName As String, <MarshalAs(UnmanagedType.LPStr)> ByRef sDeviceName As String, <MarshalAs(UnmanagedType.Struct)> ByRef pvData As Object, ByVal wCount As Short, ByVal wAppKind As Short) As Integer ' ＰＬＣ（演算を行う CPU）のデバイスに対して読み込みを行います。 
+	Declare Function ReadDeviceVariantM Lib "ProEasy.DLL" (ByVal hProServer As Integer, <MarshalAs(UnmanagedType.LPStr)> ByRef sNodeName As String, <MarshalAs(UnmanagedType.LPStr)> ByRef sDeviceName As String, ByVal pvData As IntPtr, ByVal wCount As Short, ByVal wAppKind As Short) As Integer
 	Declare Function ReadDeviceBitDM Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByRef sNodeName As String, ByRef sDeviceName As String, ByRef pwData As Short, ByVal wCount As Short) As Integer ' ＰＬＣ（演算を行う CPU）のビット型デバイスに対して読み込みを行います。 
 	Declare Function ReadDevice16DM Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByRef sNodeName As String, ByRef sDeviceName As String, ByRef pwData As Short, ByVal wCount As Short) As Integer ' ＰＬＣ（演算を行う CPU）の１６ビット型デバイスに対して読み込みを行います。 
 	Declare Function ReadDevice32DM Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByRef sNodeName As String, ByRef sDeviceName As String, ByRef pdwData As Integer, ByVal wCount As Short) As Integer ' ＰＬＣ（演算を行う CPU）の３２ビット型デバイスに対して読み込みを行います。 
@@ -291,9 +292,11 @@ Module modProEasy
 	Declare Function ReadDeviceFloatDM Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByRef sNodeName As String, ByRef sDeviceName As String, ByRef pflData As Single, ByVal wCount As Short) As Integer ' ＰＬＣ（演算を行う CPU）の単精度実数型デバイスに対して読み込みを行います。 
 	Declare Function ReadDeviceDoubleDM Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByRef sNodeName As String, ByRef sDeviceName As String, ByRef pdbData As Double, ByVal wCount As Short) As Integer ' ＰＬＣ（演算を行う CPU）の倍精度実数型デバイスに対して読み込みを行います。 
 	Declare Function ReadDeviceStrDM Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByRef sNodeName As String, ByRef sDeviceName As String, ByRef psData As String, ByVal wCount As Short) As Integer ' ＰＬＣ（演算を行う CPU）の文字列型デバイスに対して読み込みを行います。 
-	Declare Function ReadDeviceVariantDM Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByRef sNodeName As String, ByRef sDeviceName As String, ByRef pvData As Object, ByVal wCount As Short, ByVal wAppKind As Short) As Integer ' ＰＬＣ（演算を行う CPU）のデバイスに対して読み込みを行います。 
+	Declare Function ReadDeviceVariantDM Lib "ProEasy.DLL" (ByVal hProServer As Integer, <MarshalAs(UnmanagedType.LPStr)> ByRef sNodeName As String, <MarshalAs(UnmanagedType.LPStr)> ByRef sDeviceName As String, <MarshalAs(UnmanagedType.Struct)> ByRef pvData As Object, ByVal wCount As Short, ByVal wAppKind As Short) As Integer ' ＰＬＣ（演算を行う CPU）のデバイスに対して読み込みを行います。 
+	Declare Function ReadDeviceVariantDM Lib "ProEasy.DLL" (ByVal hProServer As Integer, <MarshalAs(UnmanagedType.LPStr)> ByRef sNodeName As String, <MarshalAs(UnmanagedType.LPStr)> ByRef sDeviceName As String, ByVal pvData As IntPtr, ByVal wCount As Short, ByVal wAppKind As Short) As Integer
 	Declare Function EasyBackupDataReadM Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByRef sSaveFileName As String, ByRef sNodeName As String, ByVal iBackupDataType As Integer, ByVal iSaveMode As Integer) As Integer ' 異常状態解析手順のためのデータ読み込みを行います。 
-	Declare Function EasyBackupDataReadExM Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByRef sSaveFileName As String, ByRef sNodeName As String, ByVal iBackupDataType As Integer, ByVal iSaveMode As Integer, ByVal iNumber As Integer, ByVal iStringTable As Integer) As Integer ' 異常状態解析手順のためのデータ読み込みを行います。 
+	Declare Function EasyBackupDataReadExM Lib "ProEasy.DLL" (ByVal hProServer As Integer, <MarshalAs(UnmanagedType.LPStr)> ByRef sSaveFileName As String, <MarshalAs(UnmanagedType.LPStr)> ByRef sNodeName As String, ByVal iBackupDataType As Integer, ByVal iSaveMode As Integer, ByVal iNumber As Integer, ByVal iStringTable As Integer) As Integer ' 異常状態解析手順のためのデータ読み込みを行います。 
+	Declare Function EasyBackupDataReadExM Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByVal sSaveFileName As IntPtr, ByVal sNodeName As IntPtr, ByVal iBackupDataType As Integer, ByVal iSaveMode As Integer, ByVal iNumber As Integer, ByVal iStringTable As Integer) As Integer
 	Declare Function EasyBackupDataWriteM Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByRef sSourceFileNamee As String, ByRef sNodeName As String, ByVal BackupDataType As Integer) As Integer ' 異常状態解析手順のために読み込んだデータを書き込みます。 
 	Declare Function EasyLoadNetworkProjectM Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByRef sDBName As String, ByVal dwSetOrAdd As Integer) As Integer ' 共用データベースのプロジェクトとリンクさせるために共用のグローバリパラメータファイルをロードします。 
 	Declare Function EasyGetAppKindM Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByRef sNodeName As String, ByRef sDeviceName As String, ByRef wAppKind As Short) As Integer ' デバイスのデバイスコードを取得します。 
@@ -313,7 +316,7 @@ Module modProEasy
 	''' AnsiBStr replaces the default in-place buffer here, so pbstrData needs no preallocated
 	''' length. The DLL supplies the string.
 	''' </summary>
-	Declare Function ToCSVEnd Lib "ProEasy.DLL" (ByVal hCsv As Integer, <MarshalAs(UnmanagedType.AnsiBStr)> ByRef pbstrData As String) As Integer ' ＣＳＶデータの任意の開始書式と任意のデータの追加を行います。 
+	Declare Function ToCSVEnd Lib "ProEasy.DLL" (ByVal hCsv As Integer, <MarshalAs(UnmanagedType.LPStr)> ByRef pbstrData As String) As Integer ' ＣＳＶデータの任意の開始書式と任意のデータの追加を行います。 
 	''' <summary>
 	''' Reading order: CSVToStart returns a handle for sData, each CSVToX call reads one field,
 	''' IsCSVEnd tests for the last field, and CSVToEnd ends the handle.
@@ -329,7 +332,7 @@ Module modProEasy
 	''' <summary>
 	''' Like ToCSVEnd, obstrData comes back as an ANSI BSTR, so it needs no preallocation.
 	''' </summary>
-	Declare Function CSVToStr Lib "ProEasy.DLL" (ByRef phCsv As Integer, <MarshalAs(UnmanagedType.AnsiBStr)> ByRef obstrData As String) As Integer ' 1 ﾌｨｰﾙﾄ 分のデータを読み込みます。 
+	Declare Function CSVToStr Lib "ProEasy.DLL" (ByRef phCsv As Integer, <MarshalAs(UnmanagedType.LPStr)> ByRef obstrData As String) As Integer ' 1 ﾌｨｰﾙﾄ 分のデータを読み込みます。 
 	Declare Function CSVToEnd Lib "ProEasy.DLL" (ByVal hCsv As Integer) As Integer ' 1 ﾌｨｰﾙﾄ 分のデータを読み込みます。 
 	''' <summary>
 	''' wDataCount is the number asked for. owCvtDataCount returns how many values were actually
@@ -342,7 +345,7 @@ Module modProEasy
 	''' EasyIsCFCardM is declared twice for one entry point. A String argument selects this form,
 	''' and an IntPtr selects the next.
 	''' </summary>
-	Declare Function EasyIsCFCardM Lib "ProEasy.DLL" Alias "EasyIsCFCardM" (ByVal hProServer As Integer, ByRef sNodeName As String) As Integer ' CF カードが接続されているかを調べます。 
+	Declare Function EasyIsCFCardM Lib "ProEasy.DLL" Alias "EasyIsCFCardM" (ByVal hProServer As Integer, <MarshalAs(UnmanagedType.LPStr)> ByRef sNodeName As String) As Integer ' CF カードが接続されているかを調べます。 
 	''' <summary>
 	''' With the IntPtr form, the caller owns the memory, for example from
 	''' Marshal.StringToHGlobalAnsi. It must stay valid for the call and be freed with
@@ -357,8 +360,8 @@ Module modProEasy
 	''' This pair of GetNodePropertyM declarations splits String from IntPtr the same way as
 	''' EasyIsCFCardM.
 	''' </summary>
-	Declare Function GetNodePropertyM Lib "ProEasy.DLL" Alias "GetNodePropertyM" (ByVal hProServer As Integer, ByRef sNodeName As String, ByVal dwTimeLimit As Integer, ByRef dwGPType As String, ByRef osSystemVersion As String, ByRef osComVersion As String, ByRef osECOMVersion As String) As Integer ' ノードのプロパティを取得します。 
-	Declare Function GetNodePropertyM Lib "ProEasy.DLL" Alias "GetNodePropertyM" (ByVal hProServer As Integer, ByVal sNodeName As IntPtr, ByVal dwTimeLimit As Integer, ByRef dwGPType As String, ByRef osSystemVersion As String, ByRef osComVersion As String, ByRef osECOMVersion As String) As Integer ' ノードのプロパティを取得します。 
+	Declare Function GetNodePropertyM Lib "ProEasy.DLL" Alias "GetNodePropertyM" (ByVal hProServer As Integer, <MarshalAs(UnmanagedType.LPStr)> ByRef sNodeName As String, ByVal dwTimeLimit As Integer, <MarshalAs(UnmanagedType.LPStr)> ByRef dwGPType As String, <MarshalAs(UnmanagedType.LPStr)> ByRef osSystemVersion As String, <MarshalAs(UnmanagedType.LPStr)> ByRef osComVersion As String, <MarshalAs(UnmanagedType.LPStr)> ByRef osECOMVersion As String) As Integer ' ノードのプロパティを取得します。 
+	Declare Function GetNodePropertyM Lib "ProEasy.DLL" Alias "GetNodePropertyM" (ByVal hProServer As Integer, ByVal sNodeName As IntPtr, ByVal dwTimeLimit As Integer, <MarshalAs(UnmanagedType.LPStr)> ByRef dwGPType As String, <MarshalAs(UnmanagedType.LPStr)> ByRef osSystemVersion As String, <MarshalAs(UnmanagedType.LPStr)> ByRef osComVersion As String, <MarshalAs(UnmanagedType.LPStr)> ByRef osECOMVersion As String) As Integer ' ノードのプロパティを取得します。 
 	''' <summary>
 	''' The handle comes back in ohTimeBar and a separate code in odwErrorCode, besides the return
 	''' value. hParentWnd is a 32-bit Integer, so a form handle is passed as Handle.ToInt32().
@@ -422,7 +425,8 @@ Module modProEasy
 	Declare Function EasySetTimeBarWriteModeM Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByVal dwWriteMode As Integer) As Integer ' データベースへのデータの書き込み動作を設定します。 
 	Declare Function EasyGetTimeBarWriteMode Lib "ProEasy.DLL" (ByRef odwWriteMode As Integer) As Integer ' データベースへのデータの書き込み動作を取得します。 
 	Declare Function EasyGetTimeBarWriteModeM Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByRef odwWriteMode As Integer) As Integer ' データベースへのデータの書き込み動作を取得します。 
-	Declare Function EasyGetListInCard Lib "ProEasy.DLL" (ByRef sNodeName As String, ByRef sDirectory As String, ByRef oiCount As Integer, ByRef sSaveFileName As String) As Integer ' フォルダー情報を取得します。 
+	Declare Function EasyGetListInCard Lib "ProEasy.DLL" (<MarshalAs(UnmanagedType.LPStr)> ByRef sNodeName As String, <MarshalAs(UnmanagedType.LPStr)> ByRef sDirectory As String, ByRef oiCount As Integer, <MarshalAs(UnmanagedType.LPStr)> ByRef sSaveFileName As String) As Integer ' フォルダー情報を取得します。 
+	Declare Function EasyGetListInCard Lib "ProEasy.DLL" (ByVal sNodeName As IntPtr, <MarshalAs(UnmanagedType.LPStr)> ByRef sDirectory As String, ByRef oiCount As Integer, ByVal sSaveFileName As IntPtr) As Integer
 	Declare Function EasyFileReadCard Lib "ProEasy.DLL" (ByRef sNodeName As String, ByRef pReadFileType As String, ByVal wReadFileNo As Short, ByRef sWriteFileName As String, ByRef odwFileSize As Integer) As Integer ' ファイルの読み込みを行います。 
 	Declare Function EasyFileWriteCard Lib "ProEasy.DLL" (ByRef sNodeName As String, ByRef pReadFileName As String, ByRef sWriteFileType As String, ByVal wWriteFileNo As Short) As Integer ' ファイルの書き込みを行います。 
 	Declare Function EasyGetCfFreeSpace Lib "ProEasy.DLL" (ByRef sNodeName As String, ByRef oiUnallocated As Integer) As Integer ' 指定ノードにインストールされている CF カードの空き容量を取得します。 
@@ -430,33 +434,36 @@ Module modProEasy
 	''' This pair of EasyGetCfFreeSpaceM declarations splits String from IntPtr as EasyIsCFCardM
 	''' does. For IntPtr, the caller frees the memory.
 	''' </summary>
-	Declare Function EasyGetCfFreeSpaceM Lib "ProEasy.DLL" Alias "EasyGetCfFreeSpaceM" (ByVal hProServer As Integer, ByRef sNodeName As String, ByRef oiUnallocated As Integer) As Integer ' 指定ノードにインストールされている CF カードの空き容量を取得します。 
+	Declare Function EasyGetCfFreeSpaceM Lib "ProEasy.DLL" Alias "EasyGetCfFreeSpaceM" (ByVal hProServer As Integer, <MarshalAs(UnmanagedType.LPStr)> ByRef sNodeName As String, ByRef oiUnallocated As Integer) As Integer ' 指定ノードにインストールされている CF カードの空き容量を取得します。 
 	Declare Function EasyGetCfFreeSpaceM Lib "ProEasy.DLL" Alias "EasyGetCfFreeSpaceM" (ByVal hProServer As Integer, ByVal sNodeName As IntPtr, ByRef oiUnallocated As Integer) As Integer ' 指定ノードにインストールされている CF カードの空き容量を取得します。 
 	Declare Function EasyGetGPTime Lib "ProEasy.DLL" (ByRef sNodeName As String, ByRef odwTime As Integer) As Integer ' GP の時刻を取得します。 
 	Declare Function EasyGetGPTimeVariant Lib "ProEasy.DLL" (ByRef sNodeName As String, ByRef ovTime As Object) As Integer ' GP の時刻を取得します。 
 	Declare Function EasyGetGPTimeString Lib "ProEasy.DLL" (ByRef sNodeName As String, ByRef sFormat As String, ByRef osTime As String) As Integer ' GP の時刻を文字列で取得します。 
 	Declare Function EasyGetGPTimeStringVariant Lib "ProEasy.DLL" (ByRef sNodeName As String, ByRef sFormat As String, ByRef ovTime As Object) As Integer ' GP の時刻を文字列で取得します。 
 	Declare Function EasyFileDeleteCard Lib "ProEasy.DLL" (ByRef sNodeName As String, ByRef pDeleteFileType As String, ByVal wDeleteFileNo As Short) As Integer ' ファイルの削除を行います。 
-	Declare Function EasyGetListInCfCard Lib "ProEasy.DLL" (ByRef sNodeName As String, ByRef sDirectory As String, ByRef oiCount As Integer, ByRef sSaveFileName As String) As Integer ' フォルダー情報を取得します。 
+	Declare Function EasyGetListInCfCard Lib "ProEasy.DLL" (<MarshalAs(UnmanagedType.LPStr)> ByRef sNodeName As String, <MarshalAs(UnmanagedType.LPStr)> ByRef sDirectory As String, ByRef oiCount As Integer, <MarshalAs(UnmanagedType.LPStr)> ByRef sSaveFileName As String) As Integer ' フォルダー情報を取得します。 
+	Declare Function EasyGetListInCfCard Lib "ProEasy.DLL" (ByVal sNodeName As IntPtr, <MarshalAs(UnmanagedType.LPStr)> ByRef sDirectory As String, ByRef oiCount As Integer, ByVal sSaveFileName As IntPtr) As Integer
 	''' <summary>
 	''' In the next form, sFolderName and sFileName are ByVal. The DLL gets ANSI copies, and nothing
 	''' is copied back.
 	''' </summary>
-	Declare Function EasyFileDeleteInCfCard Lib "ProEasy.DLL" (ByRef sNodeName As String, ByRef sFolderName As String, ByRef sFileName As String) As Integer ' CF カードのフォルダー内に保存されているファイル削除を行います。 
+	Declare Function EasyFileDeleteInCfCard Lib "ProEasy.DLL" (<MarshalAs(UnmanagedType.LPStr)> ByRef sNodeName As String, <MarshalAs(UnmanagedType.LPStr)> ByRef sFolderName As String, <MarshalAs(UnmanagedType.LPStr)> ByRef sFileName As String) As Integer ' CF カードのフォルダー内に保存されているファイル削除を行います。 
 	Declare Function EasyFileDeleteInCfCard Lib "ProEasy.DLL" Alias "EasyFileDeleteInCfCard" (ByVal sNodeName As IntPtr, ByVal sFolderName As String, ByVal sFileName As String) As Integer ' CF カードのフォルダー内に保存されているファイル削除を行います。 
-	Declare Function EasyFileReadInCfCard Lib "ProEasy.DLL" (ByRef sNodeName As String, ByRef sFolderName As String, ByRef sFileName As String, ByRef sWriteFileName As String, ByRef odwFileSize As Integer) As Integer ' CF カード内に保存されているファイルの読み込みを行います。 
-	Declare Function EasyFileWriteInCfCard Lib "ProEasy.DLL" (ByRef sNodeName As String, ByRef pReadFileName As String, ByRef sFolderName As String, ByRef sFileName As String) As Integer ' カードにファイルの書き込みを行います。 
+	Declare Function EasyFileReadInCfCard Lib "ProEasy.DLL" (<MarshalAs(UnmanagedType.LPStr)> ByRef sNodeName As String, <MarshalAs(UnmanagedType.LPStr)> ByRef sFolderName As String, <MarshalAs(UnmanagedType.LPStr)> ByRef sFileName As String, <MarshalAs(UnmanagedType.LPStr)> ByRef sWriteFileName As String, ByRef odwFileSize As Integer) As Integer ' CF カード内に保存されているファイルの読み込みを行います。 
+	Declare Function EasyFileReadInCfCard Lib "ProEasy.DLL" (ByVal sNodeName As IntPtr, <MarshalAs(UnmanagedType.LPStr)> ByRef sFolderName As String, <MarshalAs(UnmanagedType.LPStr)> ByRef sFileName As String, ByVal sWriteFileName As IntPtr, ByRef odwFileSize As Integer) As Integer
+	Declare Function EasyFileWriteInCfCard Lib "ProEasy.DLL" (<MarshalAs(UnmanagedType.LPStr)> ByRef sNodeName As String, <MarshalAs(UnmanagedType.LPStr)> ByRef pReadFileName As String, <MarshalAs(UnmanagedType.LPStr)> ByRef sFolderName As String, <MarshalAs(UnmanagedType.LPStr)> ByRef sFileName As String) As Integer ' カードにファイルの書き込みを行います。 
 	''' <summary>
 	''' Both pointers in this form are owned and freed by the caller. The two names are ByVal
 	''' copies.
 	''' </summary>
 	Declare Function EasyFileWriteInCfCard Lib "ProEasy.DLL" Alias "EasyFileWriteInCfCard" (ByVal sNodeName As IntPtr, ByVal pReadFileName As IntPtr, ByVal sFolderName As String, ByVal sFileName As String) As Integer ' カードにファイルの書き込みを行います。 
+	Declare Function EasyFileWriteInCfCard Lib "ProEasy.DLL" (<MarshalAs(UnmanagedType.LPStr)> ByRef sNodeName As String, ByVal pReadFileName As IntPtr, <MarshalAs(UnmanagedType.LPStr)> ByRef sFolderName As String, <MarshalAs(UnmanagedType.LPStr)> ByRef sFileName As String) As Integer
 	Declare Function EasyFileRenameInCfCard Lib "ProEasy.DLL" (ByRef sNodeName As String, ByRef sFolderName As String, ByRef sFileName As String, ByRef sFileRename As String) As Integer ' CF カード内に保存されているファイル名の変更を行います。 
 	Declare Function EasyTermServer Lib "ProEasy.DLL" () As Integer ' フレームワーク上にマルチスレッド非同期 API 処理の終了を通知します。 
 	Declare Function EasyNotifyFromServerEnd Lib "ProEasy.DLL" (ByVal hReceivedWnd As Integer, ByVal message As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer ' フレームワーク上にマルチスレッド非同期 API 処理の終了を通知します。 
 	Declare Function EasyNotifyFromServerEndM Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByVal hReceivedWnd As Integer, ByVal message As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer ' フレームワーク上にマルチスレッド非同期 API 処理の終了を通知します。 
-	Declare Function EasyLoadErrorMessageEx Lib "ProEasy.DLL" (ByVal iErrorCode As Integer, ByRef osErrorMessage As String) As Integer ' エラー番号に対応するエラーメッセージを取得します。 
-	Declare Function EasyLoadErrorMessageExM Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByVal iErrorCode As Integer, ByRef osErrorMessage As String) As Integer ' エラー番号に対応するエラーメッセージを取得します。 
+	Declare Function EasyLoadErrorMessageEx Lib "ProEasy.DLL" (ByVal iErrorCode As Integer, <MarshalAs(UnmanagedType.LPStr)> ByRef osErrorMessage As String) As Integer ' エラー番号に対応するエラーメッセージを取得します。 
+	Declare Function EasyLoadErrorMessageExM Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByVal iErrorCode As Integer, <MarshalAs(UnmanagedType.LPStr)> ByRef osErrorMessage As String) As Integer ' エラー番号に対応するエラーメッセージを取得します。 
 	''' <summary>
 	''' After BeginQueuingRead or BeginQueuingWrite, end each queue with ExecuteQueuingAccess or
 	''' CancelQueuingAccess.
@@ -498,11 +505,11 @@ Module modProEasy
 	Declare Function PS_KillNotifyFromCache Lib "ProEasy.DLL" (ByVal hCacheNotifyID As Integer) As Integer ' 他アプリケーションへの連続データ格納の状態の通知を解除します。 
 	Declare Function PS_GetUpdateCounter Lib "ProEasy.DLL" (ByRef sCacheName As String, ByRef odwCount As Integer) As Integer ' データが更新された回数を取得します。 
 	Declare Function PS_GetCacheStatus Lib "ProEasy.DLL" (ByRef sCacheName As String) As Integer ' キャッシュの状態を取得します。 
-	Declare Function PS_CreateCacheM Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByRef sCacheName As String, ByVal dwPollingTime As Integer) As Integer ' 連続ポーリング用のキャッシュを作成します。 
-	Declare Function PS_EntryCacheRecordM Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByRef sCacheName As String, ByRef sNodeName As String, ByRef sDevice As String, ByVal wAppKind As Short, ByVal wCount As Short) As Integer ' 連続格納するデータを設定します。 
-	Declare Function PS_StartCacheM Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByRef sCacheName As String) As Integer ' キャッシュに連続データ格納を開始します。 
-	Declare Function PS_StopCacheM Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByRef sCacheName As String) As Integer ' キャッシュに連続データ格納を終了します。 
-	Declare Function PS_DestroyCacheM Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByRef sCacheName As String) As Integer ' キャッシュを解放します。 
+	Declare Function PS_CreateCacheM Lib "ProEasy.DLL" (ByVal hProServer As Integer, <MarshalAs(UnmanagedType.LPStr)> ByRef sCacheName As String, ByVal dwPollingTime As Integer) As Integer ' 連続ポーリング用のキャッシュを作成します。 
+	Declare Function PS_EntryCacheRecordM Lib "ProEasy.DLL" (ByVal hProServer As Integer, <MarshalAs(UnmanagedType.LPStr)> ByRef sCacheName As String, <MarshalAs(UnmanagedType.LPStr)> ByRef sNodeName As String, <MarshalAs(UnmanagedType.LPStr)> ByRef sDevice As String, ByVal wAppKind As Short, ByVal wCount As Short) As Integer ' 連続格納するデータを設定します。 
+	Declare Function PS_StartCacheM Lib "ProEasy.DLL" (ByVal hProServer As Integer, <MarshalAs(UnmanagedType.LPStr)> ByRef sCacheName As String) As Integer ' キャッシュに連続データ格納を開始します。 
+	Declare Function PS_StopCacheM Lib "ProEasy.DLL" (ByVal hProServer As Integer, <MarshalAs(UnmanagedType.LPStr)> ByRef sCacheName As String) As Integer ' キャッシュに連続データ格納を終了します。 
+	Declare Function PS_DestroyCacheM Lib "ProEasy.DLL" (ByVal hProServer As Integer, <MarshalAs(UnmanagedType.LPStr)> ByRef sCacheName As String) As Integer ' キャッシュを解放します。 
 	Declare Function PS_SetNotifyFromCacheM Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByRef sCacheName As String, ByVal hwnd As Integer, ByVal message As Integer, ByVal wParam As Integer, ByVal lParam As Integer, ByRef ohCacheNotifyID As Integer) As Integer ' 他アプリケーションへの連続ポーリング動作の状態を通知する設定を行います。 
 	Declare Function PS_AcceptNextNotifyFromCacheM Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByVal hCacheNotifyID As Integer) As Integer ' キャッシュのデータが更新されたことを通知します。 
 	Declare Function PS_KillNotifyFromCacheM Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByVal hCacheNotifyID As Integer) As Integer ' 他アプリケーションへの連続データ格納の状態の通知を解除します。 
@@ -513,12 +520,12 @@ Module modProEasy
 	''' first.
 	''' </summary>
 	Declare Function SizeOfSymbol Lib "ProEasy.DLL" (ByRef sNodeName As String, ByRef sSymbolName As String, ByRef oiByteSize As Integer) As Integer ' 指定されたシンボルのバイト数を取得します。 
-	Declare Function GetCountOfSymbolMember Lib "ProEasy.DLL" (ByRef sNodeName As String, ByRef sSymbolName As String, ByRef oiCountOfMember As Integer) As Integer ' 指定されたシンボルに含まれるメンバー数を取得します。 
+	Declare Function GetCountOfSymbolMember Lib "ProEasy.DLL" (<MarshalAs(UnmanagedType.LPStr)> ByRef sNodeName As String, <MarshalAs(UnmanagedType.LPStr)> ByRef sSymbolName As String, ByRef oiCountOfMember As Integer) As Integer ' 指定されたシンボルに含まれるメンバー数を取得します。 
 	''' <summary>
 	''' iMaxCountOfSymbolMember caps how many members the DLL fills in. oiGotCountOfSymbolMember
 	''' returns how many it filled, and GetCountOfSymbolMember gives the count to ask for.
 	''' </summary>
-	Declare Function GetSymbolInformation Lib "ProEasy.DLL" (ByRef sNodeName As String, ByRef sSymbolName As String, ByVal iMaxCountOfSymbolMember As Integer, ByRef osSymbolSheetName As String, ByRef oSymbolInformation As SymbolInformation, ByRef oiGotCountOfSymbolMember As Integer) As Integer ' 指定されたシンボルに含まれる複数のデータ配列数を取得します。 
+	Declare Function GetSymbolInformation Lib "ProEasy.DLL" (<MarshalAs(UnmanagedType.LPStr)> ByRef sNodeName As String, <MarshalAs(UnmanagedType.LPStr)> ByRef sSymbolName As String, ByVal iMaxCountOfSymbolMember As Integer, <MarshalAs(UnmanagedType.LPStr)> ByRef osSymbolSheetName As String, ByRef oSymbolInformation As SymbolInformation, ByRef oiGotCountOfSymbolMember As Integer) As Integer ' 指定されたシンボルに含まれる複数のデータ配列数を取得します。 
 	''' <summary>
 	''' Pass buf(0) of a Byte array at least as long as SizeOfSymbol reports. The DLL has no other
 	''' bound on how far it writes.
@@ -546,8 +553,9 @@ Module modProEasy
 	Declare Function WriteSymbolVariantM Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByRef sNodeName As String, ByRef sSymbolName As String, ByRef pvData As Object) As Integer ' 指定されたシンボルにデータを書き込みます。 
 	Declare Function WriteSymbolVariantDM Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByRef sNodeName As String, ByRef sSymbolName As String, ByRef pvData As Object) As Integer ' 指定されたシンボルにデータを書き込みます。 
 	Declare Function EasyFileSetPassiveMode Lib "ProEasy.DLL" (ByVal iPassive As Integer) As Integer ' ファイル動作パッシブモードの設定を行います。 
-	Declare Function EasyGetListRecursivelyInCard Lib "ProEasy.DLL" (ByRef sNodeName As String, ByRef sDirectory As String, ByRef oiCount As Integer, ByRef sSaveFileName As String) As Integer ' フォルダー情報を取得します。 
-	Declare Function EasyGetListRecursivelyInCfCard Lib "ProEasy.DLL" (ByRef sNodeName As String, ByRef sDirectory As String, ByRef oiCount As Integer, ByRef sSaveFileName As String) As Integer ' フォルダー情報を取得します。 
+	Declare Function EasyGetListRecursivelyInCard Lib "ProEasy.DLL" (<MarshalAs(UnmanagedType.LPStr)> ByRef sNodeName As String, <MarshalAs(UnmanagedType.LPStr)> ByRef sDirectory As String, ByRef oiCount As Integer, <MarshalAs(UnmanagedType.LPStr)> ByRef sSaveFileName As String) As Integer ' フォルダー情報を取得します。 
+	Declare Function EasyGetListRecursivelyInCfCard Lib "ProEasy.DLL" (<MarshalAs(UnmanagedType.LPStr)> ByRef sNodeName As String, <MarshalAs(UnmanagedType.LPStr)> ByRef sDirectory As String, ByRef oiCount As Integer, <MarshalAs(UnmanagedType.LPStr)> ByRef sSaveFileName As String) As Integer ' フォルダー情報を取得します。 
+	Declare Function EasyGetListRecursivelyInCfCard Lib "ProEasy.DLL" (ByVal sNodeName As IntPtr, <MarshalAs(UnmanagedType.LPStr)> ByRef sDirectory As String, ByRef oiCount As Integer, ByVal sSaveFileName As IntPtr) As Integer
 
 	''' <summary>
 	''' Element type for GetSymbolInformation. Call Initialize before use: the array fields of a new

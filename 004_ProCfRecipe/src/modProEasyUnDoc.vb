@@ -447,9 +447,11 @@ Module modProEasyUnDoc
     ''' back as a Short in owDateFormat.
     ''' </summary>
     Declare Function EasyGetCsvDateFormatA Lib "ProEasy.DLL" (ByVal sNodeName As String, ByVal sReadFileType As String, ByRef owDateFormat As Short) As Integer
+    Declare Function EasyGetCsvDateFormatA Lib "ProEasy.DLL" (ByVal sNodeName As IntPtr, ByVal sReadFileType As String, ByRef owDateFormat As Short) As Integer
 
     ''分割CFファイルのディレクトリ数を格納する
     Declare Function EasyGetCfDivFileCount Lib "ProEasy.DLL" (ByVal sNodeName As String, ByRef owCount As Short) As Integer
+    Declare Function EasyGetCfDivFileCount Lib "ProEasy.DLL" (ByVal sNodeName As IntPtr, ByRef owCount As Short) As Integer
 
     ''分割CFファイルの内部ファイルに割り当てるリネーム後の名前を返す
     Declare Function EasyGetCfDivFolderName Lib "ProEasy.DLL" (ByVal wFileNo As Short, ByVal wDivFileCount As Short, ByVal osSubFolderName As String) As Integer
