@@ -38,6 +38,8 @@ Friend Module Engine
             Dim t = DirectCast(v, TimeSpan)
             Return "'" & If(t < TimeSpan.Zero, "-", "") & Math.Floor(Math.Abs(t.TotalHours)).ToString(Inv) & t.ToString("\:mm\:ss\.ffffff", Inv) & "'"
         End If
+        If TypeOf v Is Decimal OrElse TypeOf v Is Integer OrElse TypeOf v Is Long OrElse TypeOf v Is Short OrElse TypeOf v Is Byte OrElse _
+           TypeOf v Is SByte OrElse TypeOf v Is UShort OrElse TypeOf v Is UInteger OrElse TypeOf v Is ULong Then Return DirectCast(v, IFormattable).ToString(Nothing, Inv)
         If TypeOf v Is IFormattable Then Return "'" & DirectCast(v, IFormattable).ToString(Nothing, Inv).Replace("'", "''") & "'"
         Return Literal(v.ToString())
     End Function
@@ -131,7 +133,6 @@ Friend Module Engine
                         If m.Groups(2).Success Then Return If(t.ToLowerInvariant().Contains("binary"), "LONGBLOB", "LONGTEXT")
                         Return If(TypeMap.ContainsKey(t), TypeMap(t), m.Value)
                     End Function)
-                p = Regex.Replace(p, "(?<=[\]\w""`]\s+)(real|float)\b(?!\s*\()", Function(m) TypeMap(m.Value), RegexOptions.IgnoreCase)
                 p = Regex.Replace(p, "\bIDENTITY\s*\(\s*\d+\s*,\s*\d+\s*\)", "AUTO_INCREMENT", RegexOptions.IgnoreCase)
                 p = Regex.Replace(p, "\b(NON)?CLUSTERED\b", "", RegexOptions.IgnoreCase)
                 p = Regex.Replace(p, "\bWITH\s*\([^()]*\)", "", RegexOptions.IgnoreCase)
