@@ -385,6 +385,20 @@ SetTreeViewNodeDataErrorHandler:
 		End With
 	End Sub
 	
+	''' <summary>
+	''' Copies the tree's check marks, the sync check and the save method and folder into
+	''' m_cCfScreenNPX, the array SaveParameter writes.
+	''' </summary>
+	Private Sub CheckDBSaveData()
+		Dim i As Integer
+		For i = 1 To UBound(m_cCfScreenNPX)
+			m_cCfScreenNPX(i).Checked = treNodeList.Nodes(GetTreeViewNodeKey(m_cCfScreenNPX(i).NodeName)).Checked
+			m_cCfScreenNPX(i).CheckSync = (chkSync.CheckState = System.Windows.Forms.CheckState.Checked)
+			m_cCfScreenNPX(i).SaveMethod = IIf(Option2(0).Checked, "I", "D")
+			m_cCfScreenNPX(i).SaveFolder = txtFolderSelect.Text
+		Next
+	End Sub
+
 	Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOK.Click
 
 		Dim errno As Integer

@@ -47,6 +47,7 @@ Module modCommonFunction
         AGP         '1:
         GP          '2:
         WinGP       '3:
+        unknown = 0 '0: a node the CF actions skip (005)
     End Enum
 
 

@@ -246,6 +246,101 @@ ErrorHandler:
 		GetTreeViewNodeKey = constActionName & NodeName
 	End Function
 
+	''' <summary>
+	''' Reads the saved settings (none on first setup) and shows them: station and group checks,
+	''' the sync, delete and insert-as-string checks, the table unit. A saved station that the NPX
+	''' project no longer lists is added to the tree in red.
+	''' </summary>
+	Private Sub SetTreeViewNodeData()
+		Dim errno As Integer
+		Dim aryErrorParameter(0) As String
+		Dim i, k As Integer
+		Dim g As Short
+		Dim sKey As String
+		Dim n As MSComctlLib.Node
+
+		Call SetDBAccessProperty()
+		If IsFirstSetup Then
+			ReDim m_cCfSampleDB(0)
+			IsFirstSetup = False
+		ElseIf m_cDBAccess.DbOpen() = 0 Then
+			If m_cDBAccess.LoadParameter(m_cCfSampleDB) <> 0 Then
+				Call GetLastError(errno, aryErrorParameter)
+				MsgBox(GetProEasyMessage(errno, aryErrorParameter), MsgBoxStyle.Exclamation, Me.Text)
+			End If
+			m_cDBAccess.DbClose()
+		Else
+			Call GetLastError(errno, aryErrorParameter)
+			MsgBox(GetProEasyMessage(errno, aryErrorParameter), MsgBoxStyle.Exclamation, Me.Text)
+			Exit Sub
+		End If
+
+		For i = 1 To UBound(m_cCfSampleDB)
+			With m_cCfSampleDB(i)
+				sKey = GetTreeViewNodeKey(.NodeName)
+				k = 0
+				For j As Integer = 1 To UBound(m_cCfSampleNPX)
+					If m_cCfSampleNPX(j).NodeName = .NodeName Then k = j
+				Next
+				If k = 0 Then
+					n = treNodeList.Nodes.Add(, , sKey, .NodeName)
+					n.ForeColor = System.Convert.ToUInt32(ColorTranslator.ToOle(Color.Red))
+					ReDim Preserve m_cCfSampleNPX(UBound(m_cCfSampleNPX) + 1)
+					m_cCfSampleNPX(UBound(m_cCfSampleNPX)) = New clsNodeManagement
+					m_cCfSampleNPX(UBound(m_cCfSampleNPX)).NodeName = .NodeName
+					m_cCfSampleNPX(UBound(m_cCfSampleNPX)).NodeType = .NodeType
+					If .NodeType = enumNodeType.AGP Or .NodeType = enumNodeType.WinGP Then
+						For g = 1 To constEndBlock
+							treNodeList.Nodes.Add(sKey, MSComctlLib.TreeRelationshipConstants.tvwChild, sKey & "|" & Strings.Right("0" & CStr(g), 2), LoadResString(GROUP_CAPTION) & g)
+						Next
+					End If
+				End If
+				treNodeList.Nodes(sKey).Checked = .Checked
+				If .NodeType = enumNodeType.AGP Or .NodeType = enumNodeType.WinGP Then
+					For g = 1 To constEndBlock
+						treNodeList.Nodes(sKey & "|" & Strings.Right("0" & CStr(g), 2)).Checked = .Item(g)
+					Next
+				End If
+				chkSync.Checked = .CheckSync
+				chkCfFileDelete.Checked = .CheckDelCfFile
+				NumUdDelDay.Value = .DelBeforeDay
+				insertAsString.Checked = .CheckInsertType
+				Option2(InStr("DMYNS", .TableUnit) - 1).Checked = True
+				txtTableName.Text = .TableName
+			End With
+		Next
+	End Sub
+
+	''' <summary>
+	''' Copies the tree's station and group checks and the other settings into m_cCfSampleNPX, the
+	''' array SaveParameter writes.
+	''' </summary>
+	Private Sub CheckDBSaveData()
+		Dim i As Integer
+		Dim g As Short
+		Dim sKey As String
+
+		For i = 1 To UBound(m_cCfSampleNPX)
+			With m_cCfSampleNPX(i)
+				sKey = GetTreeViewNodeKey(.NodeName)
+				.Checked = treNodeList.Nodes(sKey).Checked
+				If .NodeType = enumNodeType.AGP Or .NodeType = enumNodeType.WinGP Then
+					For g = 1 To constEndBlock
+						.Item(g) = treNodeList.Nodes(sKey & "|" & Strings.Right("0" & CStr(g), 2)).Checked
+					Next
+				End If
+				.CheckSync = chkSync.Checked
+				.CheckDelCfFile = chkCfFileDelete.Checked
+				.DelBeforeDay = NumUdDelDay.Value
+				.CheckInsertType = insertAsString.Checked
+				For g = 0 To 4
+					If Option2(g).Checked Then .TableUnit = Mid("DMYNS", g + 1, 1)
+				Next
+				.TableName = txtTableName.Text
+			End With
+		Next
+	End Sub
+
 	Private Sub GetDBAccessProperty()
 		'DBAccess用のプロパティを取得
 		With DbConnection
