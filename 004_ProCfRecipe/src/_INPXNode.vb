@@ -2,6 +2,7 @@
 ''' Implemented by the tree items. ImageIndex and DisplayString determine how each item is shown.
 ''' </summary>
 Friend Interface _INPXNode
+    Property Parent() As Object
 
 
     ''' <summary>

@@ -526,6 +526,7 @@ Module modProEasy
 	''' returns how many it filled, and GetCountOfSymbolMember gives the count to ask for.
 	''' </summary>
 	Declare Function GetSymbolInformation Lib "ProEasy.DLL" (<MarshalAs(UnmanagedType.LPStr)> ByRef sNodeName As String, <MarshalAs(UnmanagedType.LPStr)> ByRef sSymbolName As String, ByVal iMaxCountOfSymbolMember As Integer, <MarshalAs(UnmanagedType.LPStr)> ByRef osSymbolSheetName As String, ByRef oSymbolInformation As SymbolInformation, ByRef oiGotCountOfSymbolMember As Integer) As Integer ' 指定されたシンボルに含まれる複数のデータ配列数を取得します。 
+	Declare Function GetSymbolInformation Lib "ProEasy.DLL" (ByVal sNodeName As String, ByVal sSymbolName As String, ByVal iMaxCountOfSymbolMember As Integer, <MarshalAs(UnmanagedType.LPStr)> ByRef osSymbolSheetName As String, <Out()> ByVal oSymbolInformation() As SymbolInformation, ByRef oiGotCountOfSymbolMember As Integer) As Integer
 	''' <summary>
 	''' Pass buf(0) of a Byte array at least as long as SizeOfSymbol reports. The DLL has no other
 	''' bound on how far it writes.
@@ -569,16 +570,16 @@ Module modProEasy
 		''' VBFixedArray takes an upper bound, so 65 means 66 bytes (0 to 65). Initialize must ReDim
 		''' to the same bound.
 		''' </summary>
-		<VBFixedArray(65)> Dim m_sSymbolName() As Byte
+		<MarshalAs(UnmanagedType.ByValArray, SizeConst:=65)> <VBFixedArray(65)> Dim m_sSymbolName() As Byte
 		''' <summary>
 		''' 4 bytes, 0 to 3.
 		''' </summary>
-		<VBFixedArray(3)> Dim m_bDummy1() As Byte
+		<MarshalAs(UnmanagedType.ByValArray, SizeConst:=3)> <VBFixedArray(3)> Dim m_bDummy1() As Byte
 		''' <summary>
 		''' 258 bytes, 0 to 257.
 		''' </summary>
-		<VBFixedArray(257)> Dim m_sDeviceAddress() As Byte
-		<VBFixedArray(3)> Dim m_bDummy2() As Byte
+		<MarshalAs(UnmanagedType.ByValArray, SizeConst:=257)> <VBFixedArray(257)> Dim m_sDeviceAddress() As Byte
+		<MarshalAs(UnmanagedType.ByValArray, SizeConst:=3)> <VBFixedArray(3)> Dim m_bDummy2() As Byte
 		''' <summary>
 		''' Each ReDim bound here must stay equal to the VBFixedArray bound on its field.
 		''' </summary>

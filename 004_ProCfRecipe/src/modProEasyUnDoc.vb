@@ -137,8 +137,8 @@ Module modProEasyUnDoc
         ''' <summary>
         ''' Upper bound of 65, so 66 elements, which matches the ReDim in Initialize.
         ''' </summary>
-        <VBFixedArray(PS_NAME_LENZ)> Dim m_staMachineName() As Byte            ''機器名称
-        <VBFixedArray(PS_NAME_LENZ)> Dim m_staProtoclDriverDLLName() As Byte   ''ドライバDLL名称 
+        <MarshalAs(UnmanagedType.ByValArray, SizeConst:=PS_NAME_LENZ + 1)> <VBFixedArray(PS_NAME_LENZ)> Dim m_staMachineName() As Byte            ''機器名称
+        <MarshalAs(UnmanagedType.ByValArray, SizeConst:=PS_NAME_LENZ + 1)> <VBFixedArray(PS_NAME_LENZ)> Dim m_staProtoclDriverDLLName() As Byte   ''ドライバDLL名称 
         Public Sub Initialize()
             ' Call Initialize before passing the structure. A freshly declared structure holds
             ' Nothing in both arrays, and ReDim x(65) allocates 66 elements (0 through 65).
@@ -149,7 +149,7 @@ Module modProEasyUnDoc
 
     ''シンボルシート情報格納用構造体
     Structure NPX_SymbolSheetInformation
-        <VBFixedArray(PS_NAME_LENZ)> Dim m_staSymbolSheetName() As Byte        ''シンボルシート名称 
+        <MarshalAs(UnmanagedType.ByValArray, SizeConst:=PS_NAME_LENZ + 1)> <VBFixedArray(PS_NAME_LENZ)> Dim m_staSymbolSheetName() As Byte        ''シンボルシート名称 
         ''' <summary>
         ''' Compare this field with NPX_SheetKind_Local and NPX_SheetKind_Global, not with
         ''' E_eTypeOfTargetSheet.
@@ -166,7 +166,7 @@ Module modProEasyUnDoc
         ''' <summary>
         ''' 510 + 3 = 513 is the upper bound, so the array holds 514 elements.
         ''' </summary>
-        <VBFixedArray(NPXInfomation_Title_MAX + 3)> Dim m_staProtoclDriverName() As Byte     ''プロトコルドライバの実行ファイル名称(相対パス) 
+        <MarshalAs(UnmanagedType.ByValArray, SizeConst:=NPXInfomation_Title_MAX + 4)> <VBFixedArray(NPXInfomation_Title_MAX + 3)> Dim m_staProtoclDriverName() As Byte     ''プロトコルドライバの実行ファイル名称(相対パス) 
         Public Sub Initialize()
             ' The 3S keeps the sum a Short, and the resulting bound matches the VBFixedArray size
             ' above.
@@ -369,6 +369,7 @@ Module modProEasyUnDoc
     ''RETURN:	
     ''     取得された機種数
     Declare Function NPX_GetMachineInfoFromIndex Lib "ProEasy.DLL" (ByVal sNodeName As String, ByVal dwIndex As Integer, ByVal iMaxCountOfMachineInfo As Integer, ByRef oMachineInfo As NPX_MachineInformation, ByRef oiGotCountOfMachineInfo As Integer) As Integer
+    Declare Function NPX_GetMachineInfoFromIndex Lib "ProEasy.DLL" (ByVal sNodeName As String, ByVal dwIndex As Integer, ByVal iMaxCountOfMachineInfo As Integer, <Out()> ByVal oMachineInfo() As NPX_MachineInformation, ByRef oiGotCountOfMachineInfo As Integer) As Integer
 
     ''指定されたノードに含まれるシンボルシート数を取得する
     ''INPUT: 	sNodeName 	               - ノード名称
@@ -392,6 +393,7 @@ Module modProEasyUnDoc
     ''     1           	                - 正常
     ''     ERR_PSIF_COMMON_COMMON_PARAMETER         - 不正なパラメータが渡された場合は
     Declare Function NPX_GetSymbolSheetInfo Lib "ProEasy.DLL" (ByVal sNodeName As String, ByVal sMachineName As String, ByVal eTypeOfTargetSheet As E_eTypeOfTargetSheet, ByVal dwIndex As Integer, ByVal iMaxCountOfSheetInfo As Integer, ByRef oSheetInfo As NPX_SymbolSheetInformation, ByRef oiGotCountOfSheetInfo As Integer) As Integer
+    Declare Function NPX_GetSymbolSheetInfo Lib "ProEasy.DLL" (ByVal sNodeName As String, ByVal sMachineName As String, ByVal eTypeOfTargetSheet As E_eTypeOfTargetSheet, ByVal dwIndex As Integer, ByVal iMaxCountOfSheetInfo As Integer, <Out()> ByVal oSheetInfo() As NPX_SymbolSheetInformation, ByRef oiGotCountOfSheetInfo As Integer) As Integer
 
     ''指定された機種のプロトコルドライバ情報を取得する
     ''INPUT: 	sNodeName 	               - ノード名称

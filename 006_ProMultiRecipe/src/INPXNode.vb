@@ -1,5 +1,4 @@
 Friend Class INPXNode
-	Inherits _INPXNode
 
     ''' <summary>
     ''' None is 0 and later members number upward in declared order, so inserting one shifts every

@@ -102,7 +102,7 @@ Friend Class clsMachineInformation
                 With m_cNode
                     ' aInfos(0) is passed by reference so the API fills the whole buffer from its
                     ' first element. The buffer is sized to the count asked for.
-                    lngRetc = modProEasyUnDoc.NPX_GetSymbolSheetInfo(.Name, m_sName, eTargetSheet, 0, lngTotal, aInfos(0), lwGottenCount)
+                    lngRetc = modProEasyUnDoc.NPX_GetSymbolSheetInfo(.Name, m_sName, eTargetSheet, 0, lngTotal, aInfos, lwGottenCount)
                 End With
             End If
 

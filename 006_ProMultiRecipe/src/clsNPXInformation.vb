@@ -109,7 +109,7 @@ Friend Class clsNPXInformation
         Dim pTemp As IntPtr
         ' Unmanaged buffer size is the struct size times the node count. For example, 3 nodes of
         ' 120 bytes give 360 bytes.
-        iOneSize = Marshal.SizeOf(aInfos(0)) * m_dwNodeCount
+        iOneSize = (Marshal.SizeOf(aInfos(0)) + 4) * m_dwNodeCount
         pDataIN = Marshal.AllocHGlobal(iOneSize)
         lngRetc = modProEasyUnDoc.NPX_GetNodeInfoFromIndex(0, m_dwNodeCount, pDataIN, lwGot)
         Dim bDataIn(iOneSize - 1) As Byte
@@ -119,10 +119,10 @@ Friend Class clsNPXInformation
                 aInfos(i) = Marshal.PtrToStructure(pDataIN, GetType(modProEasyUnDoc.NPX_NodeInformation))
             Else
                 If pTemp <> IntPtr.Zero Then
-                    pTemp = New IntPtr(pTemp.ToInt32 + Marshal.SizeOf(aInfos(i)) + 4)
+                    pTemp = New IntPtr(pTemp.ToInt64 + Marshal.SizeOf(aInfos(i)) + 4)
                     aInfos(i) = Marshal.PtrToStructure(pTemp, GetType(modProEasyUnDoc.NPX_NodeInformation))
                 Else
-                    pTemp = New IntPtr(pDataIN.ToInt32 + Marshal.SizeOf(aInfos(i)) + 4)
+                    pTemp = New IntPtr(pDataIN.ToInt64 + Marshal.SizeOf(aInfos(i)) + 4)
                     aInfos(i) = Marshal.PtrToStructure(pTemp, GetType(modProEasyUnDoc.NPX_NodeInformation))
                 End If
             End If

@@ -119,7 +119,7 @@ Friend Class clsNodeInformation
         Dim lwGot As Integer
         ' The API writes up to MachineCount entries starting at aInfos(0). lwGot reports how many
         ' were written.
-        lngRetc = modProEasyUnDoc.NPX_GetMachineInfoFromIndex(Name, 0, MachineCount, aInfos(0), lwGot)
+        lngRetc = modProEasyUnDoc.NPX_GetMachineInfoFromIndex(Name, 0, MachineCount, aInfos, lwGot)
         If lngRetc = 0 Then
 
             Dim aNewInfos() As Object

@@ -13,7 +13,7 @@ Friend Class clsSheetInformation
 	Private m_sName As String
 	Private m_bKind As Byte
 
-	Public Property Parent() As Object
+	Public Property Parent() As Object Implements _INPXNode.Parent
 		Get
 			Parent = m_cMachine
 		End Get
@@ -96,7 +96,7 @@ Friend Class clsSheetInformation
 		' Nothing in slot 0.
 		If lSymbolCount > 0 Then
 			ReDim tSymbolInfo(lSymbolCount - 1)
-			lResult = modProEasy.GetSymbolInformation(INPXNode_GetNodeMachineName(), m_sName, lSymbolCount, sBuffer.Value, tSymbolInfo(0), lInfoCount)
+			lResult = modProEasy.GetSymbolInformation(INPXNode_GetNodeMachineName(), m_sName, lSymbolCount, sBuffer.Value, tSymbolInfo, lInfoCount)
 		End If
 
 		' Entry 0 of the returned info is skipped. Nodes are built from entries 1 to n-1 into the
@@ -110,7 +110,7 @@ Friend Class clsSheetInformation
 			oNodes(i).Parent = Me
 			oNodes(i).Name = modUtility.GetStringtoBytes(tSymbolInfo(i).m_sSymbolName)
 			oNodes(i).DeviceAddress = modUtility.GetStringtoBytes(tSymbolInfo(i).m_sDeviceAddress)
-			oNodes(i).AppKind = tSymbolInfo(i).m_wAppKind
+			oNodes(i).AppKind = tSymbolInfo(i).m_wAppKind And &HFFFF
 			' Assigning DataCount also adjusts the child's Index, so no Index is set here.
 			oNodes(i).DataCount = tSymbolInfo(i).m_wDataCount
 			oNodes(i).SizeOf = tSymbolInfo(i).m_dwSizeOf

@@ -42,7 +42,7 @@ Friend Class clsSymbolInformation
 	Private m_sSymbolName As String
 	Private m_sDeviceAddress As String
 
-	Public Property Parent() As Object
+	Public Property Parent() As Object Implements _INPXNode.Parent
 		Get
 			Parent = m_oParent
 		End Get
@@ -188,7 +188,7 @@ Friend Class clsSymbolInformation
 
 		If lSymbolCount > 0 Then
 			ReDim tSymbolInfo(lSymbolCount - 1)
-			lResult = modProEasy.GetSymbolInformation(INPXNode_GetNodeMachineName(), INPXNode_GetSymbolName(), lSymbolCount, sBuffer.Value, tSymbolInfo(0), lInfoCount)
+			lResult = modProEasy.GetSymbolInformation(INPXNode_GetNodeMachineName(), INPXNode_GetSymbolName(), lSymbolCount, sBuffer.Value, tSymbolInfo, lInfoCount)
 		End If
 
 		' Same scheme as the sheet: slot 0 stays Nothing and children fill slots 1 to n-1.
@@ -199,7 +199,7 @@ Friend Class clsSymbolInformation
 			oNodes(i).Parent = Me
 			oNodes(i).Name = modUtility.GetStringtoBytes(tSymbolInfo(i).m_sSymbolName)
 			oNodes(i).DeviceAddress = modUtility.GetStringtoBytes(tSymbolInfo(i).m_sDeviceAddress)
-			oNodes(i).AppKind = tSymbolInfo(i).m_wAppKind
+			oNodes(i).AppKind = tSymbolInfo(i).m_wAppKind And &HFFFF
 			oNodes(i).DataCount = tSymbolInfo(i).m_wDataCount
 			oNodes(i).SizeOf = tSymbolInfo(i).m_dwSizeOf
 		Next i
