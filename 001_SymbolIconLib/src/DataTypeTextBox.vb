@@ -2,7 +2,6 @@ Option Strict Off
 Option Explicit On
 Imports VB = Microsoft.VisualBasic
 Imports Microsoft.Win32
-<System.Runtime.InteropServices.ComSourceInterfaces("SymbolIconLib.DataTypeTextBox+__DataTypeTextBox")> _
 <Microsoft.VisualBasic.ComClass(DataTypeTextBox.ClassId, DataTypeTextBox.InterfaceId, DataTypeTextBox.EventsId)> _
 Partial Public Class DataTypeTextBox
 	Inherits System.Windows.Forms.UserControl

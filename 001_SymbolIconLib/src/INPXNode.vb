@@ -143,6 +143,15 @@ Friend Class INPXNode
 
     End Property
 
+    Public Property Parent() As Object Implements _INPXNode.Parent
+        Get
+            Return Nothing
+        End Get
+        Set(ByVal Value As Object)
+
+        End Set
+    End Property
+
     Public ReadOnly Property Key() As String Implements _INPXNode.Key
         Get
             Return ""

@@ -1306,10 +1306,10 @@ ErrorTrap:
                         ' Each struct after the first lies one struct size past the previous one.
                         ' For example, sheet 2 starts at base + 2 * size.
                         If tempPointer <> CType(0, System.IntPtr) Then
-                            tempPointer = CType(tempPointer.ToInt32() + System.Runtime.InteropServices.Marshal.SizeOf(SheetInfos(lSheetID)), System.IntPtr)
+                            tempPointer = CType(tempPointer.ToInt64() + System.Runtime.InteropServices.Marshal.SizeOf(SheetInfos(lSheetID)), System.IntPtr)
                             SheetInfos(lSheetID) = System.Runtime.InteropServices.Marshal.PtrToStructure(tempPointer, GetType(NPX_SymbolSheetInformation))
                         Else
-                            tempPointer = CType(lpSymbolSheetInfos.ToInt32() + System.Runtime.InteropServices.Marshal.SizeOf(SheetInfos(lSheetID)), System.IntPtr)
+                            tempPointer = CType(lpSymbolSheetInfos.ToInt64() + System.Runtime.InteropServices.Marshal.SizeOf(SheetInfos(lSheetID)), System.IntPtr)
                             SheetInfos(lSheetID) = System.Runtime.InteropServices.Marshal.PtrToStructure(tempPointer, GetType(NPX_SymbolSheetInformation))
                         End If
                     End If

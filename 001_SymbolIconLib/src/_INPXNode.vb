@@ -6,6 +6,7 @@ Option Explicit On
 ''' cannot mark members optional.
 ''' </summary>
 Interface _INPXNode
+    Property Parent() As Object
 
     '
     ' If node is group, it's means subNodeList of this node was Get.

@@ -275,6 +275,12 @@ Module modProEasyAPI
    ''' 非同期用。
    ''' </summary>
    ''' <remarks></remarks>
+   Public Enum ProEasyNodeType
+       NPX_NodeType_ProServer = 0
+       NPX_NodeType_AGP
+       NPX_NodeType_GP
+   End Enum
+
    Public Structure NPX_NodeInformation
        Sub Initialize()
            Dim m_staNodeName(66) As Byte
@@ -556,7 +562,7 @@ Module modProEasyAPI
    Public Declare Function EasyTermServer Lib "ProEasy.DLL" () As Integer
    Public Declare Function EasyNotifyFromServerEnd Lib "ProEasy.DLL" (ByVal hReceivedWnd As Integer, ByVal message As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
    Public Declare Function EasyNotifyFromServerEndM Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByVal hReceivedWnd As Integer, ByVal message As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
-   Public Declare Function EasyLoadErrorMessageEx Lib "ProEasy.DLL" (ByVal iErrorCode As Integer, ByRef osErrorMessage As String) As Integer
+   Public Declare Function EasyLoadErrorMessageEx Lib "ProEasy.DLL" (ByVal iErrorCode As Integer, <MarshalAs(UnmanagedType.LPStr)> ByRef osErrorMessage As String) As Integer
    Public Declare Function EasyLoadErrorMessageExM Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByVal iErrorCode As Integer, ByRef osErrorMessage As String) As Integer
 
    'QueuingAccess
@@ -611,6 +617,7 @@ Module modProEasyAPI
    Public Declare Function GetSymbolInformation Lib "ProEasy.DLL" (ByRef sNodeName As String, ByRef sSymbolName As String, ByVal iMaxCountOfSymbolMember As Integer, ByRef osSymbolSheetName As String, ByVal oSymbolInformation As IntPtr, ByRef oiGotCountOfSymbolMember As Integer) As Integer
    Public Declare Function GetSymbolInformation Lib "ProEasy.DLL" (ByVal sNodeName As IntPtr, ByRef sSymbolName As String, ByVal iMaxCountOfSymbolMember As Integer, ByRef osSymbolSheetName As String, ByVal oSymbolInformation As IntPtr, ByRef oiGotCountOfSymbolMember As Integer) As Integer
    Public Declare Function GetSymbolInformation Lib "ProEasy.DLL" (ByVal sNodeName As IntPtr, ByVal sSymbolName As IntPtr, ByVal iMaxCountOfSymbolMember As Integer, ByRef osSymbolSheetName As String, ByVal oSymbolInformation As IntPtr, ByRef oiGotCountOfSymbolMember As Integer) As Integer
+   Public Declare Function GetSymbolInformation Lib "ProEasy.DLL" (ByVal sNodeName As String, ByVal sSymbolName As String, ByVal iMaxCountOfSymbolMember As Integer, <MarshalAs(UnmanagedType.LPStr)> ByRef osSymbolSheetName As String, <Out()> ByVal oSymbolInformation() As SymbolInformation, ByRef oiGotCountOfSymbolMember As Integer) As Integer
    ''' <summary>
    ''' ByRef Byte passes the address of one byte. Pass the first element of a byte array so the DLL
    ''' can use the whole buffer. This signature does not tell the DLL the buffer's length.
@@ -633,7 +640,7 @@ Module modProEasyAPI
    Public Declare Function WriteSymbolVariantDM Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByRef sNodeName As String, ByRef sSymbolName As String, ByRef pvData As Object) As Integer
 
    Public Declare Function EasyFileSetPassiveMode Lib "ProEasy.DLL" (ByVal iPassive As Integer) As Integer
-   Public Declare Function ChgSymbolToDevName Lib "ProEasy.DLL" (ByRef sNodeName As String, ByRef sSymbolName As String, ByRef oData As String, ByVal wOffset As Short, ByVal wAppKind As Short) As Integer
+   Public Declare Function ChgSymbolToDevName Lib "ProEasy.DLL" (<MarshalAs(UnmanagedType.LPStr)> ByRef sNodeName As String, <MarshalAs(UnmanagedType.LPStr)> ByRef sSymbolName As String, <MarshalAs(UnmanagedType.LPStr)> ByRef oData As String, ByVal wOffset As Short, ByVal wAppKind As Short) As Integer
    Public Declare Function EasyIsDeviceString Lib "ProEasy.DLL" (ByRef sNodeName As String, ByRef sDevAdr As String, ByVal wAppKind As Short) As Integer
    Public Declare Function easy_ReadFileEx Lib "ProEasy.DLL" (ByRef sNodeName As String, ByVal eWriteDataType As E_easy_WriteDataTypeEx, ByRef sWriteFilePath As String, ByVal wFileNo As Short, ByVal iNumber As Integer) As Integer
    Public Declare Function easy_ReadFinalFileEx Lib "ProEasy.DLL" (ByRef sNodeName As String, ByVal eWriteDataType As E_easy_WriteDataTypeEx, ByRef sWriteFilePath As String, ByVal iNumber As Integer) As Integer
@@ -672,40 +679,43 @@ Module modProEasyAPI
        ''' </summary>
        Public Declare Function NPX_GetMachineInfoFromIndex Lib "ProEasy.DLL" (ByRef sNodeName As String, ByVal dwIndex As Integer, ByVal iMaxCountOfMachineInfo As Integer, ByVal oMachineInfo As IntPtr, ByRef oiGotCountOfMachineInfo As Integer) As Integer
        Public Declare Function NPX_GetMachineInfoFromIndex Lib "ProEasy.DLL" (ByVal sNodeName As IntPtr, ByVal dwIndex As Integer, ByVal iMaxCountOfMachineInfo As Integer, ByVal oMachineInfo As IntPtr, ByRef oiGotCountOfMachineInfo As Integer) As Integer
+       Public Declare Function NPX_GetMachineInfoFromIndex Lib "ProEasy.DLL" (ByVal sNodeName As String, ByVal dwIndex As Integer, ByVal iMaxCountOfMachineInfo As Integer, <Out()> ByVal oMachineInfo() As NPX_MachineInformation, ByRef oiGotCountOfMachineInfo As Integer) As Integer
        Public Declare Function NPX_GetCountOfSymbolSheet Lib "ProEasy.DLL" (ByRef sNodeName As String, ByRef sMachineName As String, ByVal eTypeOfTargetSheet As E_eTypeOfTargetSheet, ByRef oCountOfSymbolSheet As Integer) As Integer
-       Public Declare Function NPX_GetCountOfSymbolSheet Lib "ProEasy.DLL" (ByVal sNodeName As IntPtr, ByRef sMachineName As String, ByVal eTypeOfTargetSheet As E_eTypeOfTargetSheet, ByRef oCountOfSymbolSheet As Integer) As Integer
+       Public Declare Function NPX_GetCountOfSymbolSheet Lib "ProEasy.DLL" (ByVal sNodeName As IntPtr, <MarshalAs(UnmanagedType.LPStr)> ByRef sMachineName As String, ByVal eTypeOfTargetSheet As E_eTypeOfTargetSheet, ByRef oCountOfSymbolSheet As Integer) As Integer
        ''' <summary>
        ''' Sheet entries are 67 bytes each, so 5 entries take 335 bytes and entry i starts at i *
        ''' 67.
        ''' </summary>
        Public Declare Function NPX_GetSymbolSheetInfo Lib "ProEasy.DLL" (ByRef sNodeName As String, ByRef sMachineName As String, ByVal eTypeOfTargetSheet As E_eTypeOfTargetSheet, ByVal dwIndex As Integer, ByVal iMaxCountOfSheetInfo As Integer, ByVal oSheetInfo As IntPtr, ByRef oiGotCountOfSheetInfo As Integer) As Integer
-       Public Declare Function NPX_GetSymbolSheetInfo Lib "ProEasy.DLL" (ByVal sNodeName As IntPtr, ByRef sMachineName As String, ByVal eTypeOfTargetSheet As E_eTypeOfTargetSheet, ByVal dwIndex As Integer, ByVal iMaxCountOfSheetInfo As Integer, ByVal oSheetInfo As IntPtr, ByRef oiGotCountOfSheetInfo As Integer) As Integer
+       Public Declare Function NPX_GetSymbolSheetInfo Lib "ProEasy.DLL" (ByVal sNodeName As IntPtr, <MarshalAs(UnmanagedType.LPStr)> ByRef sMachineName As String, ByVal eTypeOfTargetSheet As E_eTypeOfTargetSheet, ByVal dwIndex As Integer, ByVal iMaxCountOfSheetInfo As Integer, ByVal oSheetInfo As IntPtr, ByRef oiGotCountOfSheetInfo As Integer) As Integer
+       Public Declare Function NPX_GetSymbolSheetInfo Lib "ProEasy.DLL" (ByVal sNodeName As String, ByVal sMachineName As String, ByVal eTypeOfTargetSheet As E_eTypeOfTargetSheet, ByVal dwIndex As Integer, ByVal iMaxCountOfSheetInfo As Integer, <Out()> ByVal oSheetInfo() As NPX_SymbolSheetInformation, ByRef oiGotCountOfSheetInfo As Integer) As Integer
        Public Declare Function NPX_GetProtoclDriverInfo Lib "ProEasy.DLL" (ByRef sNodeName As String, ByRef sMachineName As String, ByVal oProtocolInfo As IntPtr) As Integer
-       Public Declare Function NPX_GetProtoclDriverInfo Lib "ProEasy.DLL" (ByVal sNodeName As IntPtr, ByRef sMachineName As String, ByVal oProtocolInfo As IntPtr) As Integer
+       Public Declare Function NPX_GetProtoclDriverInfo Lib "ProEasy.DLL" (ByVal sNodeName As IntPtr, <MarshalAs(UnmanagedType.LPStr)> ByRef sMachineName As String, ByVal oProtocolInfo As IntPtr) As Integer
+       Public Declare Function NPX_GetProtoclDriverInfo Lib "ProEasy.DLL" (ByVal sNodeName As String, ByVal sMachineName As String, ByRef oProtocolInfo As NPX_ProtoclDriverInformation) As Integer
        ''' <summary>
        ''' oSymbolInformation uses the same 336-byte entries as GetSymbolInformation. oPtrComments
        ''' comes back as an Integer.
        ''' </summary>
        Public Declare Function NPX_GetSymbolInformationWithComment Lib "ProEasy.DLL" (ByRef sNodeName As String, ByRef sSymbolName As String, ByVal iMaxCountOfSymbolMember As Integer, ByRef osSymbolSheetName As String, ByVal oSymbolInformation As IntPtr, ByRef oiGotCountOfSymbolMember As Integer, ByRef oPtrComments As Integer) As Integer
        Public Declare Function NPX_GetSymbolInformationWithComment Lib "ProEasy.DLL" (ByVal sNodeName As IntPtr, ByRef sSymbolName As String, ByVal iMaxCountOfSymbolMember As Integer, ByRef osSymbolSheetName As String, ByVal oSymbolInformation As IntPtr, ByRef oiGotCountOfSymbolMember As Integer, ByRef oPtrComments As Integer) As Integer
-       Public Declare Function NPX_GetSymbolInformationWithComment Lib "ProEasy.DLL" (ByVal sNodeName As IntPtr, ByVal sSymbolName As IntPtr, ByVal iMaxCountOfSymbolMember As Integer, ByRef osSymbolSheetName As String, ByVal oSymbolInformation As IntPtr, ByRef oiGotCountOfSymbolMember As Integer, ByRef oPtrComments As Integer) As Integer
+       Public Declare Function NPX_GetSymbolInformationWithComment Lib "ProEasy.DLL" (ByVal sNodeName As IntPtr, ByVal sSymbolName As IntPtr, ByVal iMaxCountOfSymbolMember As Integer, <MarshalAs(UnmanagedType.LPStr)> ByRef osSymbolSheetName As String, ByVal oSymbolInformation As IntPtr, ByRef oiGotCountOfSymbolMember As Integer, ByRef oPtrComments As Integer) As Integer
        ''' <summary>
        ''' sSrcString is a 32-bit Integer, which holds a full address only in a 32-bit process,
        ''' where IntPtr is also 4 bytes.
        ''' </summary>
-       Public Declare Function LPCSTRToVariantString Lib "ProEasy.DLL" (ByVal sSrcString As Integer, ByRef vtDisString As Object) As Integer
+       Public Declare Function LPCSTRToVariantString Lib "ProEasy.DLL" (ByVal sSrcString As Integer, <MarshalAs(UnmanagedType.Struct)> ByRef vtDisString As Object) As Integer
 
        ''' <summary>
        ''' st is passed as a pointer to the 16-byte EasyCalcDialogState. hWndCtl, like the other
        ''' window handles here, is a 32-bit Integer.
        ''' </summary>
-       Public Declare Function EasyShowCalcDialog Lib "ProEasy.DLL" (ByVal sNodeName As IntPtr, ByRef sMachineName As String, ByRef sInitDevName As String, ByVal dwDialogMode As Integer, ByVal wAppKind As Short, ByVal bCanSelectGroup As Integer, ByVal dwSymbolMode As Integer, ByVal hWndCtl As Integer, ByRef osDevName As String, ByRef obLastShowTab As Byte, ByRef st As EasyCalcDialogState) As Integer
+       Public Declare Function EasyShowCalcDialog Lib "ProEasy.DLL" (ByVal sNodeName As IntPtr, <MarshalAs(UnmanagedType.LPStr)> ByRef sMachineName As String, <MarshalAs(UnmanagedType.LPStr)> ByRef sInitDevName As String, ByVal dwDialogMode As Integer, ByVal wAppKind As Short, ByVal bCanSelectGroup As Integer, ByVal dwSymbolMode As Integer, ByVal hWndCtl As Integer, <MarshalAs(UnmanagedType.LPStr)> ByRef osDevName As String, ByRef obLastShowTab As Byte, ByRef st As EasyCalcDialogState) As Integer
 
        Public Declare Function NPX_GetNodeInfoFromNodeName Lib "ProEasy.DLL" (ByRef sNodeName As String, ByVal oNodeInfo As IntPtr) As Integer
        Public Declare Function NPX_GetNodeInfoFromNodeName Lib "ProEasy.DLL" (ByVal sNodeName As IntPtr, ByVal oNodeInfo As IntPtr) As Integer
 
        Public Declare Function NPX_GetMachineInfoFromMachineName Lib "ProEasy.DLL" (ByRef sNodeName As String, ByRef sMachineName As String, ByVal oMachineInfo As IntPtr) As Integer
-   Public Declare Function NPX_GetMachineInfoFromMachineName Lib "ProEasy.DLL" (ByVal sNodeName As IntPtr, ByRef sMachineName As String, ByVal oMachineInfo As IntPtr) As Integer
+   Public Declare Function NPX_GetMachineInfoFromMachineName Lib "ProEasy.DLL" (ByVal sNodeName As IntPtr, <MarshalAs(UnmanagedType.LPStr)> ByRef sMachineName As String, ByVal oMachineInfo As IntPtr) As Integer
 
 #End Region
 

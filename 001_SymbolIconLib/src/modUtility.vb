@@ -216,10 +216,10 @@ MyError:
 					ssiSyms(i) = CType(System.Runtime.InteropServices.Marshal.PtrToStructure(ssiSymsPtr, GetType(modProEasyAPI.SymbolInformation)), modProEasyAPI.SymbolInformation)
 				Else
 					If (ssiItem <> IntPtr.Zero) Then
-						ssiItem = CType((ssiItem.ToInt32 + System.Runtime.InteropServices.Marshal.SizeOf(ssiSyms(i))), IntPtr)
+						ssiItem = CType((ssiItem.ToInt64 + System.Runtime.InteropServices.Marshal.SizeOf(ssiSyms(i))), IntPtr)
 						ssiSyms(i) = CType(System.Runtime.InteropServices.Marshal.PtrToStructure(ssiItem, GetType(modProEasyAPI.SymbolInformation)), modProEasyAPI.SymbolInformation)
 					Else
-						ssiItem = CType((ssiSymsPtr.ToInt32 + System.Runtime.InteropServices.Marshal.SizeOf(ssiSyms(i))), IntPtr)
+						ssiItem = CType((ssiSymsPtr.ToInt64 + System.Runtime.InteropServices.Marshal.SizeOf(ssiSyms(i))), IntPtr)
 						ssiSyms(i) = CType(System.Runtime.InteropServices.Marshal.PtrToStructure(ssiItem, GetType(modProEasyAPI.SymbolInformation)), modProEasyAPI.SymbolInformation)
 					End If
 				End If
@@ -420,10 +420,10 @@ MyError:
 					NPX_MachineInfo(i) = CType(System.Runtime.InteropServices.Marshal.PtrToStructure(sinfsPtr, GetType(modProEasyAPI.NPX_MachineInformation)), modProEasyAPI.NPX_MachineInformation)
 				Else
 					If (sinfItem <> IntPtr.Zero) Then
-						sinfItem = CType((sinfItem.ToInt32 + System.Runtime.InteropServices.Marshal.SizeOf(NPX_MachineInfo(i))), IntPtr)
+						sinfItem = CType((sinfItem.ToInt64 + System.Runtime.InteropServices.Marshal.SizeOf(NPX_MachineInfo(i))), IntPtr)
 						NPX_MachineInfo(i) = CType(System.Runtime.InteropServices.Marshal.PtrToStructure(sinfItem, GetType(modProEasyAPI.NPX_MachineInformation)), modProEasyAPI.NPX_MachineInformation)
 					Else
-						sinfItem = CType((sinfsPtr.ToInt32 + System.Runtime.InteropServices.Marshal.SizeOf(NPX_MachineInfo(i))), IntPtr)
+						sinfItem = CType((sinfsPtr.ToInt64 + System.Runtime.InteropServices.Marshal.SizeOf(NPX_MachineInfo(i))), IntPtr)
 						NPX_MachineInfo(i) = CType(System.Runtime.InteropServices.Marshal.PtrToStructure(sinfItem, GetType(modProEasyAPI.NPX_MachineInformation)), modProEasyAPI.NPX_MachineInformation)
 					End If
 				End If
@@ -578,10 +578,10 @@ MyError:
 					NPX_NodeInfo(i) = CType(System.Runtime.InteropServices.Marshal.PtrToStructure(ntinfsPtr, GetType(modProEasyAPI.NPX_NodeInformation)), modProEasyAPI.NPX_NodeInformation)
 				Else
 					If (ntinfItem <> IntPtr.Zero) Then
-						ntinfItem = CType((ntinfItem.ToInt32 + System.Runtime.InteropServices.Marshal.SizeOf(NPX_NodeInfo(i))), IntPtr)
+						ntinfItem = CType((ntinfItem.ToInt64 + System.Runtime.InteropServices.Marshal.SizeOf(NPX_NodeInfo(i))), IntPtr)
 						NPX_NodeInfo(i) = CType(System.Runtime.InteropServices.Marshal.PtrToStructure(ntinfItem, GetType(modProEasyAPI.NPX_NodeInformation)), modProEasyAPI.NPX_NodeInformation)
 					Else
-						ntinfItem = CType((ntinfsPtr.ToInt32 + System.Runtime.InteropServices.Marshal.SizeOf(NPX_NodeInfo(i))), IntPtr)
+						ntinfItem = CType((ntinfsPtr.ToInt64 + System.Runtime.InteropServices.Marshal.SizeOf(NPX_NodeInfo(i))), IntPtr)
 						NPX_NodeInfo(i) = CType(System.Runtime.InteropServices.Marshal.PtrToStructure(ntinfItem, GetType(modProEasyAPI.NPX_NodeInformation)), modProEasyAPI.NPX_NodeInformation)
 					End If
 				End If
