@@ -541,6 +541,8 @@ static void mem_set(const char *key, unsigned short w)
 }
 
 /* reads memory.txt again (other processes append their writes); call with g_mx held */
+static int g_memlocked;   /* this process holds memory.txt's write lock */
+
 static void mem_load(void)
 {
     char path[1100], line[1024], *t[4], key[200], prefix[16];
@@ -548,7 +550,7 @@ static void mem_load(void)
     g_nmem = 0;
     wpath(path, sizeof path, "memory.txt");
     if (!(f = fopen(path, "r"))) return;
-    flock(fileno(f), LOCK_SH);
+    if (!g_memlocked) flock(fileno(f), LOCK_SH);
     while (fgets(line, sizeof line, f)) {
         long num; int bit; char *dot;
         if (tokens(line, t, 4) < 3) continue;
@@ -559,7 +561,7 @@ static void mem_load(void)
         mem_key(key, t[0], dot + 1, prefix, num);
         mem_set(key, (unsigned short)strtol(t[2], NULL, 0));
     }
-    flock(fileno(f), LOCK_UN);
+    if (!g_memlocked) flock(fileno(f), LOCK_UN);
     fclose(f);
 }
 
@@ -834,7 +836,9 @@ static int write_device(const char *st, const char *m, const char *dev, int coun
     wpath(path, sizeof path, "memory.txt");
     if (!(f = fopen(path, "a"))) return (int)E_LOCALFILE;
     flock(fileno(f), LOCK_EX);
+    g_memlocked = 1;
     mem_load();
+    g_memlocked = 0;
     x = var_num(v, &str);
     if (kind == 12) {
         const char *s = str ? str : "";
