@@ -298,7 +298,7 @@ MyError:
 		' The text is encoded as Shift_JIS and then decoded by GetStringtoBytes with the system
 		' ANSI code page, cut at the first zero byte. It comes back unchanged only when those code
 		' pages agree or the text is ASCII.
-		bytes = System.Text.Encoding.GetEncoding("Shift_JIS").GetBytes(iUnicodeString)
+		bytes = System.Text.Encoding.GetEncoding("Shift_JIS").GetBytes(RTrim(iUnicodeString))
 		GetObjectName = GetStringtoBytes(bytes)
 		bytes = Nothing
 	End Function

@@ -1494,8 +1494,8 @@ static int sym_infos(const char *node, const char *path, int max, char *sheet, u
     long goff;
     load_project();
     s = split_node(node, m);
-    if (!s) return -(int)E_NONODE;
-    if (resolve(s->name, m, path, &r)) return -(int)E_NOSYMBOL;
+    if (!s) return (int)E_NONODE;
+    if (resolve(s->name, m, path, &r)) return (int)E_NOSYMBOL;
     if (sheet) cpyz(sheet, 66, r.sheet->name);
     if (!r.sym) {
         long size = 0;
@@ -1529,7 +1529,7 @@ API int GetCountOfSymbolMember(const void *node, const void *path, int *count)
     pthread_mutex_lock(&g_mx);
     n = sym_infos(IN(node), IN(path), 1 << 30, NULL, NULL, NULL);
     pthread_mutex_unlock(&g_mx);
-    if (n < 0) return -n;
+    if (n < 0) return n;
     if (count) *count = n - 1;
     return 0;
 }
@@ -1541,7 +1541,7 @@ API int GetSymbolInformation(const void *node, const void *path, int max, void *
     pthread_mutex_lock(&g_mx);
     n = sym_infos(IN(node), IN(path), max, sheet, infos, NULL);
     pthread_mutex_unlock(&g_mx);
-    if (n < 0) return -n;
+    if (n < 0) return n;
     OUT(sheetOut, sheet);
     if (got) *got = n;
     return 0;
@@ -1554,7 +1554,7 @@ API int NPX_GetSymbolInformationWithComment(const void *node, const void *path, 
     pthread_mutex_lock(&g_mx);
     n = sym_infos(IN(node), IN(path), max, sheet, infos, comments);
     pthread_mutex_unlock(&g_mx);
-    if (n < 0) return -n;
+    if (n < 0) return n;
     OUT(sheetOut, sheet);
     if (got) *got = n;
     return 0;
@@ -1607,9 +1607,9 @@ static int sheet_list(const char *node, const char *machine, int type, Sheet **o
     char m[66];
     load_project();
     s = split_node(node, m);
-    if (!s) return -(int)E_NONODE;
+    if (!s) return (int)E_NONODE;
     if (machine && *machine) cpyz(m, sizeof m, machine);
-    if (!find_machine(s->name, m)) return -(int)E_NOMACHINE;
+    if (!find_machine(s->name, m)) return (int)E_NOMACHINE;
     for (i = 0; i < g_nsh; i++) {
         Sheet *h = &g_sh[i];
         if (!sheet_visible(h, s->name, m)) continue;
@@ -1626,7 +1626,7 @@ API int NPX_GetCountOfSymbolSheet(const void *node, const void *machine, int typ
     pthread_mutex_lock(&g_mx);
     n = sheet_list(IN(node), IN(machine), type, NULL, 0);
     pthread_mutex_unlock(&g_mx);
-    if (n < 0) return -n;
+    if (n < 0) return n;
     if (count) *count = n;
     return 0;
 }
@@ -1645,7 +1645,7 @@ API int NPX_GetSymbolSheetInfo(const void *node, const void *machine, int type, 
             o[k * 67 + 66] = (unsigned char)list[i]->global;
         }
     pthread_mutex_unlock(&g_mx);
-    if (n < 0) return -n;
+    if (n < 0) return n;
     if (got) *got = k;
     return 0;
 }
