@@ -740,16 +740,16 @@ Partial Class frmRecipeSetting
         'SymbolTreeBox
         '
         Me.SymbolTreeBox.DataCount = 1
-        Me.SymbolTreeBox.DataType = SymbolIconLib.DataTypeTextBox.easyAppKind.S8
+        Me.SymbolTreeBox.DataType = SymbolIconLib.DataTypeTextBox.easyAppKind.easySignedByte
         Me.SymbolTreeBox.DataTypeTextControl = Nothing
         Me.SymbolTreeBox.Description = Nothing
-        Me.SymbolTreeBox.DevAddrType = SymbolIconLib.SymbolTreeBox.DevType.DeviceAddress
+        Me.SymbolTreeBox.DevAddrType = SymbolIconLib.SymbolTreeBox.DevType.DevAddr
         Me.SymbolTreeBox.DeviceAddress = Nothing
-        Me.SymbolTreeBox.DlgModal = SymbolIconLib.DataTypeTextBox.DlgModalType.NonModal
+        Me.SymbolTreeBox.DlgModal = SymbolIconLib.DataTypeTextBox.DlgModalType.DlgModelessMode
         Me.SymbolTreeBox.EnableGroup = False
         Me.SymbolTreeBox.EnableGroupArraySymbol = False
-        Me.SymbolTreeBox.GroupStyle = SymbolIconLib.SymbolTreeBox.SymbolTreeBoxStyleType.SingleArray
-        Me.SymbolTreeBox.InputMode = SymbolIconLib.SymbolTreeBox.InputModeType.TREE_READ
+        Me.SymbolTreeBox.GroupStyle = SymbolIconLib.SymbolTreeBox.SymbolTreeBoxStyleType.ArrayStyle
+        Me.SymbolTreeBox.InputMode = SymbolIconLib.SymbolTreeBox.InputModeType.Inp_Both
         Me.SymbolTreeBox.Location = New System.Drawing.Point(12, 573)
         Me.SymbolTreeBox.MachineListControl = Nothing
         Me.SymbolTreeBox.MachineName = Nothing
@@ -760,7 +760,7 @@ Partial Class frmRecipeSetting
         Me.SymbolTreeBox.Size = New System.Drawing.Size(124, 17)
         Me.SymbolTreeBox.SymbolCheckResult = False
         Me.SymbolTreeBox.SymbolName = Nothing
-        Me.SymbolTreeBox.SymbolStyle = SymbolIconLib.SymbolTreeBox.SymbolTreeBoxStyleType.SingleArray
+        Me.SymbolTreeBox.SymbolStyle = SymbolIconLib.SymbolTreeBox.SymbolTreeBoxStyleType.ArrayStyle
         Me.SymbolTreeBox.SymbolText = ""
         Me.SymbolTreeBox.SymbolTextEnabled = True
         Me.SymbolTreeBox.TabIndex = 15

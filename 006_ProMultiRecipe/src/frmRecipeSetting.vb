@@ -393,7 +393,7 @@ Err_Handle:
             .EnableGroup = False
             .EnableGroupArraySymbol = True
             .SelectFirstSymbol = False
-            .DlgModal = SymbolIconLib.DataTypeTextBox.DlgModalType.Modal
+            .DlgModal = SymbolIconLib.DataTypeTextBox.DlgModalType.DlgModalMode
         End With
     End Sub
 #End Region

@@ -107,19 +107,19 @@ Partial Friend Class frmSymbolSetting
         ' The machine list is tied to the node list so its machines follow the chosen station.
         Me.MachineListBox.NodeControl = Me.NodeListBox
         With Me.SymbolTreeBox
-            .GroupStyle = CShort(SymbolIconLib.SymbolTreeBox.SymbolTreeBoxStyleType.Device)
+            .GroupStyle = CShort(SymbolIconLib.SymbolTreeBox.SymbolTreeBoxStyleType.ElementStyle)
             ' SymbolTreeStyle is read only here, so callers must set it before the form loads.
             .SymbolStyle = CShort(m_intSymbolTreeStyle)
             .EnableGroup = False
             .EnableGroupArraySymbol = True
             .SelectFirstSymbol = False
             .MachineListControl = MachineListBox
-            .DlgModal = SymbolIconLib.DataTypeTextBox.DlgModalType.Modal
+            .DlgModal = SymbolIconLib.DataTypeTextBox.DlgModalType.DlgModalMode
             .DataTypeTextControl = Me.DataTypeTextBox
             .NumericUpDownControl = Me.NumericUpDown
         End With
 
-        Me.DataTypeTextBox.DlgModal = SymbolIconLib.DataTypeTextBox.DlgModalType.Modal
+        Me.DataTypeTextBox.DlgModal = SymbolIconLib.DataTypeTextBox.DlgModalType.DlgModalMode
 
         Call Me.NodeListBox.Init()
 

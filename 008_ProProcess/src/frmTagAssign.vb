@@ -304,20 +304,20 @@ L0:
         ' and count follow one another.
         MachineListBox.NodeControl = NodeListBox
         With SymbolTreeBox
-            .GroupStyle = SymbolIconLib.SymbolTreeBox.SymbolTreeBoxStyleType.TOOLTIP_SYMBOLNAME
-            .SymbolStyle = SymbolIconLib.SymbolTreeBox.SymbolTreeBoxStyleType.TOOLTIP_SYMBOLNAME
+            .GroupStyle = SymbolIconLib.SymbolTreeBox.SymbolTreeBoxStyleType.ArrayStyle
+            .SymbolStyle = SymbolIconLib.SymbolTreeBox.SymbolTreeBoxStyleType.ArrayStyle
             .EnableGroup = False
             .EnableGroupArraySymbol = True
             .SelectFirstSymbol = False
             .MachineListControl = MachineListBox
             ' The symbol dialog setting is applied to both SymbolTreeBox and DataTypeTextBox so
             ' the two behave the same.
-            .DlgModal = SymbolIconLib.DataTypeTextBox.DlgModalType.SYMBOL_DLG_EXCLUSION_MODELESS
+            .DlgModal = SymbolIconLib.DataTypeTextBox.DlgModalType.DlgModelessMode
             .DataTypeTextControl = DataTypeTextBox
             .NumericUpDownControl = NumericUpDown
         End With
-        DataTypeTextBox.DlgModal = SymbolIconLib.DataTypeTextBox.DlgModalType.SYMBOL_DLG_EXCLUSION_MODELESS
-        DataTypeTextBox.SupportLevel = SymbolIconLib.DataTypeTextBox.SupportLevelType.IO_SUPPORT_CONNECTION '(00)2005/08/05
+        DataTypeTextBox.DlgModal = SymbolIconLib.DataTypeTextBox.DlgModalType.DlgModelessMode
+        DataTypeTextBox.SupportLevel = SymbolIconLib.DataTypeTextBox.SupportLevelType.SupportLevelTagImport '(00)2005/08/05
         NodeListBox.Init()
         'プロパティで与えられた情報より、DBAccessClassを設定します。
         m_cDBAccess = New clsDBAccessDataCollection

@@ -203,16 +203,16 @@ Partial Class frmTagSelectTable
         '
         Me.SymbolTreeBox.AutoScroll = True
         Me.SymbolTreeBox.DataCount = 1
-        Me.SymbolTreeBox.DataType = SymbolIconLib.DataTypeTextBox.easyAppKind.eiBYTE
+        Me.SymbolTreeBox.DataType = SymbolIconLib.DataTypeTextBox.easyAppKind.easyUnsignedByte
         Me.SymbolTreeBox.DataTypeTextControl = Nothing
         Me.SymbolTreeBox.Description = Nothing
-        Me.SymbolTreeBox.DevAddrType = SymbolIconLib.SymbolTreeBox.DevType.eDevTypeNOM
+        Me.SymbolTreeBox.DevAddrType = SymbolIconLib.SymbolTreeBox.DevType.non
         Me.SymbolTreeBox.DeviceAddress = Nothing
-        Me.SymbolTreeBox.DlgModal = SymbolIconLib.DataTypeTextBox.DlgModalType.MODELESS
+        Me.SymbolTreeBox.DlgModal = SymbolIconLib.DataTypeTextBox.DlgModalType.DlgModelessMode
         Me.SymbolTreeBox.EnableGroup = False
         Me.SymbolTreeBox.EnableGroupArraySymbol = False
-        Me.SymbolTreeBox.GroupStyle = SymbolIconLib.SymbolTreeBox.SymbolTreeBoxStyleType.Normal
-        Me.SymbolTreeBox.InputMode = SymbolIconLib.SymbolTreeBox.InputModeType.FullOrHalf
+        Me.SymbolTreeBox.GroupStyle = SymbolIconLib.SymbolTreeBox.SymbolTreeBoxStyleType.ElementStyle
+        Me.SymbolTreeBox.InputMode = SymbolIconLib.SymbolTreeBox.InputModeType.Inp_Both
         Me.SymbolTreeBox.Location = New System.Drawing.Point(22, 381)
         Me.SymbolTreeBox.MachineListControl = Nothing
         Me.SymbolTreeBox.MachineName = Nothing
@@ -223,7 +223,7 @@ Partial Class frmTagSelectTable
         Me.SymbolTreeBox.Size = New System.Drawing.Size(88, 29)
         Me.SymbolTreeBox.SymbolCheckResult = False
         Me.SymbolTreeBox.SymbolName = Nothing
-        Me.SymbolTreeBox.SymbolStyle = SymbolIconLib.SymbolTreeBox.SymbolTreeBoxStyleType.Normal
+        Me.SymbolTreeBox.SymbolStyle = SymbolIconLib.SymbolTreeBox.SymbolTreeBoxStyleType.ElementStyle
         Me.SymbolTreeBox.SymbolText = ""
         Me.SymbolTreeBox.SymbolTextEnabled = True
         Me.SymbolTreeBox.TabIndex = 14

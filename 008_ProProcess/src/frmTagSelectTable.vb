@@ -299,12 +299,12 @@ ErrorHandler:
         ' These settings override the designer's: the box works modally and accepts group array
         ' symbols.
         With SymbolTreeBox
-            .GroupStyle = SymbolIconLib.SymbolTreeBox.SymbolTreeBoxStyleType.Normal
-            .SymbolStyle = SymbolIconLib.SymbolTreeBox.SymbolTreeBoxStyleType.Normal
+            .GroupStyle = SymbolIconLib.SymbolTreeBox.SymbolTreeBoxStyleType.ElementStyle
+            .SymbolStyle = SymbolIconLib.SymbolTreeBox.SymbolTreeBoxStyleType.ElementStyle
             .EnableGroup = False
             .EnableGroupArraySymbol = True
             .SelectFirstSymbol = False
-            .DlgModal = SymbolIconLib.DataTypeTextBox.DlgModalType.MODAL
+            .DlgModal = SymbolIconLib.DataTypeTextBox.DlgModalType.DlgModalMode
         End With
 		
         '割付グリッド初期化

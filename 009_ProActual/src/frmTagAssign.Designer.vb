@@ -231,27 +231,27 @@ Partial Class frmTagAssign
         '
         'DataTypeTextBox
         '
-        Me.DataTypeTextBox.DataType = SymbolIconLib.DataTypeTextBox.easyAppKind.Undefined
-        Me.DataTypeTextBox.DlgModal = SymbolIconLib.DataTypeTextBox.DlgModalType.vbModeless
+        Me.DataTypeTextBox.DataType = SymbolIconLib.DataTypeTextBox.easyAppKind.easyNULL
+        Me.DataTypeTextBox.DlgModal = SymbolIconLib.DataTypeTextBox.DlgModalType.DlgModelessMode
         Me.DataTypeTextBox.Location = New System.Drawing.Point(76, 144)
         Me.DataTypeTextBox.Name = "DataTypeTextBox"
         Me.DataTypeTextBox.Size = New System.Drawing.Size(125, 20)
-        Me.DataTypeTextBox.SupportLevel = SymbolIconLib.DataTypeTextBox.SupportLevelType.ProServer
+        Me.DataTypeTextBox.SupportLevel = SymbolIconLib.DataTypeTextBox.SupportLevelType.SupportLevelDefault
         Me.DataTypeTextBox.TabIndex = 6
         '
         'SymbolTreeBox
         '
         Me.SymbolTreeBox.DataCount = 1
-        Me.SymbolTreeBox.DataType = SymbolIconLib.DataTypeTextBox.easyAppKind.Channel
+        Me.SymbolTreeBox.DataType = SymbolIconLib.DataTypeTextBox.easyAppKind.easyNULL
         Me.SymbolTreeBox.DataTypeTextControl = Nothing
         Me.SymbolTreeBox.Description = Nothing
-        Me.SymbolTreeBox.DevAddrType = SymbolIconLib.SymbolTreeBox.DevType.UNDEFINE_DEV
+        Me.SymbolTreeBox.DevAddrType = SymbolIconLib.SymbolTreeBox.DevType.non
         Me.SymbolTreeBox.DeviceAddress = Nothing
-        Me.SymbolTreeBox.DlgModal = SymbolIconLib.DataTypeTextBox.DlgModalType.vbModeless
+        Me.SymbolTreeBox.DlgModal = SymbolIconLib.DataTypeTextBox.DlgModalType.DlgModelessMode
         Me.SymbolTreeBox.EnableGroup = False
         Me.SymbolTreeBox.EnableGroupArraySymbol = False
-        Me.SymbolTreeBox.GroupStyle = SymbolIconLib.SymbolTreeBox.SymbolTreeBoxStyleType.OnlySymbol
-        Me.SymbolTreeBox.InputMode = SymbolIconLib.SymbolTreeBox.InputModeType.Symbol
+        Me.SymbolTreeBox.GroupStyle = SymbolIconLib.SymbolTreeBox.SymbolTreeBoxStyleType.ArrayStyle
+        Me.SymbolTreeBox.InputMode = SymbolIconLib.SymbolTreeBox.InputModeType.Inp_Symbol
         Me.SymbolTreeBox.Location = New System.Drawing.Point(8, 112)
         Me.SymbolTreeBox.MachineListControl = Nothing
         Me.SymbolTreeBox.MachineName = Nothing
@@ -262,7 +262,7 @@ Partial Class frmTagAssign
         Me.SymbolTreeBox.Size = New System.Drawing.Size(313, 20)
         Me.SymbolTreeBox.SymbolCheckResult = False
         Me.SymbolTreeBox.SymbolName = Nothing
-        Me.SymbolTreeBox.SymbolStyle = SymbolIconLib.SymbolTreeBox.SymbolTreeBoxStyleType.OnlySymbol
+        Me.SymbolTreeBox.SymbolStyle = SymbolIconLib.SymbolTreeBox.SymbolTreeBoxStyleType.ArrayStyle
         Me.SymbolTreeBox.SymbolText = ""
         Me.SymbolTreeBox.SymbolTextEnabled = True
         Me.SymbolTreeBox.TabIndex = 5

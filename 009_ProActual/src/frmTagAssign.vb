@@ -254,8 +254,8 @@ ShowDialog_Renamed_Error:
         '(2-10)シンボルツリープロパティをセットします。
 
         With SymbolTreeBox
-            .GroupStyle = SymbolIconLib.SymbolTreeBox.SymbolTreeBoxStyleType.OnlySymbol
-            .SymbolStyle = SymbolIconLib.SymbolTreeBox.SymbolTreeBoxStyleType.OnlySymbol
+            .GroupStyle = SymbolIconLib.SymbolTreeBox.SymbolTreeBoxStyleType.ArrayStyle
+            .SymbolStyle = SymbolIconLib.SymbolTreeBox.SymbolTreeBoxStyleType.ArrayStyle
             .EnableGroup = False
             ' These settings replace the designer values: group array symbols on, modal dialogs,
             ' ProEasy support level.
@@ -264,13 +264,13 @@ ShowDialog_Renamed_Error:
             ' The designer leaves these links as Nothing, so the tree is wired to the machine
             ' list, data type box and count box only here.
             .MachineListControl = MachineListBox
-            .DlgModal = SymbolIconLib.DataTypeTextBox.DlgModalType.vbModal
+            .DlgModal = SymbolIconLib.DataTypeTextBox.DlgModalType.DlgModalMode
             .DataTypeTextControl = DataTypeTextBox
             .NumericUpDownControl = NumericUpDown
         End With
 
-        DataTypeTextBox.DlgModal = SymbolIconLib.DataTypeTextBox.DlgModalType.vbModal
-        DataTypeTextBox.SupportLevel = SymbolIconLib.DataTypeTextBox.SupportLevelType.ProEasy
+        DataTypeTextBox.DlgModal = SymbolIconLib.DataTypeTextBox.DlgModalType.DlgModalMode
+        DataTypeTextBox.SupportLevel = SymbolIconLib.DataTypeTextBox.SupportLevelType.SupportLevelDefault
         NodeListBox.Init()
 
         'データベースアクセスオブジェクトのメモリを確保します。

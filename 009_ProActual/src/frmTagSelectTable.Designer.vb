@@ -219,16 +219,16 @@
 		'SymbolTreeBox
 		'
 		Me.SymbolTreeBox.DataCount = 1
-		Me.SymbolTreeBox.DataType = SymbolIconLib.DataTypeTextBox.easyAppKind.easyTypeBit
+		Me.SymbolTreeBox.DataType = SymbolIconLib.DataTypeTextBox.easyAppKind.easyBit
 		Me.SymbolTreeBox.DataTypeTextControl = Nothing
 		Me.SymbolTreeBox.Description = Nothing
-		Me.SymbolTreeBox.DevAddrType = SymbolIconLib.SymbolTreeBox.DevType.D_TYPE
+		Me.SymbolTreeBox.DevAddrType = SymbolIconLib.SymbolTreeBox.DevType.DevAddr
 		Me.SymbolTreeBox.DeviceAddress = Nothing
-		Me.SymbolTreeBox.DlgModal = SymbolIconLib.DataTypeTextBox.DlgModalType.Standard
+		Me.SymbolTreeBox.DlgModal = SymbolIconLib.DataTypeTextBox.DlgModalType.DlgModelessMode
 		Me.SymbolTreeBox.EnableGroup = False
 		Me.SymbolTreeBox.EnableGroupArraySymbol = False
-		Me.SymbolTreeBox.GroupStyle = SymbolIconLib.SymbolTreeBox.SymbolTreeBoxStyleType.Standard
-		Me.SymbolTreeBox.InputMode = SymbolIconLib.SymbolTreeBox.InputModeType.Symbol
+		Me.SymbolTreeBox.GroupStyle = SymbolIconLib.SymbolTreeBox.SymbolTreeBoxStyleType.ElementStyle
+		Me.SymbolTreeBox.InputMode = SymbolIconLib.SymbolTreeBox.InputModeType.Inp_Symbol
 		Me.SymbolTreeBox.Location = New System.Drawing.Point(32, 398)
 		Me.SymbolTreeBox.MachineListControl = Nothing
 		Me.SymbolTreeBox.MachineName = Nothing
@@ -239,7 +239,7 @@
 		Me.SymbolTreeBox.Size = New System.Drawing.Size(83, 20)
 		Me.SymbolTreeBox.SymbolCheckResult = False
 		Me.SymbolTreeBox.SymbolName = Nothing
-		Me.SymbolTreeBox.SymbolStyle = SymbolIconLib.SymbolTreeBox.SymbolTreeBoxStyleType.Standard
+		Me.SymbolTreeBox.SymbolStyle = SymbolIconLib.SymbolTreeBox.SymbolTreeBoxStyleType.ElementStyle
 		Me.SymbolTreeBox.SymbolText = ""
 		Me.SymbolTreeBox.SymbolTextEnabled = True
 		Me.SymbolTreeBox.TabIndex = 14

@@ -217,12 +217,12 @@ ErrorHandler:
 		Me.lblMilliSecond.Text = My.Resources.str128
 		
 		With Me.SymbolTreeBox
-			.GroupStyle = SymbolIconLib.SymbolTreeBox.SymbolTreeBoxStyleType.Standard
-			.SymbolStyle = SymbolIconLib.SymbolTreeBox.SymbolTreeBoxStyleType.Standard
+			.GroupStyle = SymbolIconLib.SymbolTreeBox.SymbolTreeBoxStyleType.ElementStyle
+			.SymbolStyle = SymbolIconLib.SymbolTreeBox.SymbolTreeBoxStyleType.ElementStyle
 			.EnableGroup = False
 			.EnableGroupArraySymbol = True
 			.SelectFirstSymbol = False
-			.DlgModal = SymbolIconLib.DataTypeTextBox.DlgModalType.Specific
+			.DlgModal = SymbolIconLib.DataTypeTextBox.DlgModalType.DlgModalMode
 		End With
 		
 		Call FlexGridInitialize()
