@@ -29,7 +29,9 @@ Public Class DBConnectionTests
     <Fact>
     Public Sub DetailsRefusesARetryCountOutOfRange()
         Using dialog As New frmDetailSetting
+            dialog.ServerConnectionTime = 10
             dialog.RetryCount = 3
+            dialog.SQLTimeout = 30
             dialog.Show()
             dialog.txtRetryCount.Text = "99"
             Dim shown As List(Of String) = FormHelper.CloseDialogs(Sub() dialog.cmdOK.PerformClick())
