@@ -84,7 +84,7 @@ RecipeTableExist_err:
 			RowCount = RowCount + 1
 			Rs.MoveNext()
 		Loop 
-		Rs.MoveFirst()
+		If RowCount > 0 Then Rs.MoveFirst()
 		' The array gets RowCount + 1 elements so that rows land at indices 1 to RowCount.
 		If RowCount >= 1 Then
 			ReDim RecipeTable(RowCount)
@@ -146,7 +146,7 @@ GetRecipeTableErr:
 			RowCount = RowCount + 1
 			Rs.MoveNext()
 		Loop 
-		Rs.MoveFirst()
+		If RowCount > 0 Then Rs.MoveFirst()
 		If RowCount >= 1 Then
 			ReDim RecipeTable((RowCount * 2) - 1)
 		Else
@@ -201,7 +201,7 @@ GetRecipeTableStringErr:
 			RowCount = RowCount + 1
 			Rs.MoveNext()
 		Loop 
-		Rs.MoveFirst()
+		If RowCount > 0 Then Rs.MoveFirst()
 		If RowCount >= 1 Then
 			ReDim RecipeIndexTable(RowCount)
 		Else

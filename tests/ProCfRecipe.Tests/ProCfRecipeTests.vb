@@ -80,6 +80,12 @@ Public Class ProCfRecipeTests
         Assert.False(IO.File.Exists(IO.Path.Combine(World, "cf", station, "FILE", "ZR00013.csv")))
     End Sub
 
+    <Fact>
+    Public Sub AnEmptyRecipeIsRefusedAsHavingNoData()
+        MakeRecipe(9104, {})
+        Assert.Equal(-1062205929, Run("GP01", 9104, 14))
+    End Sub
+
     Private Function Sheet() As frmCfRecipeSetting
         Dim f As New frmCfRecipeSetting With {.SQLServerName = "(local)\SQLEXPRESS", .Attestation = True, .DatabaseName = "MESActionDB", .ConnectionTime = 5, .ActionId = ActionId, .SQLTimeout = 30}
         f.Show()
