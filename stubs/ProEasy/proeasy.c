@@ -1271,9 +1271,17 @@ static int list_dir(FILE *out, const char *path, const char *relname, int deep, 
     return 0;
 }
 
+/* a local (Windows-style) path with its \ separators as / */
+static const char *lp(const char *p, char *buf, size_t n)
+{
+    cpyz(buf, n, p);
+    for (char *q = buf; *q; q++) if (*q == '\\') *q = '/';
+    return buf;
+}
+
 static int card_list(const void *node, const void *dir, int *count, const void *saveFile, int deep)
 {
-    char root[1400], path[2100];
+    char root[1400], path[2100], sb[2100];
     const char *rel = IN(dir);
     FILE *f;
     int rc, n = 0;
@@ -1282,7 +1290,7 @@ static int card_list(const void *node, const void *dir, int *count, const void *
     pthread_mutex_unlock(&g_mx);
     if (rc) return rc;
     if (ci_path(root, rel, path, sizeof path, 0)) return (int)E_NOFILE;
-    if (!(f = fopen(IN(saveFile), "wb"))) return (int)E_LOCALFILE;
+    if (!(f = fopen(lp(IN(saveFile), sb, sizeof sb), "wb"))) return (int)E_LOCALFILE;
     {
         char relname[600];
         cpyz(relname, sizeof relname, rel);
@@ -1302,12 +1310,13 @@ API int EasyGetListRecursivelyInCfCard(const void *node, const void *dir, int *c
 
 static long long copy_file(const char *from, const char *to, int append)
 {
-    FILE *a = fopen(from, "rb"), *b;
+    char fb[2100], tb[2100];
+    FILE *a = fopen(lp(from, fb, sizeof fb), "rb"), *b;
     char buf[65536];
     size_t n;
     long long total = 0;
     if (!a) return -1;
-    if (!(b = fopen(to, append ? "ab" : "wb"))) { fclose(a); return -2; }
+    if (!(b = fopen(lp(to, tb, sizeof tb), append ? "ab" : "wb"))) { fclose(a); return -2; }
     while ((n = fread(buf, 1, sizeof buf, a)) > 0) { fwrite(buf, 1, n, b); total += (long long)n; }
     fclose(a);
     if (fclose(b)) return -2;
