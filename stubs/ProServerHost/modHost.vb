@@ -26,7 +26,7 @@ Module modHost
             Dim result As String = ""
             Dim ret As Integer = action.ParameterSheet(saved, result)
             Console.WriteLine("ParameterSheet: " & ret)
-            If ret = 0 Then IO.File.WriteAllText(paramFile, result)
+            If ret = 1 Then IO.File.WriteAllText(paramFile, result)
             Return ret
         End If
 
