@@ -4,7 +4,7 @@
 ''' </summary>
 Module Example
     Sub Main()
-        Dim f As New Form With {.Text = "SymbolIconLib / DBConCtl example", .ClientSize = New Size(340, 400)}
+        Dim f As New Form With {.Text = "SymbolIconLib / DBConCtl example", .ClientSize = New Size(365, 420)}
         Dim NodeListBox As New SymbolIconLib.NodeListBox With {.Location = New Point(8, 8), .Size = New Size(313, 20)}
         Dim MachineListBox As New SymbolIconLib.MachineListBox With {.Location = New Point(8, 40), .Size = New Size(313, 20)}
         Dim SymbolTreeBox As New SymbolIconLib.SymbolTreeBox With {.Location = New Point(8, 72), .Size = New Size(313, 20)}
@@ -15,8 +15,8 @@ Module Example
         f.Controls.AddRange(New Control() {NodeListBox, MachineListBox, SymbolTreeBox, DataTypeTextBox, NumericUpDown, lblResult, DBConnection})
         MachineListBox.NodeControl = NodeListBox
         With SymbolTreeBox
-            .GroupStyle = SymbolIconLib.SymbolTreeBox.SymbolTreeBoxStyleType.ElementStyle
-            .SymbolStyle = SymbolIconLib.SymbolTreeBox.SymbolTreeBoxStyleType.ElementStyle
+            .GroupStyle = SymbolIconLib.SymbolTreeBox.SymbolTreeBoxStyleType.ArrayStyle
+            .SymbolStyle = SymbolIconLib.SymbolTreeBox.SymbolTreeBoxStyleType.ArrayStyle
             .EnableGroup = False
             .EnableGroupArraySymbol = True
             .SelectFirstSymbol = False
@@ -26,7 +26,8 @@ Module Example
             .NumericUpDownControl = NumericUpDown
         End With
         DataTypeTextBox.DlgModal = SymbolIconLib.DataTypeTextBox.DlgModalType.DlgModelessMode
-        AddHandler SymbolTreeBox.AfterSymbolSelect, Sub() lblResult.Text = "Accepted: " & SymbolTreeBox.SymbolText
+        DataTypeTextBox.SupportLevel = SymbolIconLib.DataTypeTextBox.SupportLevelType.SupportLevelTagImport
+        AddHandler SymbolTreeBox.AfterSymbolSelect, Sub() lblResult.Text = "Accepted: " & SymbolTreeBox.SymbolText & " " & SymbolTreeBox.DataType.ToString() & " x" & SymbolTreeBox.DataCount
         AddHandler SymbolTreeBox.InputSymbolError, Sub() lblResult.Text = "Refused: " & SymbolTreeBox.SymbolText
         AddHandler f.Load, Sub() NodeListBox.Init()
         Application.Run(f)

@@ -2187,7 +2187,8 @@ ErrorTrap:
 	''' </summary>
 	Public Property SymbolTextEnabled() As Boolean
 		Get
-			SymbolTextEnabled = Enabled
+			' On Mono a modal dialog disables its owner form: while frmSymbol is up the entry still counts as enabled.
+			SymbolTextEnabled = Enabled Or (m_oSymbolDlg IsNot Nothing AndAlso m_oSymbolDlg.Visible)
 		End Get
 
 		Set(ByVal Value As Boolean)

@@ -478,7 +478,7 @@ L0:
                     vINPXNodeO.TargetSheet = m_TargetSheet
 
 
-                    cChildNode = node.Nodes.Insert(node.Index, GetTreeViewKey(vINPXNodeO.Key), vINPXNodeO.DisplayString)
+                    cChildNode = node.Nodes.Insert(Math.Min(node.Index, node.Nodes.Count), GetTreeViewKey(vINPXNodeO.Key), vINPXNodeO.DisplayString)
 
 
                     cSymbolInfo = CType(varINPXNode(i), clsSymbolInformation)

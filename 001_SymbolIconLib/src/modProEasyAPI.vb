@@ -602,7 +602,7 @@ Module modProEasyAPI
    Public Declare Function PS_GetCacheStatusM Lib "ProEasy.DLL" (ByVal hProServer As Integer, ByRef sCacheName As String) As Integer
 
    Public Declare Function SizeOfSymbol Lib "ProEasy.DLL" (ByRef sNodeName As String, ByRef sSymbolName As String, ByRef oiByteSize As Integer) As Integer
-   Public Declare Function GetCountOfSymbolMember Lib "ProEasy.DLL" (ByRef sNodeName As String, ByRef sSymbolName As String, ByRef oiCountOfMember As Integer) As Integer
+   Public Declare Function GetCountOfSymbolMember Lib "ProEasy.DLL" (<MarshalAs(UnmanagedType.LPStr)> ByRef sNodeName As String, <MarshalAs(UnmanagedType.LPStr)> ByRef sSymbolName As String, ByRef oiCountOfMember As Integer) As Integer
    ''' <summary>
    ''' In the IntPtr overloads the caller supplies the string memory, for example from
    ''' Marshal.StringToHGlobalAnsi. It must stay allocated until the call returns and then be freed
