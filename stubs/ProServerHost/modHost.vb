@@ -1,5 +1,5 @@
 ' Stand-in for the Pro-Server runtime that loads an action: it does the host's part and no more.
-'   ProServerHost <Part> setup [paramfile]        ParameterSheet with the saved text (or ""), saves what it returns
+'   ProServerHost <Part> setup [paramfile]        ParameterSheet with the saved text (or ""), saves what it returns on OK (1)
 '   ProServerHost <Part> run [paramfile] [count]  Parameter, InitAction, WriteAction count times, DeleteAction
 ' <Part> is the part's RootNamespace (ProCfAlarm, ProActual, ...); its assembly is found in the part's
 ' bin folder of this suite. The default parameter file is <Part>.param in the current folder.
@@ -27,7 +27,7 @@ Module modHost
             Dim ret As Integer = action.ParameterSheet(saved, result)
             Console.WriteLine("ParameterSheet: " & ret)
             If ret = 1 Then IO.File.WriteAllText(paramFile, result)
-            Return ret
+            Return If(ret = 1, 0, ret)
         End If
 
         Dim count As Integer = If(args.Length > 3, CInt(args(3)), 1)
