@@ -1948,6 +1948,7 @@ WriteDB_CfFile_AGP_ERROR:
                             lFuncStatus = 1
                             Exit Do
                         End If
+                        lFuncStatus = 0 ' a record of another block is skipped, not an error
                     End If
 
                 Else
