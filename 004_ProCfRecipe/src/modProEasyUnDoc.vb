@@ -201,7 +201,7 @@ Module modProEasyUnDoc
     ''          wOffset        - シンボルのビットオフセット番号
     ''RETURN:	0        - 処理成功
     ''          0以外    - 処理失敗
-    Declare Function ChgSymbolToDevName Lib "ProEasy.DLL" (ByVal sNodeName As String, ByVal sSymbolName As String, ByVal oData As String, ByVal wOffset As Short, ByVal wAppKind As Short) As Integer
+    Declare Function ChgSymbolToDevName Lib "ProEasy.DLL" (ByVal sNodeName As String, ByVal sSymbolName As String, <MarshalAs(UnmanagedType.LPStr)> ByRef oData As String, ByVal wOffset As Short, ByVal wAppKind As Short) As Integer
 
     ''デバイス番号であるか否かを確認する
     ''INPUT: 	sNodeName 	 - ノード名称

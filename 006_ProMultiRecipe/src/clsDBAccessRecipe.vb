@@ -394,6 +394,47 @@ CloseTable:
     End Function
 
     ''' <summary>
+    ''' Writes the settings row for the action ID (update, else insert). Needs an open connection.
+    ''' </summary>
+    Public Function SaveTransferParameter(ByVal cParameter As clsParameterManagement) As Short
+        Dim clsA_Table As New clsA_Table
+        Dim strDbAccessDiagnostic As String = ""
+
+        With clsA_Table
+            .Con = modDbAccess.Con
+            .TableName = m_strDBTableName
+            .FieldClear()
+            .Field(constActionLabel, True) = m_strActionID
+            .Field(constRecipeTableName, False) = cParameter.RecipeTableName
+            .Field(constRecipeID, False) = cParameter.RecipeID
+            .Field(constIndexSearch, False) = cParameter.IndexChecked
+            .Field(constIndexNodeName, False) = cParameter.IndexNodeName
+            .Field(constIndexMachineName, False) = cParameter.IndexMachineName
+            .Field(constIndexDeviceAddress, False) = cParameter.IndexDeviceAddress
+            .Field(constIndexDataType, False) = cParameter.IndexDataType
+            .Field(constIndexDataSize, False) = cParameter.IndexDataSize
+            .Field(constTitleWrite, False) = cParameter.TitleChecked
+            .Field(constTitleNodeName, False) = cParameter.TitleNodeName
+            .Field(constTitleMachineName, False) = cParameter.TitleMachineName
+            .Field(constTitleDeviceAddress, False) = cParameter.TitleDeviceAddress
+            .Field(constTitleDataSize, False) = cParameter.TitleDataSize
+            .Field(constRecipe, False) = cParameter.RecipeChecked
+            .Field(constRecipeNodeName, False) = cParameter.RecipeNodeName
+            .Field(constRecipeMachineName, False) = cParameter.RecipeMachineName
+            .Field(constRecipeDeviceAddress, False) = cParameter.RecipeDeviceAddress
+            .Field(constRecipeDataType, False) = cParameter.RecipeDataType
+            .Field(constRecipeDataSize, False) = cParameter.RecipeDataSize
+            .Field(constCsvWrite, False) = cParameter.CsvFileChecked
+            .Field(constCsvNodeName, False) = cParameter.CsvFileNodeName
+            .Field(constImageWrite, False) = cParameter.ImageFileChecked
+            .Field(constImageNodeName, False) = cParameter.ImageFileNodeName
+            ' 0 (updated) and 1 (inserted) both mean saved.
+            If .DbUpdateInsert(strDbAccessDiagnostic, m_lngSQLTimeout) = -1 Then Return -1
+        End With
+        Return 0
+    End Function
+
+    ''' <summary>
     ''' Needs an open connection from DbOpen. The list comes from clsR_MultiRecipe.
     ''' </summary>
     Public Function LoadRecipeTables() As String()

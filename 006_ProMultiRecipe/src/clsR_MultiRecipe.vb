@@ -275,6 +275,56 @@ ERROR_:
     End Property
 
     ''' <summary>
+    ''' Reads the recipe whose SerchID / SerchIndex matches. The columns after the first seven
+    ''' (ID, Index, Title, toTextFile, fromTextFile, toImageFile, fromImageFile) are items 1..n.
+    ''' </summary>
+    Public Function RecipeRead(ByRef ErrMsg As String, ByRef SQLTimeout As Integer) As Short
+        Dim Com As New ADODB.Command
+        Dim RS As New ADODB.Recordset
+        Dim i As Short
+
+        On Error GoTo ERROR_
+        ErrMsg = ""
+        With Com
+            .ActiveConnection = Con
+            .CommandType = ADODB.CommandTypeEnum.adCmdText
+            .CommandTimeout = SQLTimeout
+            .CommandText = "SELECT * FROM [" & Replace(TableName, "]", "]]") & "] WHERE " & mSerchKey & "=?"
+            .Parameters(0).Value = mSerchValue
+        End With
+        RS.Open(Com, , ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
+        If RS.EOF Then
+            RS.Close()
+            SetLastError(&HC0B0062F, CStr(mSerchValue))
+            Return -1
+        End If
+        With RS.Fields
+            mID_Renamed = .Item("ID").Value
+            mIndex = VarToStr(.Item("Index"))
+            mTitle = VarToStr(.Item("Title"))
+            mToTextFile = VarToStr(.Item("toTextFile"))
+            mFromTextFile = VarToStr(.Item("fromTextFile"))
+            mToImageFile = VarToStr(.Item("toImageFile"))
+            If Not IsDBNull(.Item("fromImageFile").Value) Then mFromImageFile = .Item("fromImageFile").Value
+            mRecipeItemCount = .Count - 7
+            ReDim mRecipeItemName(mRecipeItemCount)
+            ReDim mRecipeItemValue(mRecipeItemCount)
+            For i = 1 To mRecipeItemCount
+                mRecipeItemName(i) = .Item(i + 6).Name
+                mRecipeItemValue(i) = .Item(i + 6).Value
+            Next
+        End With
+        RS.Close()
+        Return 0
+
+ERROR_:
+        ErrMsg = Err.Description
+        If RS.State <> 0 Then RS.Close()
+        SetLastError(&HC0B0062F, ErrMsg)
+        Return -1
+    End Function
+
+    ''' <summary>
     ''' ADOƒpƒ‰ƒ[ƒ^‚©‚ç’l‚ğ‚Æ‚èo‚·
     ''' </summary>
     ''' <param name="var">ADOƒI[ƒuƒWƒFƒNƒg</param>

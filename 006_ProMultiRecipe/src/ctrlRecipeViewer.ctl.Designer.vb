@@ -241,6 +241,8 @@ Partial Public Class ctrlRecipeViewer
         '
         'grdRecipe
         '
+        Me.grdRecipe.Cols = 3
+        Me.grdRecipe.FixedRows = 1
         Me.grdRecipe.Location = New System.Drawing.Point(45, 63)
         Me.grdRecipe.Name = "grdRecipe"
         Me.grdRecipe.OcxState = CType(resources.GetObject("grdRecipe.OcxState"), System.Windows.Forms.AxHost.State)

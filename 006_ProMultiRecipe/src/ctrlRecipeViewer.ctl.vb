@@ -146,7 +146,7 @@ Partial Public Class ctrlRecipeViewer
 PRC_ERR:
         ' The error is only reported and not re-raised, so the caller receives a partly
         ' initialised control.
-        MsgBox(GetProEasyMessage(-1062205951, Err.Description), MsgBoxStyle.Exclamation)
+        MsgBox(GetProEasyMessage(-1062205951, New String() {Err.Description}), MsgBoxStyle.Exclamation)
     End Sub
 
     '===============================================================================

@@ -87,7 +87,7 @@ Friend Class frmNodeSetting
 
 ErrorHandler:
         ' Any error while filling the form is only reported, and the dialog still opens.
-        MsgBox(GetProEasyMessage(&HC0B00601, Err.Description), MsgBoxStyle.Exclamation, Me.Text)
+        MsgBox(GetProEasyMessage(&HC0B00601, New String() {Err.Description}), MsgBoxStyle.Exclamation, Me.Text)
 
     End Sub
 

@@ -93,6 +93,7 @@ Friend Class frmRecipeSetting
     Private Const constRecipe As Short = 3               '転送先レシピ名
     Private Const constElementStyle As Short = 0
     Private Const constArrayStyle As Short = 1
+    Private Const SUCCESS As Short = 0
 
     '
     '   SQLServer接続共有値

@@ -154,6 +154,17 @@ Partial Friend Class frmSymbolSetting
         Me.Close()
     End Sub
 
+    Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        If Not Me.SymbolTreeBox.SymbolCheckResult Then Exit Sub
+        m_strNodeName = Me.NodeListBox.NodeName
+        m_strMachineName = Me.MachineListBox.MachineName
+        m_strSymbolDeviceName = Me.SymbolTreeBox.SymbolText
+        m_intSymbolDataType = Me.DataTypeTextBox.DataType
+        m_intSymbolDataSize = Me.NumericUpDown.value
+        m_bOKButtonStatus = True
+        Me.Close()
+    End Sub
+
     '-----------------------------------------------------------------------------
     '   フォーム処理　プロパティーの定義
 

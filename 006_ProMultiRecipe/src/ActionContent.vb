@@ -1,0 +1,232 @@
+Option Strict Off
+Option Explicit On
+
+''' <summary>
+''' The action the runtime loads: transfers one recipe row (parameters, title, CSV file, image file)
+''' from the database to a station's devices and CF card.
+''' </summary>
+<ComClass(ActionContent.ClassId, ActionContent.InterfaceId, ActionContent.EventsId)> Public Class ActionContent
+
+	Public Const ClassId As String = "9C76368B-6F19-4D7C-9E96-CD64EC8465C5"
+	Public Const InterfaceId As String = "5227AC1F-193B-462A-9A46-8F99853BC866"
+	Public Const EventsId As String = "AE441323-D7C4-4933-BC53-FB132E7A86E3"
+
+	Private Const API_NAME = "ProMultiRecipe:"
+	Private Const constTransferParamTable As String = "A_MultiRecipeWrite"
+
+	Private m_hPfnCtrl As Integer
+	Private m_hProServerHandle As Integer
+	Private m_varActionName As Object
+
+	Private m_strSQLServerName As String
+	Private m_bAttestation As Boolean
+	Private m_strUserName As String
+	Private m_strPassword As String
+	Private m_strDatabaseName As String
+	Private m_lngConnectionTime As Integer
+	Private m_intRetryCount As Short
+	Private m_strActionID As String
+	Private m_lngSQLTimeout As Integer
+
+	Private m_bInitStatus As Boolean
+	Private m_cDBAccess As clsDBAccessRecipe
+	Private m_cfrmProMultiRecipe As frmProMultiRecipe
+
+	Public Function InitAction(ByRef hPfnCtrl As Integer, ByRef ActionName As Object) As Integer
+		On Error GoTo ErrorHandler
+
+		Dim strMessage() As String = {""}
+
+		m_hPfnCtrl = hPfnCtrl
+		m_hProServerHandle = CreateProServerHandle
+		m_varActionName = ActionName & ":"
+
+		m_cDBAccess = New clsDBAccessRecipe
+		With m_cDBAccess
+			.SQLServerName = m_strSQLServerName
+			.Attestation = m_bAttestation
+			.UserName = m_strUserName
+			.Password = m_strPassword
+			.DatabaseName = m_strDatabaseName
+			.ConnectionTime = m_lngConnectionTime
+			.RetryCount = m_intRetryCount
+			.SQLTimeout = m_lngSQLTimeout
+			.ActionId = m_strActionID
+			.ActionName = ActionName
+			.DBTableName = constTransferParamTable
+			.TempFolderName = IO.Path.GetTempPath()
+		End With
+
+		If m_hProServerHandle <> 0 Then
+			' InitRecipeAction logs its own failures.
+			InitAction = IIf(m_cDBAccess.InitRecipeAction(m_hProServerHandle) = 0, 0, 1)
+		Else
+			Call EasyOutputLog(4, API_NAME & m_varActionName, "Can't create Pro-Server handle.")
+			InitAction = 1
+		End If
+
+		m_bInitStatus = (InitAction = 0)
+		Call EasyOutputLog(64, API_NAME & m_varActionName, IIf(m_bInitStatus, "Init Action success!", "Init Action failure"))
+		Call UnLock()
+		Exit Function
+
+ErrorHandler:
+		strMessage(0) = Err.Description
+		InitAction = 1
+		Call OutputErrorMessageEx(m_hProServerHandle, &HC0B00601, strMessage, API_NAME & ActionName)
+		m_bInitStatus = False
+		Call UnLock()
+	End Function
+
+	Public Function ReadAction(ByVal sinNodeName As String, ByVal wAppKind As Short, ByRef poutData As Object, ByVal inDataCount As Short) As Integer
+		ReadAction = 0
+	End Function
+
+	Public Function WriteAction(ByVal sinNodeName As String, ByVal wAppKind As Short, ByRef pinData As Object, ByVal inDataCount As Short) As Integer
+		On Error GoTo ErrorHandler
+
+		Dim strMessage() As String = {""}
+
+		Call EasyOutputLog(8, API_NAME & m_varActionName, "Write Action Start")
+		If m_bInitStatus = True Then
+			WriteAction = m_cDBAccess.RecipeAction()
+		Else
+			WriteAction = &HC0B00635
+			Call OutputErrorMessageEx(m_hProServerHandle, &HC0B00635, strMessage, API_NAME & m_varActionName)
+		End If
+		Call UnLock()
+		Call EasyOutputLog(16, API_NAME & m_varActionName, "Write Action End")
+		Exit Function
+
+ErrorHandler:
+		strMessage(0) = Err.Description
+		WriteAction = -1
+		Call OutputErrorMessageEx(m_hProServerHandle, &HC0B00601, strMessage, API_NAME & m_varActionName)
+		Call UnLock()
+	End Function
+
+	Public Sub DeleteAction()
+		If m_hProServerHandle <> 0 Then
+			Call DeleteProServerHandle(m_hProServerHandle)
+			m_hProServerHandle = 0
+		End If
+		m_cDBAccess = Nothing
+		Call UnLock()
+		Call EasyOutputLog(64, API_NAME & m_varActionName, "Delete Action End")
+	End Sub
+
+	Public Function ShowAction() As Integer
+		ShowAction = 0
+	End Function
+
+	''' <summary>
+	''' Returns 1 with the new CSV in soutParameter when the sheets are accepted, otherwise 2.
+	''' </summary>
+	Public Function ParameterSheet(ByVal sinParameter As String, ByRef soutParameter As String) As Integer
+		Dim blnFirstSetup As Boolean = (sinParameter = "")
+
+		If blnFirstSetup Then
+			Call SetDefaultParameter()
+		Else
+			Call LoadCSVParameter(sinParameter)
+		End If
+
+		m_cfrmProMultiRecipe = New frmProMultiRecipe
+		With m_cfrmProMultiRecipe
+			.IsFirstSetup = blnFirstSetup
+			.SQLServerName = m_strSQLServerName
+			.Attestation = m_bAttestation
+			.UserName = m_strUserName
+			.Password = m_strPassword
+			.DatabaseName = m_strDatabaseName
+			.ConnectionTime = m_lngConnectionTime
+			.RetryCount = m_intRetryCount
+			.ActionId = m_strActionID
+			.Version = GetVersionInformation()
+			.SQLTimeout = m_lngSQLTimeout
+		End With
+
+		Try
+			m_cfrmProMultiRecipe.ShowDialog()
+		Catch objError As System.Exception
+			MsgBox(objError.Message)
+		End Try
+		If m_cfrmProMultiRecipe.bProMultiRecipeSheetResult = True Then
+			soutParameter = SaveCSVParameter()
+			ParameterSheet = 1
+		Else
+			ParameterSheet = 2
+		End If
+
+		m_cfrmProMultiRecipe = Nothing
+	End Function
+
+	Public WriteOnly Property Parameter() As String
+		Set(Value As String)
+			Call LoadCSVParameter(Value)
+		End Set
+	End Property
+
+	Public ReadOnly Property DefaultAppKind() As Short
+		Get
+			DefaultAppKind = 2
+		End Get
+	End Property
+
+	Private Sub SetDefaultParameter()
+		m_strSQLServerName = "(local)\SQLEXPRESS"
+		m_bAttestation = True
+		m_strUserName = Nothing
+		m_strPassword = Nothing
+		m_strDatabaseName = "MESActionDB"
+		m_lngConnectionTime = 10
+		m_intRetryCount = 3
+		m_strActionID = GenerateGUID("{}-")
+		m_lngSQLTimeout = 30
+	End Sub
+
+	''' <summary>
+	''' Same field order as SaveCSVParameter: server, auth flag, user, password, database,
+	''' connection time, retry count, ActionID, SQL timeout.
+	''' </summary>
+	Private Sub LoadCSVParameter(ByVal strParameter As String)
+		Dim intAdtNumber As Short
+		Dim strAuth As String = ""
+		Dim intIndex As Integer
+
+		intIndex = CSVToStart(strParameter)
+		Call CSVToStr(intIndex, m_strSQLServerName)
+		Call CSVToShort(intIndex, intAdtNumber)
+		m_bAttestation = (intAdtNumber <> 0)
+		Call CSVToStr(intIndex, strAuth)
+		m_strUserName = IIf(strAuth <> vbLf, strAuth, Nothing)
+		Call CSVToStr(intIndex, strAuth)
+		m_strPassword = IIf(strAuth <> vbLf, strAuth, Nothing)
+		Call CSVToStr(intIndex, m_strDatabaseName)
+		Call CSVToLong(intIndex, m_lngConnectionTime)
+		Call CSVToShort(intIndex, m_intRetryCount)
+		Call CSVToStr(intIndex, m_strActionID)
+		Call CSVToLong(intIndex, m_lngSQLTimeout)
+		Call CSVToEnd(intIndex)
+	End Sub
+
+	Private Function SaveCSVParameter() As String
+		Dim intIndex As Integer
+
+		SaveCSVParameter = ""
+		intIndex = ToCSVStart()
+		With m_cfrmProMultiRecipe.DbConnection
+			Call StrToCSV(intIndex, .ServerName)
+			Call ShortToCSV(intIndex, .AttestationListIndex)
+			Call StrToCSV(intIndex, IIf(.UserName <> vbNullString, .UserName, vbLf))
+			Call StrToCSV(intIndex, IIf(.Password <> vbNullString, .Password, vbLf))
+			Call StrToCSV(intIndex, .DatabaseName)
+			Call LongToCSV(intIndex, .ConnectionTime)
+			Call ShortToCSV(intIndex, .RetryCount)
+			Call StrToCSV(intIndex, m_strActionID)
+			Call LongToCSV(intIndex, .SQLTimeout)
+		End With
+		Call ToCSVEnd(intIndex, SaveCSVParameter)
+	End Function
+
+End Class
