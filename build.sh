@@ -10,16 +10,20 @@ done
 dotnet build Suite.slnx -v q -nologo
 bash stubs/mariadb/start.sh
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
-dlls=$(ls tests/*/bin/Debug/*.Tests.dll)
-rm -f TestResults.xml
+rm -rf TestResults && mkdir TestResults
 status=0
-xvfb-run -a mono "$runner" $dlls -noshadow -parallel none -xml TestResults.xml || status=$?
+for dll in tests/*/bin/Debug/*.Tests.dll; do
+  name=$(basename "$dll" .dll)
+  # one runner per assembly, each bounded in time, so a window left open cannot stall the run
+  timeout 600 xvfb-run -a mono "$runner" "$dll" -noshadow -parallel none -xml "TestResults/$name.xml" || status=1
+done
 python3 - <<'PY'
 import xml.etree.ElementTree as ET
-r = ET.parse("TestResults.xml").getroot()
-p = sum(int(a.get("passed", 0)) for a in r.iter("assembly"))
-f = sum(int(a.get("failed", 0)) + int(a.get("errors", 0)) for a in r.iter("assembly"))
-s = sum(int(a.get("skipped", 0)) for a in r.iter("assembly"))
+import glob
+r = [ET.parse(f).getroot() for f in glob.glob("TestResults/*.xml")]
+p = sum(int(a.get("passed", 0)) for x in r for a in x.iter("assembly"))
+f = sum(int(a.get("failed", 0)) + int(a.get("errors", 0)) for x in r for a in x.iter("assembly"))
+s = sum(int(a.get("skipped", 0)) for x in r for a in x.iter("assembly"))
 print(f"{p} passed, {f} failed, {s} skipped")
 PY
 exit $status
