@@ -177,7 +177,7 @@ Partial Public Class DataTypeTextBox
             End If
         Else
             ' When the rectangle cannot be read, position and size are all still zero here.
-            m_DataTypeDlg.SetBounds(MyLeft, MyTop, Width, Height)
+            m_DataTypeDlg?.SetBounds(MyLeft, MyTop, Width, Height, System.Windows.Forms.BoundsSpecified.Location)
         End If
 
         Me.Focus()

@@ -166,7 +166,7 @@ Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 		bKeyInput = True
 		' Setting Text runs txtSymbolName_TextChanged. When that accepts a device address,
 		' m_DevName holds the resolved name, which then replaces the raw text.
-		txtSymbolName.Text = sDevice.Value
+		txtSymbolName.Text = RTrim(sDevice.Value)
 		If Not IsNothing(m_DevName) Then
 			txtSymbolName.Text = m_DevName
 		End If

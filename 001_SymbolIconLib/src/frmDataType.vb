@@ -42,12 +42,12 @@ Friend Class frmDataType
 	Private m_KeyScroll3(5) As Integer
 	
 	' 256 色標準パレット
-	Const DF_DEFAULTBGCOLOR As Integer = &H8000000F
+	ReadOnly DF_DEFAULTBGCOLOR As Integer = System.Drawing.ColorTranslator.ToOle(System.Drawing.SystemColors.Control)
 	''' <summary>
 	''' Both colours have the high bit set, so ColorTranslator.FromOle reads them as system colour
 	''' indices. The highlight therefore follows the Windows colour scheme.
 	''' </summary>
-	Const DF_SELECTBGCOLOR As Integer = &H80000003
+	ReadOnly DF_SELECTBGCOLOR As Integer = System.Drawing.ColorTranslator.ToOle(System.Drawing.SystemColors.InactiveCaption)
 	
 	'---------------------------------------------------------------------
 	' [機能]   : Form Show

@@ -44,8 +44,8 @@ Friend Class frmDataTypeForTag
     ''' With the high bit set, ColorTranslator.FromOle reads these as system color references, so
     ''' both colors follow the Windows color scheme.
     ''' </summary>
-    Private Const DF_DEFAULTBGCOLOR As Integer = &H8000000F
-    Private Const DF_SELECTBGCOLOR As Integer = &H80000003
+    Private ReadOnly DF_DEFAULTBGCOLOR As Integer = System.Drawing.ColorTranslator.ToOle(System.Drawing.SystemColors.Control)
+    Private ReadOnly DF_SELECTBGCOLOR As Integer = System.Drawing.ColorTranslator.ToOle(System.Drawing.SystemColors.InactiveCaption)
 
     Public Sub ShowDialog_Renamed(ByRef owner_Renamed As Object, ByRef selectDataType As clsDataType, ByRef cDlgModal As clsDlgModalMode)
         '***************************************************
