@@ -29,6 +29,7 @@ Module Example
         DataTypeTextBox.SupportLevel = SymbolIconLib.DataTypeTextBox.SupportLevelType.SupportLevelTagImport
         AddHandler SymbolTreeBox.AfterSymbolSelect, Sub() lblResult.Text = "Accepted: " & SymbolTreeBox.SymbolText & " " & SymbolTreeBox.DataType.ToString() & " x" & SymbolTreeBox.DataCount
         AddHandler SymbolTreeBox.InputSymbolError, Sub() lblResult.Text = "Refused: " & SymbolTreeBox.SymbolText
+        AddHandler DBConnection.ConnectionClick, Sub(sender, e) lblResult.Text = "Connect: " & If(e.intResult = 0, "succeeded", "failed (" & e.intResult & ")")
         AddHandler f.Load, Sub() NodeListBox.Init()
         Application.Run(f)
     End Sub
