@@ -512,6 +512,7 @@ static int parse_dev(const char *dev, char *prefix, long *num, int *bit)
     *num = strtol(p, &e, 10);
     *bit = -1;
     if (*e == '.') { *bit = (int)strtol(e + 1, &e, 10); if (*bit < 0 || *bit > 15) return -1; }
+    while (*e == ' ') e++;   /* a fixed-length buffer's blank padding */
     return *e ? -1 : 0;
 }
 
