@@ -1,0 +1,134 @@
+Imports Xunit
+Imports ProMultiRecipe
+
+' The recipe transfer action as the runtime and its settings sheet run it, on a world and
+' MESActionDB rows that the tests make.
+Public Class ProMultiRecipeTests
+
+    Private Const Table As String = "R_MultiRecipe_T006"
+    Private Shared ReadOnly World As String = MakeWorld()
+    Private ReadOnly ActionId As String = Guid.NewGuid().ToString("N")
+
+    Private Shared Function MakeWorld() As String
+        Dim w As String = IO.Path.Combine(IO.Path.GetTempPath(), "w006_" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(IO.Path.Combine(w, "cf", "AGP01"))
+        IO.File.WriteAllText(IO.Path.Combine(w, "project.txt"), "station AGP01 AGP" & vbLf & "machine AGP01 PLC1 d.dll" & vbLf)
+        IO.File.WriteAllText(IO.Path.Combine(w, "memory.txt"), "")
+        Environment.SetEnvironmentVariable("PROEASY_WORLD", w)
+        Dim d As modDbAccess = Db()
+        Exec(d, "DROP TABLE IF EXISTS " & Table)
+        Exec(d, "CREATE TABLE " & Table & " (ID INT PRIMARY KEY, [Index] NVARCHAR(32), Title NVARCHAR(64), toTextFile NVARCHAR(64), fromTextFile NVARCHAR(255), toImageFile NVARCHAR(64), fromImageFile LONGBLOB, P1 INT, P2 INT)")
+        For i As Integer = 1 To 2
+            Exec(d, "INSERT INTO " & Table & " VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?)", i, "B0" & i, "Title" & i, "R" & i & ".CSV", "P1," & i, "R" & i & ".JPG", New Byte() {CByte(i), 2, 3}, 10 * i, 20 * i)
+        Next
+        d.DbClose()
+        Return w
+    End Function
+
+    Private Shared Function Db() As modDbAccess
+        Dim d As New modDbAccess, e As String = ""
+        Assert.Equal(0S, d.DbOpen("(local)\SQLEXPRESS", True, "", "", "MESActionDB", 5, e, 30))
+        Return d
+    End Function
+
+    Private Shared Sub Exec(ByVal d As modDbAccess, ByVal sql As String, ParamArray values() As Object)
+        Dim cmd As New ADODB.Command
+        cmd.ActiveConnection = d.Con
+        cmd.CommandText = sql
+        For i As Integer = 0 To values.Length - 1
+            cmd.Parameters(i).Value = values(i)
+        Next
+        cmd.Execute()
+    End Sub
+
+    ' The words a run wrote, as the stand-in appends them to memory.txt (last write wins).
+    Private Shared Function Mem(ByVal dev As String) As String
+        Dim v As String = Nothing
+        For Each l As String In IO.File.ReadAllLines(IO.Path.Combine(World, "memory.txt"))
+            If l.StartsWith("AGP01.PLC1 " & dev & " ") Then v = l.Split(" "c)(2)
+        Next
+        Return v
+    End Function
+
+    ' A settings row: fixed recipe ID, or an index read as a string from D500 of AGP01.
+    Private Function Run(ByVal recipeId As Integer, ByVal indexSearch As Boolean) As Integer
+        Dim d As modDbAccess = Db()
+        Exec(d, "INSERT INTO A_MultiRecipeWrite VALUES (?, ?, ?, ?, 'AGP01', 'PLC1', 'D500', 'String', 4, 1, 'AGP01', 'PLC1', 'D120', 8, 1, 'AGP01', 'PLC1', 'D300', '16Bit(Signed)', 2, 1, 'AGP01', 1, 'AGP01')",
+             ActionId, Table, recipeId, indexSearch)
+        d.DbClose()
+        Dim a As New ActionContent
+        a.Parameter = Params()
+        Assert.Equal(0, a.InitAction(1, "T006"))
+        Run = a.WriteAction("", 0, Nothing, 0)
+        a.DeleteAction()
+    End Function
+
+    Private Function Params() As String
+        Dim h As Integer = modProEasy.ToCSVStart()
+        modProEasy.StrToCSV(h, "(local)\SQLEXPRESS") : modProEasy.ShortToCSV(h, 1) : modProEasy.StrToCSV(h, vbLf) : modProEasy.StrToCSV(h, vbLf)
+        modProEasy.StrToCSV(h, "MESActionDB") : modProEasy.LongToCSV(h, 5) : modProEasy.ShortToCSV(h, 0) : modProEasy.StrToCSV(h, ActionId) : modProEasy.LongToCSV(h, 30)
+        Dim p As String = ""
+        modProEasy.ToCSVEnd(h, p)
+        Return p
+    End Function
+
+    <Fact>
+    Public Sub WithoutASettingsRowInitFailsAndARunTransfersNothing()
+        Dim a As New ActionContent
+        a.Parameter = Params()
+        Assert.Equal(1, a.InitAction(1, "T006"))
+        Assert.Equal(&HC0B00635, a.WriteAction("", 0, Nothing, 0))
+        a.DeleteAction()
+    End Sub
+
+    <Fact>
+    Public Sub AFixedRecipeGoesToTheDevicesAndTheCard()
+        Assert.Equal(0, Run(1, False))
+        Assert.Equal({"10", "20"}, {Mem("D300"), Mem("D301")})
+        Assert.Equal(CStr(&H6954), Mem("D120")) ' "Ti"
+        Assert.Equal("P1,1", IO.File.ReadAllText(IO.Path.Combine(World, "cf", "AGP01", "FILE", "R1.CSV")))
+        Assert.Equal({1, 2, 3}, IO.File.ReadAllBytes(IO.Path.Combine(World, "cf", "AGP01", "DATA", "R1.JPG")).Select(Function(b) CInt(b)))
+    End Sub
+
+    <Theory>
+    <InlineData("B02", 0, "40")>
+    <InlineData("ZZZ", -1062205905, Nothing)>
+    Public Sub AnIndexSearchTransfersTheRecipeWithThatIndexOrNothing(ByVal index As String, ByVal code As Integer, ByVal p2 As String)
+        IO.File.AppendAllText(IO.Path.Combine(World, "memory.txt"), String.Format("AGP01.PLC1 D500 {0}{1}AGP01.PLC1 D501 {2}{1}AGP01.PLC1 D301 0{1}",
+            AscW(index(0)) + 256 * AscW(index(1)), vbLf, AscW(index(2))))
+        Dim csv As String = IO.Path.Combine(World, "cf", "AGP01", "FILE", "R2.CSV")
+        IO.File.Delete(csv)
+        Assert.Equal(code, Run(1, True))
+        Assert.Equal(If(p2, "0"), Mem("D301"))
+        Assert.Equal(p2 IsNot Nothing, IO.File.Exists(csv))
+    End Sub
+
+    Private Function Sheet() As frmRecipeSetting
+        Dim f As New frmRecipeSetting With {.SQLServerName = "(local)\SQLEXPRESS", .Attestation = True, .DatabaseName = "MESActionDB", .ConnectionTime = 5, .ActionId = ActionId, .SQLTimeout = 30}
+        f.Show()
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub TheSettingsSheetSavesTheTransferAndShowsItAgain()
+        Using f As frmRecipeSetting = Sheet()
+            f.cmbRecipeTable.Text = Table
+            f.cmbRecipeID.SelectedIndex = 1
+            Assert.Equal("Title2", f.ctrlRecipeViewer.txtTitle.Text)
+            f.chkRecipeTransfer.Checked = True
+            f.txtRecipeTransfer.Text = "AGP01.PLC1.D300"
+            f.txtRecipeTransferType.Text = "16Bit(Signed)"
+            f.txtRecipeTransferCount.Text = "2"
+            f.chkImageFileDownload.Checked = True
+            f.txtImageFileDownload.Text = "AGP01"
+            Assert.Empty(CloseDialogs(Sub() f.cmdOK.PerformClick()))
+            Assert.True(f.SheetResult)
+        End Using
+        Using f As frmRecipeSetting = Sheet()
+            Assert.Equal({"2 / B02", "AGP01.PLC1.D300", "16Bit(Signed)", "2", "AGP01", ""},
+                         {f.cmbRecipeID.Text, f.txtRecipeTransfer.Text, f.txtRecipeTransferType.Text, f.txtRecipeTransferCount.Text, f.txtImageFileDownload.Text, f.txtCSVFileDownload.Text})
+            Assert.True(f.chkImageFileDownload.Checked And Not f.chkTitleTransfer.Checked)
+        End Using
+    End Sub
+
+End Class
