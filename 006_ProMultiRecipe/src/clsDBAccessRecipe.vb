@@ -643,6 +643,7 @@ ERROR_HANDLER:
 
                 ' LoadRecipeParameter sets its ByRef recipe to Nothing when the read fails. In
                 ' that case none of the file or device steps below run.
+                If lRet <> 0 Then clsMultiRecipe = Nothing ' also when the index read or DbOpen failed
                 If clsMultiRecipe IsNot Nothing Then
                     If .ImageFileChecked = True Then
                         If DownloadImageFile(clsMultiRecipe) <> 0 Then

@@ -51,10 +51,10 @@ Public Class ProMultiRecipeTests
     End Function
 
     ' A settings row: fixed recipe ID, or an index read as a string from D500 of AGP01.
-    Private Function Run(ByVal recipeId As Integer, ByVal indexSearch As Boolean) As Integer
+    Private Function Run(ByVal recipeId As Integer, ByVal indexSearch As Boolean, Optional ByVal indexDev As String = "D500") As Integer
         Dim d As modDbAccess = Db()
-        Exec(d, "INSERT INTO A_MultiRecipeWrite VALUES (?, ?, ?, ?, 'AGP01', 'PLC1', 'D500', 'String', 4, 1, 'AGP01', 'PLC1', 'D120', 8, 1, 'AGP01', 'PLC1', 'D300', '16Bit(Signed)', 2, 1, 'AGP01', 1, 'AGP01')",
-             ActionId, Table, recipeId, indexSearch)
+        Exec(d, "INSERT INTO A_MultiRecipeWrite VALUES (?, ?, ?, ?, 'AGP01', 'PLC1', ?, 'String', 4, 1, 'AGP01', 'PLC1', 'D120', 8, 1, 'AGP01', 'PLC1', 'D300', '16Bit(Signed)', 2, 1, 'AGP01', 1, 'AGP01')",
+             ActionId, Table, recipeId, indexSearch, indexDev)
         d.DbClose()
         Dim a As New ActionContent
         a.Parameter = Params()
@@ -91,15 +91,17 @@ Public Class ProMultiRecipeTests
     End Sub
 
     <Theory>
-    <InlineData("B02", 0, "40")>
-    <InlineData("ZZZ", -1062205905, Nothing)>
-    Public Sub AnIndexSearchTransfersTheRecipeWithThatIndexOrNothing(ByVal index As String, ByVal code As Integer, ByVal p2 As String)
-        IO.File.AppendAllText(IO.Path.Combine(World, "memory.txt"), String.Format("AGP01.PLC1 D500 {0}{1}AGP01.PLC1 D501 {2}{1}AGP01.PLC1 D301 0{1}",
+    <InlineData("B02", "D500", 0, "40")>
+    <InlineData("ZZZ", "D500", -1062205905, Nothing)>
+    <InlineData("B02", "Q!", -1061224439, Nothing)>
+    Public Sub AnIndexSearchTransfersTheRecipeWithThatIndexOrNothing(ByVal index As String, ByVal dev As String, ByVal code As Integer, ByVal p2 As String)
+        IO.File.AppendAllText(IO.Path.Combine(World, "memory.txt"), String.Format("AGP01.PLC1 D500 {0}{1}AGP01.PLC1 D501 {2}{1}AGP01.PLC1 D301 0{1}AGP01.PLC1 D120 7{1}",
             AscW(index(0)) + 256 * AscW(index(1)), vbLf, AscW(index(2))))
         Dim csv As String = IO.Path.Combine(World, "cf", "AGP01", "FILE", "R2.CSV")
         IO.File.Delete(csv)
-        Assert.Equal(code, Run(1, True))
+        Assert.Equal(code, Run(1, True, dev))
         Assert.Equal(If(p2, "0"), Mem("D301"))
+        Assert.Equal(If(p2 Is Nothing, "7", CStr(&H6954)), Mem("D120"))
         Assert.Equal(p2 IsNot Nothing, IO.File.Exists(csv))
     End Sub
 
