@@ -677,7 +677,7 @@ DBConnection_ConnectionClickErrorHandler:
 
 
 		'ドライブの存在確認（ドライブ名は入力パスの先頭３バイトで構成される（ex:"A:\"））
-		vDrv = Mid(sFolderPath, 1, 3)
+		vDrv = System.IO.Path.GetPathRoot(sFolderPath)
 		If (cFSO.DriveExists(vDrv) = False) Then
 			'ドライブが存在しない
 			CheckScreenFileSaveFolder = 1

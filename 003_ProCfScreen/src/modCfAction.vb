@@ -462,7 +462,7 @@ jmpGetCfNodeInfo:
                             ' prefixed name is written back into objCFScreenFile.FileName.
                             Call FolderScreenFileSave(objDBAccessCFScreen.ActionName, sNodeName, sFileDate, sSource, objCFScreenFile.FileName, sSaveFolder)
                             OutPutFileName = objCFScreenFile.FileName
-                            sFileName = sSaveFolder & "\" & objDBAccessCFScreen.ActionName & "_" & sFileDate & "_" & sNodeName & "_" & objCFScreenFile.FileName
+                            sFileName = sSaveFolder & "\" & OutPutFileName
 
                         ElseIf sSaveMethod = DF_SAVEMETHOD_STRING_D Then
                             '　スクリーンファイル保存方法が、「D」の場合、OutPutFileNameをCfファイル名にする。
