@@ -246,6 +246,51 @@ Friend Class clsDBAccessDataCollection
 
     End Function
 
+    Public Function ClearProcessTagParameter() As Short
+        Dim tableAction As New clsA_Table
+        Dim strLastError As String = ""
+        tableAction.Con = modDbAccess.Con
+        tableAction.TableName = m_strDBTableName
+        tableAction.Field(constActionLabel, True) = m_strActionID
+        ' -2 (no rows yet) is not an error.
+        ClearProcessTagParameter = IIf(tableAction.DbDelete(strLastError, m_lngSQLTimeout) = -1, -1, 0)
+    End Function
+
+    Public Function SaveProcessTagParameter(ByRef cTagManagement() As clsTagManagement) As Short
+        Dim tableAction As New clsA_Table
+        Dim strLastError As String = ""
+        Dim i As Integer
+        SaveProcessTagParameter = -1
+        tableAction.Con = modDbAccess.Con
+        tableAction.TableName = m_strDBTableName
+        For i = 1 To UBound(cTagManagement)
+            tableAction.FieldClear()
+            tableAction.Field(constActionLabel, True) = m_strActionID
+            tableAction.Field(constTagLabel, True) = cTagManagement(i).TagName
+            tableAction.Field(constNodeNameLabel, False) = cTagManagement(i).NodeName
+            tableAction.Field(constMachineNameLabel, False) = cTagManagement(i).MachineName
+            tableAction.Field(constDevAddressLabel, False) = cTagManagement(i).DeviceAddress
+            tableAction.Field(constDataTypeLabel, False) = DataTypeDispStringToDBString(cTagManagement(i).DataType)
+            tableAction.Field(constDataSizeLabel, False) = CInt(cTagManagement(i).DataSize)
+            If tableAction.DbUpdateInsert(strLastError, m_lngSQLTimeout) = -1 Then Exit Function
+        Next i
+        SaveProcessTagParameter = 0
+    End Function
+
+    Public Function SaveCacheParameter(ByVal cCacheManagement As clsCacheManagement) As Short
+        Dim tableAction As New clsA_Table
+        Dim strLastError As String = ""
+        Dim strUnit() As String = Split(cCacheManagement.TableUnit & "", ".", 2)
+        tableAction.Con = modDbAccess.Con
+        tableAction.TableName = m_strDBTableName
+        tableAction.Field(constActionLabel, True) = m_strActionID
+        tableAction.Field(constTableUnit, False) = strUnit(0)
+        tableAction.Field(constTableUnitTableName, False) = IIf(UBound(strUnit) > 0, strUnit(UBound(strUnit)), "")
+        tableAction.Field(constCacheEnable, False) = cCacheManagement.CacheEnable
+        tableAction.Field(constPollingCycle, False) = cCacheManagement.PollingCycle
+        SaveCacheParameter = IIf(tableAction.DbUpdateInsert(strLastError, m_lngSQLTimeout) = -1, -1, 0)
+    End Function
+
     Public Function AppendQueuingRecord(ByVal hProServerHandle As Integer, ByVal CacheEnable As Boolean, ByRef cTag() As clsTagManagement) As Short
         Dim result As Integer 'キュー投入結果
         Dim i As Short 'タグ数
@@ -269,16 +314,16 @@ Friend Class clsDBAccessDataCollection
                 ' Each slot gets its own unmanaged buffer that the device read fills with a native
                 ' VARIANT. It stays allocated until FreeHGlobal, so it must outlive
                 ' ProcessReadAction, which reads it back.
-                ptr_m_vntRawData(i) = System.Runtime.InteropServices.Marshal.AllocHGlobal(16)
+                ptr_m_vntRawData(i) = System.Runtime.InteropServices.Marshal.AllocHGlobal(24)
                 ' Zeroing the leading bytes leaves the VARIANT type tag as empty until a read
                 ' fills the buffer.
                 System.Runtime.InteropServices.Marshal.WriteIntPtr(ptr_m_vntRawData(i), CType(0, IntPtr))
                 ' Cache-enabled actions queue through ReadDeviceVariantM, and the others through
                 ' ReadDeviceVariantDM. The station and equipment names are joined with a dot.
                 If CacheEnable Then
-                    Call ReadDeviceVariantM(hProServerHandle, cTag(i).NodeName & "." & cTag(i).MachineName, cTag(i).DeviceAddress, ptr_m_vntRawData(i), cTag(i).DataSize, DataTypeDBStringToNum((cTag(i).DataType)))
+                    Call ReadDeviceVariantM(hProServerHandle, cTag(i).NodeName & "." & cTag(i).MachineName, cTag(i).DeviceAddress, ptr_m_vntRawData(i), CShort(cTag(i).DataSize), DataTypeDBStringToNum((cTag(i).DataType)))
                 Else
-                    Call ReadDeviceVariantDM(hProServerHandle, cTag(i).NodeName & "." & cTag(i).MachineName, cTag(i).DeviceAddress, ptr_m_vntRawData(i), cTag(i).DataSize, DataTypeDBStringToNum((cTag(i).DataType)))
+                    Call ReadDeviceVariantDM(hProServerHandle, cTag(i).NodeName & "." & cTag(i).MachineName, cTag(i).DeviceAddress, ptr_m_vntRawData(i), CShort(cTag(i).DataSize), DataTypeDBStringToNum((cTag(i).DataType)))
                 End If
             Next i
         End If
@@ -327,7 +372,7 @@ Friend Class clsDBAccessDataCollection
                         '△-----------------------------------▲
                     Else
                         '<データ読み込み成功時処理 ※値格納>
-                        m_vntRawData(m_intCnt) = Marshal.GetObjectForNativeVariant(ptr_m_vntRawData(m_intCnt))
+                        m_vntRawData(m_intCnt) = NativeVariant.GetObjectForNativeVariant(ptr_m_vntRawData(m_intCnt))
                         cTag(m_intCnt).RawData = m_vntRawData(m_intCnt)
                     End If
                 Next m_intCnt
@@ -336,7 +381,7 @@ Friend Class clsDBAccessDataCollection
                 '----- 値格納 -----
                 '<全てのタグが読み込み成功時処理 ※値格納>
                 For m_intCnt = 1 To UBound(cTag)
-                    m_vntRawData(m_intCnt) = Marshal.GetObjectForNativeVariant(ptr_m_vntRawData(m_intCnt))
+                    m_vntRawData(m_intCnt) = NativeVariant.GetObjectForNativeVariant(ptr_m_vntRawData(m_intCnt))
                     cTag(m_intCnt).RawData = m_vntRawData(m_intCnt)
                 Next m_intCnt
             End If

@@ -196,6 +196,21 @@ L3:
     '  日 付       区 分  版 数  変更内容
     '  2001/04/18  新規   3.4.0
     '--------------------------------------------------------------------------
+    Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        If m_cCurrentTag Is Nothing OrElse Not SymbolTreeBox.SymbolCheckResult Then Exit Sub
+        m_strTagName = cmbTagName.Text
+        m_strTagDescription = txtDescription.Text
+        m_strNodeName = NodeListBox.NodeName
+        m_strMachineName = MachineListBox.MachineName
+        m_strSymbolDeviceName = m_strNodeName & "." & m_strMachineName & "." & SymbolTreeBox.SymbolText
+        m_intSymbolDataType = DataTypeTextBox.DataType
+        m_intSymbolDataSize = NumericUpDown.Value
+        m_bOKButtonStatus = True
+        m_bAdditionStatus = True
+        RaiseEvent AdditionButtonClick(m_bAdditionRequest)
+        ' In add mode the dialog stays open for the next tag.
+        If Not m_bAdditionRequest Then Me.Close()
+    End Sub
     Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click
         ' A cancel always leaves OKButtonStatus False for the caller.
         m_bOKButtonStatus = False

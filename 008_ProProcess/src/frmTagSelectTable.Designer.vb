@@ -78,6 +78,8 @@ Partial Class frmTagSelectTable
         '
         'grdTagAssignTable
         '
+        Me.grdTagAssignTable.Cols = 6
+        Me.grdTagAssignTable.Rows = 1
         Me.grdTagAssignTable.Location = New System.Drawing.Point(4, 18)
         Me.grdTagAssignTable.Name = "grdTagAssignTable"
         Me.grdTagAssignTable.OcxState = CType(resources.GetObject("grdTagAssignTable.OcxState"), System.Windows.Forms.AxHost.State)
