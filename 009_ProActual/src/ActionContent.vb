@@ -13,6 +13,7 @@ Imports DBConCtl
 	Public Const EventsId As String = "734B9532-F53D-45F8-9673-0E4F984ECADF"
 
 	'===============================================<<Definitions>>
+	Private Const OK As Integer = 0
 	Private Const API_NAME = "ProActual:" '<<<<Change the API name>>>>
 	Private Const constActualTagTbl As String = "A_ActualTagDevice" '<<<<Constant definition of Actual DB>>>>
 	Private Const constCacheTbl As String = "A_ActualDataSampling" '<<<<Constant definition of Actual DB>>>>

@@ -347,6 +347,49 @@ Friend Class clsDBAccessDataCollection
 
     End Function
 
+    Public Function ClearActualTagParameter() As Short
+        Dim tableAction As New clsA_Table
+        tableAction.Con = modDbAccess.Con
+        tableAction.TableName = m_strDBTableName
+        tableAction.Field(constActionLabel, True) = m_strActionID
+        ' -2 (no rows yet) is not an error.
+        ClearActualTagParameter = IIf(tableAction.DbDelete("", m_lngSQLTimeout) = -1, -1, 0)
+    End Function
+
+    Public Function SaveActualTagParameter(ByRef cTagManagement() As clsTagManagement) As Short
+        Dim tableAction As New clsA_Table
+        Dim i As Integer
+        SaveActualTagParameter = -1
+        tableAction.Con = modDbAccess.Con
+        tableAction.TableName = m_strDBTableName
+        For i = 1 To UBound(cTagManagement)
+            tableAction.FieldClear()
+            tableAction.Field(constActionLabel, True) = m_strActionID
+            tableAction.Field(constTagLabel, True) = cTagManagement(i).TagName
+            tableAction.Field(constNodeNameLabel, False) = cTagManagement(i).NodeName
+            tableAction.Field(constMachineNameLabel, False) = cTagManagement(i).MachineName
+            tableAction.Field(constDevAddressLabel, False) = cTagManagement(i).DeviceAddress
+            tableAction.Field(constDataTypeLabel, False) = DataTypeDispStringToDBString(cTagManagement(i).DataType)
+            tableAction.Field(constDataSizeLabel, False) = CInt(cTagManagement(i).DataSize)
+            If tableAction.DbUpdateInsert("", m_lngSQLTimeout) = -1 Then Exit Function
+        Next i
+        SaveActualTagParameter = 0
+    End Function
+
+    Public Function SaveCacheParameter(ByVal cCacheManagement As clsCacheManagement) As Short
+        Dim tableAction As New clsA_Table
+        ' "S.<name>" is kept as unit S plus its table name; LoadCacheParameter joins them again.
+        Dim strUnit() As String = Split(cCacheManagement.TableUnit & "", ".", 2)
+        tableAction.Con = modDbAccess.Con
+        tableAction.TableName = m_strDBTableName
+        tableAction.Field(constActionLabel, True) = m_strActionID
+        tableAction.Field(constTableUnit, False) = strUnit(0)
+        tableAction.Field(constTableUnitTableName, False) = IIf(UBound(strUnit) > 0, strUnit(UBound(strUnit)), "")
+        tableAction.Field(constCacheEnable, False) = cCacheManagement.CacheEnable
+        tableAction.Field(constPollingCycle, False) = cCacheManagement.PollingCycle
+        SaveCacheParameter = IIf(tableAction.DbUpdateInsert("", m_lngSQLTimeout) = -1, -1, 0)
+    End Function
+
     ''' <summary>
     ''' Returns -1 and records the server code when the queue cannot begin. Per-tag read
     ''' registration results are not checked.
@@ -380,7 +423,7 @@ Friend Class clsDBAccessDataCollection
                 ' Each tag gets a 16-byte unmanaged block that receives a native VARIANT from the
                 ' device server. Zeroing the leading bytes sets the variant type to empty until a
                 ' read fills it.
-                ptr_m_vntRawData(shtIndex) = Runtime.InteropServices.Marshal.AllocHGlobal(16)
+                ptr_m_vntRawData(shtIndex) = Runtime.InteropServices.Marshal.AllocHGlobal(24)
                 Runtime.InteropServices.Marshal.WriteIntPtr(ptr_m_vntRawData(shtIndex), System.IntPtr.Zero)
                 ' CacheEnable picks the read call; both address the device as
                 ' NodeName.MachineName.
@@ -443,13 +486,13 @@ Friend Class clsDBAccessDataCollection
                         End If
                     Else
                         ' Converts the server-filled native variant into a managed value.
-                        m_vntRawData(I) = Marshal.GetObjectForNativeVariant(ptr_m_vntRawData(I))
+                        m_vntRawData(I) = NativeVariant.GetObjectForNativeVariant(ptr_m_vntRawData(I))
                         cTag(I).RawData = m_vntRawData(I)
                     End If
                 Next
             Else
                 For I = 1 To UBound(cTag)
-                    m_vntRawData(I) = Marshal.GetObjectForNativeVariant(ptr_m_vntRawData(I))
+                    m_vntRawData(I) = NativeVariant.GetObjectForNativeVariant(ptr_m_vntRawData(I))
                     cTag(I).RawData = m_vntRawData(I)
                 Next
             End If
@@ -629,7 +672,7 @@ Err_Renamed:
 
                         'Loop肯定制御の追加
                         'UPGRADE_WARNING: オブジェクト cDBWriteData() の下限を確認できません。 クリックして詳細を参照してください。
-                        cGetNodeInfo = cDBWriteData.Item(lngListIndex)
+                        cGetNodeInfo = cDBWriteData.WriteDeviceList(lngListIndex)
                         For I = 1 To UBound(cGetNodeInfo)
 
                             'UPGRADE_WARNING: オブジェクト cDBWriteData.Item() の下限を確認できません。 クリックして詳細を参照してください。

@@ -128,6 +128,22 @@ cmbTagName_SelectedIndexChanged_Error:
         MsgBox(GetProEasyMessage(-1062205951, strResult), MsgBoxStyle.Exclamation, Text)
     End Sub
 
+    Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        If m_cCurrentTag Is Nothing OrElse Not SymbolTreeBox.SymbolCheckResult Then Exit Sub
+        m_strTagName = cmbTagName.Text
+        m_strTagDescription = txtDescription.Text
+        m_strNodeName = NodeListBox.NodeName
+        m_strMachineName = MachineListBox.MachineName
+        m_strSymbolDeviceName = m_strNodeName & "." & m_strMachineName & "." & SymbolTreeBox.SymbolText
+        m_intSymbolDataType = DataTypeTextBox.DataType
+        m_intSymbolDataSize = NumericUpDown.Value
+        m_bOKButtonStatus = True
+        m_bAdditionStatus = True
+        RaiseEvent AdditionButtonClick(m_bAdditionRequest)
+        ' In add mode the dialog stays open for the next tag.
+        If Not m_bAdditionRequest Then Me.Close()
+    End Sub
+
     '◆関数名：　　cmdCancel_Click()
     '◆機能:「キャンセル」ボタンのクリックイベント
     '◆引数：eventSender：イベント発生オブジェクト

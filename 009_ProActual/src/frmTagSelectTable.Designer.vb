@@ -299,6 +299,8 @@
 		'
 		'grdTagAssignTable
 		'
+		Me.grdTagAssignTable.Cols = 6
+		Me.grdTagAssignTable.Rows = 1
 		Me.grdTagAssignTable.Location = New System.Drawing.Point(6, 20)
 		Me.grdTagAssignTable.Name = "grdTagAssignTable"
 		Me.grdTagAssignTable.OcxState = CType(resources.GetObject("grdTagAssignTable.OcxState"), System.Windows.Forms.AxHost.State)
