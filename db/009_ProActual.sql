@@ -103,13 +103,14 @@ BEGIN
     END IF;
 END //
 
--- Status 0 with the plan and value / plan * 100; 1 (no plan, or plan 0) leaves both NULL.
+-- Status 0 with the plan and value / plan * 100; 1 (no plan, or plan 0) returns 0 for both, and the
+-- caller stores NULL for them.
 CREATE PROCEDURE ProcAchievementRate(IN p_TagName VARCHAR(80), IN p_TagValue DOUBLE,
     OUT p_Status INT, OUT p_PlanValue DOUBLE, OUT p_AchievementRate FLOAT)
 BEGIN
     SET p_PlanValue = (SELECT PlanValue FROM T_TagPlan WHERE TagName = p_TagName);
     IF p_PlanValue IS NULL OR p_PlanValue = 0 THEN
-        SET p_Status = 1, p_PlanValue = NULL;
+        SET p_Status = 1, p_PlanValue = 0, p_AchievementRate = 0;
     ELSE
         SET p_Status = 0, p_AchievementRate = p_TagValue / p_PlanValue * 100;
     END IF;

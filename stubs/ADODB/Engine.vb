@@ -107,6 +107,8 @@ Friend Module Engine
     ' The T-SQL rewrites, applied to code outside string literals.
     Friend Function Rewrite(sql As String) As String
         Dim isDdl = Regex.IsMatch(sql, "^\s*(CREATE|ALTER)\s+TABLE\b", RegexOptions.IgnoreCase)
+        ' One ADD with several columns (ALTER TABLE t ADD a real NULL, b real NULL) -> ADD (a ..., b ...)
+        sql = Regex.Replace(sql, "^(\s*ALTER\s+TABLE\s+\S+\s+ADD\s+)(?!\(|CONSTRAINT\b)(.+,.+)$", "$1($2)", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
         Dim parts = Pieces(sql)
         For k = 0 To parts.Count - 1
             Dim p = parts(k)

@@ -1038,7 +1038,9 @@ static void *cache_poll(void *arg)
             char prefix[16]; long num; int bit;
             Station *s = find_station(r->st);
             if (!s || s->offline || parse_dev(r->dev, prefix, &num, &bit)) { r->valid = 0; continue; }
-            for (k = 0; k < r->nw; k++) r->snap[k] = mem_get(r->st, r->m, prefix, num + k);
+            char pm[66];
+            split_node(r->st, pm);   /* a record entered by station alone polls the station's first machine */
+            for (k = 0; k < r->nw; k++) r->snap[k] = mem_get(r->st, r->m[0] ? r->m : pm, prefix, num + k);
             r->valid = 1;
         }
         pthread_mutex_unlock(&g_mx);
