@@ -1243,7 +1243,10 @@ ERROR_HANDLER:
                 End If
 
                 ' IndexDataSize is cast to Short, so it must stay within 32767.
-                iRetCF = ReadDeviceVariantDM(m_hProServerHandle, CType(.IndexNodeName, String), CType(.IndexDeviceAddress, String), strObjectName, CType(.IndexDataSize, Short), DataTypeDBStringToNum(CType(.IndexDataType, String)))
+                Dim pVariant As IntPtr = AllocHGlobal(24) ' a VARIANT read through NativeVariant (VT_ARRAY on Mono)
+                iRetCF = ReadDeviceVariantDM(m_hProServerHandle, CType(.IndexNodeName, String), CType(.IndexDeviceAddress, String), pVariant, CType(.IndexDataSize, Short), DataTypeDBStringToNum(CType(.IndexDataType, String)))
+                If iRetCF = 0 Then strObjectName = NativeVariant.GetObjectForNativeVariant(pVariant)
+                FreeHGlobal(pVariant)
                 If iRetCF <> 0 Then
                     astrMessageParameter(0) = ""
                     GoTo ERROR_PROC

@@ -51,10 +51,10 @@ Public Class ProMultiRecipeTests
     End Function
 
     ' A settings row: fixed recipe ID, or an index read as a string from D500 of AGP01.
-    Private Function Run(ByVal recipeId As Integer, ByVal indexSearch As Boolean, Optional ByVal indexDev As String = "D500") As Integer
+    Private Function Run(ByVal recipeId As Integer, ByVal indexSearch As Boolean, Optional ByVal indexDev As String = "D500", Optional ByVal indexType As String = "String") As Integer
         Dim d As modDbAccess = Db()
-        Exec(d, "INSERT INTO A_MultiRecipeWrite VALUES (?, ?, ?, ?, 'AGP01', 'PLC1', ?, 'String', 4, 1, 'AGP01', 'PLC1', 'D120', 8, 1, 'AGP01', 'PLC1', 'D300', '16Bit(Signed)', 2, 1, 'AGP01', 1, 'AGP01')",
-             ActionId, Table, recipeId, indexSearch, indexDev)
+        Exec(d, "INSERT INTO A_MultiRecipeWrite VALUES (?, ?, ?, ?, 'AGP01', 'PLC1', ?, ?, 4, 1, 'AGP01', 'PLC1', 'D120', 8, 1, 'AGP01', 'PLC1', 'D300', '16Bit(Signed)', 2, 1, 'AGP01', 1, 'AGP01')",
+             ActionId, Table, recipeId, indexSearch, indexDev, indexType)
         d.DbClose()
         Dim a As New ActionContent
         a.Parameter = Params()
@@ -91,15 +91,17 @@ Public Class ProMultiRecipeTests
     End Sub
 
     <Theory>
-    <InlineData("B02", "D500", 0, "40")>
-    <InlineData("ZZZ", "D500", -1062205905, Nothing)>
-    <InlineData("B02", "Q!", -1061224439, Nothing)>
-    Public Sub AnIndexSearchTransfersTheRecipeWithThatIndexOrNothing(ByVal index As String, ByVal dev As String, ByVal code As Integer, ByVal p2 As String)
-        IO.File.AppendAllText(IO.Path.Combine(World, "memory.txt"), String.Format("AGP01.PLC1 D500 {0}{1}AGP01.PLC1 D501 {2}{1}AGP01.PLC1 D301 0{1}AGP01.PLC1 D120 7{1}",
+    <InlineData("B02", "D500", "String", 0, "40")>
+    <InlineData("ZZZ", "D500", "String", -1062205905, Nothing)>
+    <InlineData("B02", "Q!", "String", -1061224439, Nothing)>
+    <InlineData("ZZZ", "D500", "16Bit(Signed)", 0, "40")>
+    Public Sub AnIndexSearchTransfersTheRecipeWithThatIndexOrNothing(ByVal index As String, ByVal dev As String, ByVal type As String, ByVal code As Integer, ByVal p2 As String)
+        ' A number is searched as the ID; of the 4 words read (D500-D503) the last one counts.
+        IO.File.AppendAllText(IO.Path.Combine(World, "memory.txt"), String.Format("AGP01.PLC1 D500 {0}{1}AGP01.PLC1 D501 {2}{1}AGP01.PLC1 D301 0{1}AGP01.PLC1 D120 7{1}AGP01.PLC1 D503 2{1}",
             AscW(index(0)) + 256 * AscW(index(1)), vbLf, AscW(index(2))))
         Dim csv As String = IO.Path.Combine(World, "cf", "AGP01", "FILE", "R2.CSV")
         IO.File.Delete(csv)
-        Assert.Equal(code, Run(1, True, dev))
+        Assert.Equal(code, Run(1, True, dev, type))
         Assert.Equal(If(p2, "0"), Mem("D301"))
         Assert.Equal(If(p2 Is Nothing, "7", CStr(&H6954)), Mem("D120"))
         Assert.Equal(p2 IsNot Nothing, IO.File.Exists(csv))
