@@ -321,6 +321,76 @@ ErrRead:
 		Exit Function
 	End Function
 	
+	''' <summary>
+	''' Replaces the action's rows in DBTableName by one row per selected group of each checked
+	''' station (group 0 for a GP station), with its table unit, table name and insert mode.
+	''' Returns ERR_SUCCESS, or ERR_FAILURE with the error set.
+	''' </summary>
+	Public Function SaveParameter(ByRef cNode() As clsNodeManagement) As Short
+		Dim cTable As New clsA_Table
+		Dim strErrMsg As String = ""
+		Dim i As Integer
+		Dim g As Short
+		SaveParameter = ERR_FAILURE
+		cTable.Con = modDbAccess.Con
+		cTable.TableName = m_strDBTableName
+		cTable.FieldClear()
+		cTable.Field(constActionLabel, True) = m_strActionID
+		If cTable.DbDelete(strErrMsg, m_lngSQLTimeout) = ERR_FAILURE Then Exit Function
+		For i = 1 To UBound(cNode)
+			For g = 0 To constEndGroup
+				If cNode(i).Checked And IIf(cNode(i).NodeType = enumNodeType.GP, g = 0, g > 0 AndAlso cNode(i)(g)) Then
+					cTable.FieldClear()
+					cTable.Field(constActionLabel, True) = m_strActionID
+					cTable.Field(constNodeLabel, True) = cNode(i).NodeName
+					cTable.Field("[" & constBlockLabel & "]", True) = g
+					cTable.Field(constTBFldTblUnit, False) = cNode(i).TableUnit
+					cTable.Field(constTBFldTblUnitTableName, False) = cNode(i).TableName
+					cTable.Field(constTBFldTbInsertType, False) = cNode(i).CheckInsertType
+					If cTable.DbUpdateInsert(strErrMsg, m_lngSQLTimeout) = ERR_FAILURE Then Exit Function
+				End If
+			Next
+		Next
+		SaveParameter = ERR_SUCCESS
+	End Function
+	
+	''' <summary>
+	''' Reads the action's rows back into cNode (from index 1, one checked entry per station). A
+	''' station stored with groups 1 to 64 is read per group (AGP), one stored with group 0 as GP.
+	''' Returns ERR_SUCCESS, or ERR_FAILURE with the error set.
+	''' </summary>
+	Public Function LoadParameter(ByRef cNode() As clsNodeManagement) As Short
+		Dim cTable As New clsA_Table
+		Dim strErrMsg As String = ""
+		Dim r As Integer
+		Dim n As Integer
+		Dim g As Short
+		ReDim cNode(0)
+		cTable.Con = modDbAccess.Con
+		cTable.TableName = m_strDBTableName
+		LoadParameter = cTable.DbActionRead(m_strActionID, strErrMsg, m_lngSQLTimeout)
+		If LoadParameter <> ERR_SUCCESS Then Exit Function
+		For r = 0 To cTable.ReadCount - 1
+			For n = UBound(cNode) To 1 Step -1
+				If cNode(n).NodeName = cTable.ReadValue(r, constNodeLabel) Then Exit For
+			Next
+			If n = 0 Then
+				n = UBound(cNode) + 1
+				ReDim Preserve cNode(n)
+				cNode(n) = New clsNodeManagement
+				cNode(n).Checked = True
+				cNode(n).NodeName = cTable.ReadValue(r, constNodeLabel)
+				cNode(n).NodeType = enumNodeType.GP
+				cNode(n).TableUnit = cTable.ReadValue(r, constTBFldTblUnit)
+				cNode(n).TableName = cTable.ReadValue(r, constTBFldTblUnitTableName)
+				cNode(n).CheckInsertType = cTable.ReadValue(r, constTBFldTbInsertType)
+			End If
+			g = cTable.ReadValue(r, constBlockLabel)
+			If g > 0 Then cNode(n).NodeType = enumNodeType.AGP : cNode(n)(g) = True
+		Next
+		cTable.DbActionClose()
+	End Function
+	
 	Public Property SQLServerName() As String
 		Get
 			SQLServerName = m_strSQLServerName

@@ -280,6 +280,98 @@ LABEL_FORM_LOAD_ERR:
 		' even when a panel name is, and parent and child keys share one prefix.
 		GetTreeViewNodeKey = constActionName & NodeName
 	End Function
+	''' <summary>
+	''' Shows the stored settings (none on first setup): station and group checks, table unit, table
+	''' name and insert mode. A stored station the project no longer has is added in red. Errors are
+	''' raised again to the caller after the connection is closed.
+	''' </summary>
+	Private Sub SetTreeViewNodeData()
+		Dim i As Integer
+		Dim j As Integer
+		Dim g As Short
+		Dim errno As Integer
+		Dim aryErrorParameter(0) As String
+		Dim cNode As MSComctlLib.Node
+		
+		On Error GoTo SetTreeViewNodeDataErrorHandler
+		Call SetDBAccessProperty()
+		If IsFirstSetup Then
+			ReDim m_cSramSampleDB(0)
+			IsFirstSetup = False
+		ElseIf m_cDBAccess.DbOpen() = ERR_SUCCESS Then
+			If m_cDBAccess.LoadParameter(m_cSramSampleDB) <> ERR_SUCCESS Then
+				Call GetLastError(errno, aryErrorParameter)
+				MsgBox(GetProEasyMessage(errno, aryErrorParameter), MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation, Me.Text)
+			End If
+			m_cDBAccess.DbClose()
+		Else
+			Call GetLastError(errno, aryErrorParameter)
+			MsgBox(GetProEasyMessage(errno, aryErrorParameter), MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation, Me.Text)
+			Exit Sub
+		End If
+		
+		For i = 1 To UBound(m_cSramSampleDB)
+			For j = UBound(m_cSramSampleNPX) To 1 Step -1
+				If m_cSramSampleNPX(j).NodeName = m_cSramSampleDB(i).NodeName Then Exit For
+			Next
+			If j = 0 Then
+				ReDim Preserve m_cSramSampleNPX(UBound(m_cSramSampleNPX) + 1)
+				m_cSramSampleNPX(UBound(m_cSramSampleNPX)) = m_cSramSampleDB(i)
+				treNodeList.Nodes.Add( , , GetTreeViewNodeKey(m_cSramSampleDB(i).NodeName), m_cSramSampleDB(i).NodeName).ForeColor = System.Drawing.ColorTranslator.ToOle(System.Drawing.Color.Red)
+			End If
+			cNode = treNodeList.Nodes(GetTreeViewNodeKey(m_cSramSampleDB(i).NodeName))
+			cNode.Checked = m_cSramSampleDB(i).Checked
+			' Group nodes were added in order 1 to 64.
+			cNode = cNode.Child
+			g = 0
+			Do Until cNode Is Nothing
+				g = g + 1
+				cNode.Checked = m_cSramSampleDB(i)(g)
+				cNode = cNode.Next
+			Loop
+			For j = 0 To 4
+				If Option2(j).Tag = m_cSramSampleDB(i).TableUnit Then Option2(j).Checked = True
+			Next
+			txtTableName.Text = m_cSramSampleDB(i).TableName
+			insertAsString.Checked = m_cSramSampleDB(i).CheckInsertType
+		Next
+		Exit Sub
+		
+SetTreeViewNodeDataErrorHandler:
+		errno = Err.Number
+		If (m_cDBAccess Is Nothing) = False Then m_cDBAccess.DbClose()
+		Err.Clear()
+		Err.Raise(errno)
+	End Sub
+	
+	''' <summary>
+	''' Copies the tree checks, the table unit, the table name and the insert mode into the stations
+	''' that SaveParameter stores.
+	''' </summary>
+	Private Sub CheckDBSaveData()
+		Dim i As Integer
+		Dim j As Short
+		Dim cNode As MSComctlLib.Node
+		
+		For i = 1 To UBound(m_cSramSampleNPX)
+			With m_cSramSampleNPX(i)
+				cNode = treNodeList.Nodes(GetTreeViewNodeKey(.NodeName))
+				.Checked = cNode.Checked
+				cNode = cNode.Child
+				j = 0
+				Do Until cNode Is Nothing
+					j = j + 1
+					.Item(j) = cNode.Checked
+					cNode = cNode.Next
+				Loop
+				For j = 0 To 4
+					If Option2(j).Checked Then .TableUnit = Option2(j).Tag
+				Next
+				.TableName = txtTableName.Text
+				.CheckInsertType = insertAsString.Checked
+			End With
+		Next
+	End Sub
 	'-------------------------------------------------------------------------------
 	' 機能      接続設定情報を DBConnectionコントロールからフォームオブジェクトに格納する
 	'-------------------------------------------------------------------------------
