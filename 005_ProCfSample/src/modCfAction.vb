@@ -394,7 +394,7 @@ JumpError:
 					' CheckSync on, that cleanup deletes the list written without a kept one, so
 					' each such run collects every file on the card.
 					If bDBAccessTransactionStatus = False And cNode.CheckSync = False Then
-                        Exit For
+                        Continue For
 					End If
 					
 					CfErrorFileListCollection = New Collection

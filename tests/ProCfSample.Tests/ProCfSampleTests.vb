@@ -44,9 +44,9 @@ Public Class ProCfSampleTests
         Return f
     End Function
 
-    Private Sub Setting(ByVal station As String, ByVal group As Integer, ByVal type As Integer, ByVal delDays As Integer)
-        Exec("INSERT INTO A_CfSamplingDataUpload (ActionID, StationName, GroupNo, NodeType, Synchronize, DeleteCfFile, DeleteBeforeDay, InsertAsString, TableUnit) VALUES (?, ?, ?, ?, 1, ?, ?, 0, 'N')",
-             ActionId, station, group, type, delDays > 0, delDays)
+    Private Sub Setting(ByVal station As String, ByVal group As Integer, ByVal type As Integer, ByVal delDays As Integer, Optional ByVal sync As Boolean = True)
+        Exec("INSERT INTO A_CfSamplingDataUpload (ActionID, StationName, GroupNo, NodeType, Synchronize, DeleteCfFile, DeleteBeforeDay, InsertAsString, TableUnit) VALUES (?, ?, ?, ?, ?, ?, ?, 0, 'N')",
+             ActionId, station, group, type, sync, delDays > 0, delDays)
     End Sub
 
     Private Function Run() As Integer
@@ -90,6 +90,19 @@ Public Class ProCfSampleTests
         Assert.False(IO.File.Exists(oldFile))
         Assert.True(IO.File.Exists(newFile))
         IO.File.Delete(newFile)
+    End Sub
+
+    <Fact>
+    Public Sub WithoutSyncTheFirstRunOnlyTakesEachGroupsBaselineAndTheNextStoresNewFilesOfAllGroups()
+        Card("AGP1", "SAMP07/00001/ZS000001.CSV", "Date,Time,Value1|24/05/01,09:00:00,70", 0)
+        Card("AGP1", "SAMP08/00001/ZS000001.CSV", "Date,Time,Value1|24/05/01,09:00:00,80", 0)
+        Setting("AGP1", 7, 1, 0, False)
+        Setting("AGP1", 8, 1, 0, False)
+        Assert.Equal(0, Run())
+        Card("AGP1", "SAMP07/00001/ZS000002.CSV", "Date,Time,Value1|24/05/02,09:00:00,71", 0)
+        Card("AGP1", "SAMP08/00001/ZS000002.CSV", "Date,Time,Value1|24/05/02,09:00:00,81", 0)
+        Assert.Equal(0, Run())
+        Assert.Equal("AGP1,7,71|AGP1,8,81", Rows())
     End Sub
 
     Private Function Sheet(ByVal first As Boolean) As frmProCfSample
