@@ -732,6 +732,7 @@ SaveProcessData_ERROR:  ' エラーの場合
 
         ' Slot 0 is never allocated, so only slots 1 and up are freed. Clearing each pointer lets
         ' a second call skip slots already freed.
+        If ptr_m_vntRawData Is Nothing Then Return 0 ' no tags: nothing was allocated
         For count = 1 To ptr_m_vntRawData.Length - 1
             If ptr_m_vntRawData(count) <> IntPtr.Zero Then
                 System.Runtime.InteropServices.Marshal.FreeHGlobal(ptr_m_vntRawData(count))

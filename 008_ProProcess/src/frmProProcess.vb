@@ -10,7 +10,7 @@ Friend Class frmProProcess
     ''' The high bit marks a Windows system colour index for ColorTranslator.FromOle, so the colour
     ''' follows the system theme.
     ''' </summary>
-    Private Const constEnableBackColor As Integer = &H80000005 'ソースの修正 18/08/03 Add begin
+    Private ReadOnly constEnableBackColor As Integer = System.Drawing.ColorTranslator.ToOle(System.Drawing.SystemColors.Window) 'ソースの修正 18/08/03 Add begin
     Private Const constDisableBackColor As Integer = &H8000000F 'ソースの修正 18/08/03 Add end
     Private Const constProcessDataSampTbl As String = "A_ProcessDataSampling"
 #End Region
@@ -473,7 +473,7 @@ ErrorHandler:
 		'テーブル名が入力可能か制御
 		If optTableUnit(0).Checked = True Or optTableUnit(1).Checked = True Or optTableUnit(2).Checked = True Or optTableUnit(3).Checked = True Then
 			Me.txtTableName.Enabled = False
-			Me.txtTableName.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000B) 'ソースの修正 18/08/03 Modify
+			Me.txtTableName.BackColor = System.Drawing.ColorTranslator.FromOle(System.Drawing.ColorTranslator.ToOle(System.Drawing.SystemColors.InactiveBorder)) 'ソースの修正 18/08/03 Modify
         ElseIf optTableUnit(4).Checked = True Then
             Me.txtTableName.Enabled = True
             Me.txtTableName.BackColor = System.Drawing.ColorTranslator.FromOle(constEnableBackColor) 'ソースの修正 18/08/03 Modify
@@ -481,7 +481,7 @@ ErrorHandler:
             CheckTableNameLen()
         Else
             Me.txtTableName.Enabled = False
-            Me.txtTableName.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000B) 'ソースの修正 18/08/03 Modify
+            Me.txtTableName.BackColor = System.Drawing.ColorTranslator.FromOle(System.Drawing.ColorTranslator.ToOle(System.Drawing.SystemColors.InactiveBorder)) 'ソースの修正 18/08/03 Modify
 		End If
 	End Sub
 #End Region

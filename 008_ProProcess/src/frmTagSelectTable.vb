@@ -15,8 +15,8 @@ Friend Class frmTagSelectTable
 	
     '定数
     
-    Private Const constEnableBackColor As Integer = &H80000005 '有効コントロールバックカラー
-    Private Const constDisableBackColor As Integer = &H8000000F '無効コントロールバックカラー
+    Private ReadOnly constEnableBackColor As Integer = System.Drawing.ColorTranslator.ToOle(System.Drawing.SystemColors.Window) '有効コントロールバックカラー
+    Private ReadOnly constDisableBackColor As Integer = System.Drawing.ColorTranslator.ToOle(System.Drawing.SystemColors.Control) '無効コントロールバックカラー
 	
     'フォームタイトル
     Private Const FORM_CAPTION As Short = 111 'フォームタイトル
