@@ -58,9 +58,9 @@ Public Class ProProcessTests
         a.DeleteAction()
     End Function
 
-    Private Function Rows(ByVal columns As String) As List(Of String)
+    Private Function Rows(ByVal columns As String, Optional ByVal table As String = Nothing) As List(Of String)
         Dim d As modDbAccess = Db()
-        Dim rs As ADODB.Recordset = Exec(d, "SELECT " & columns & " FROM D_ProcessData_" & ActionId & "_" & Now.ToString("yyyyMM") & " ORDER BY ID")
+        Dim rs As ADODB.Recordset = Exec(d, "SELECT " & columns & " FROM " & If(table, "D_ProcessData_" & ActionId & "_" & Now.ToString("yyyyMM")) & " ORDER BY ID")
         Rows = New List(Of String)
         Do While Not rs.EOF
             Dim v As New List(Of String)
@@ -85,6 +85,16 @@ Public Class ProProcessTests
         AddTag("P8Count", "D110", "16Bit(UnSigned)", 1)
         Assert.Equal(0, Run())
         Assert.Equal({"NULL,1500", "42,1500"}, Rows("P8Count, P8Speed"))
+    End Sub
+
+    <Fact>
+    Public Sub ANamedTableUnitStoresInTheNamedTable()
+        Dim d As modDbAccess = Db()
+        Exec(d, "INSERT INTO A_ProcessDataSampling (ActionID, TableUnit, TableName, Cache, CachePolling) VALUES (?, 'S', ?, 1, 200)", ActionId, "P8_" & ActionId)
+        d.DbClose()
+        AddTag("P8Speed", "D100", "16Bit(Signed)", 1)
+        Assert.Equal(0, Run())
+        Assert.Equal({"1500"}, Rows("P8Speed", "P8_" & ActionId))
     End Sub
 
     Private Function Sheet() As frmTagSelectTable
