@@ -205,7 +205,7 @@ Partial Class frmProActual
 		Me._optTableUnit_0.Location = New System.Drawing.Point(10, 18)
 		Me._optTableUnit_0.Margin = New System.Windows.Forms.Padding(2)
 		Me._optTableUnit_0.Name = "_optTableUnit_0"
-		Me._optTableUnit_0.Size = New System.Drawing.Size(34, 18)
+		Me._optTableUnit_0.Size = New System.Drawing.Size(48, 18)
 		Me._optTableUnit_0.TabIndex = 3
 		Me._optTableUnit_0.TabStop = True
 		Me._optTableUnit_0.Tag = "D"
@@ -223,7 +223,7 @@ Partial Class frmProActual
 		Me._optTableUnit_1.Margin = New System.Windows.Forms.Padding(2)
 		Me._optTableUnit_1.Name = "_optTableUnit_1"
 		Me._optTableUnit_1.RightToLeft = System.Windows.Forms.RightToLeft.No
-		Me._optTableUnit_1.Size = New System.Drawing.Size(34, 18)
+		Me._optTableUnit_1.Size = New System.Drawing.Size(54, 18)
 		Me._optTableUnit_1.TabIndex = 4
 		Me._optTableUnit_1.TabStop = True
 		Me._optTableUnit_1.Tag = "M"
@@ -241,7 +241,7 @@ Partial Class frmProActual
 		Me._optTableUnit_2.Margin = New System.Windows.Forms.Padding(2)
 		Me._optTableUnit_2.Name = "_optTableUnit_2"
 		Me._optTableUnit_2.RightToLeft = System.Windows.Forms.RightToLeft.No
-		Me._optTableUnit_2.Size = New System.Drawing.Size(34, 18)
+		Me._optTableUnit_2.Size = New System.Drawing.Size(48, 18)
 		Me._optTableUnit_2.TabIndex = 5
 		Me._optTableUnit_2.TabStop = True
 		Me._optTableUnit_2.Tag = "Y"
