@@ -101,7 +101,7 @@ Friend Class clsTagManagement
             bRet = False
             VarType_m_vntRawData = VarType(m_vntRawData)
             Select Case VarType_m_vntRawData
-                Case VariantType.Empty, VariantType.Null, VariantType.Array
+                Case VariantType.Empty, VariantType.Null, VariantType.Array, VariantType.Object
                 Case Else
                     Select Case VarType_m_vntRawData
                         Case VariantType.String

@@ -891,6 +891,7 @@ Err_Renamed:
     End Function
     Public Function FreeHGlobal() As Short
         Dim lngLoopCount As Integer
+        If ptr_m_vntRawData Is Nothing Then Exit Function ' no tags were queued
         ' Starts at 1 because slot 0 is never allocated. Requires AppendQueuingRecord to have
         ' created the array. Resetting each pointer to zero makes a second call skip freed blocks.
         For lngLoopCount = 1 To ptr_m_vntRawData.Length - 1

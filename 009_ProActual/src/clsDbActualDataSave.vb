@@ -264,7 +264,7 @@ L22:
         ctagMaxCount = UBound(cTag)
         j = 0
         For i = 1 To ctagMaxCount
-            If Not IsNothing(VarType(cTag(i).ConvertValue)) Then
+            If Not IsNothing(cTag(i).ConvertValue) Then
                 j = j + 1
             End If
         Next
@@ -275,7 +275,7 @@ L22:
         ReDim mTagValue(mTagCount)
         j = 1
         For i = 1 To ctagMaxCount
-            If Not IsNothing(VarType(cTag(i).ConvertValue)) Then
+            If Not IsNothing(cTag(i).ConvertValue) Then
                 mTagName(j) = cTag(i).TagName
                 mTagDataType(j) = cTag(i).DataType
                 mTagValue(j) = cTag(i).ConvertValue

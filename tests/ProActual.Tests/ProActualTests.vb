@@ -13,7 +13,7 @@ Public Class ProActualTests
     Private Shared Function MakeWorld() As String
         Dim w As String = IO.Path.Combine(IO.Path.GetTempPath(), "w009_" & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(w)
-        IO.File.WriteAllText(IO.Path.Combine(w, "project.txt"), "station GP1 GP" & vbLf & "machine GP1 PLC1 drivers/PLCDRV.dll" & vbLf & "sheet GP1.PLC1 Line1 local" & vbLf & "symbol Good D100 SignedWord 1" & vbLf)
+        IO.File.WriteAllText(IO.Path.Combine(w, "project.txt"), "station GP1 GP" & vbLf & "station GP9 GP offline" & vbLf & "machine GP1 PLC1 drivers/PLCDRV.dll" & vbLf & "machine GP9 PLC1 drivers/PLCDRV.dll" & vbLf & "sheet GP1.PLC1 Line1 local" & vbLf & "symbol Good D100 SignedWord 1" & vbLf)
         IO.File.WriteAllText(IO.Path.Combine(w, "memory.txt"), "GP1.PLC1 D100 150" & vbLf & "GP1.PLC1 D101 40" & vbLf)
         Environment.SetEnvironmentVariable("PROEASY_WORLD", w)
         Return w
@@ -66,6 +66,14 @@ Public Class ProActualTests
         Dim t As String = "D_ActualData_" & ActionId & "_" & Now.ToString("yyyyMMdd")
         Assert.Equal(1L, Exec("SELECT COUNT(*) FROM " & t))
         Assert.Equal("150|200|75|40|-|-", Exec("SELECT CONCAT_WS('|', " & Tag1 & ", " & Tag1 & "_plan, " & Tag1 & "_achieve, " & Tag2 & ", COALESCE(" & Tag2 & "_plan, '-'), COALESCE(" & Tag2 & "_achieve, '-')) FROM " & t))
+    End Sub
+
+    <Fact>
+    Public Sub AnUnreadableDeviceStillLetsTheOtherTagsBeStored()
+        MakeTags(False)
+        Exec("UPDATE A_ActualTagDevice SET StationName = 'GP9' WHERE TagName = ?", Tag2)
+        Assert.NotEqual(0, Run())
+        Assert.Equal("150", CStr(Exec("SELECT " & Tag1 & " FROM D_ActualData_" & ActionId & "_" & Now.ToString("yyyyMMdd"))))
     End Sub
 
     <Fact>
