@@ -11,13 +11,13 @@ Public Class DBConnection
     Public Const EventsId As String = "3D34FF61-F26F-4709-B1CB-410BBE23CB80"
 
     ''' <summary>
-    ''' The high bit marks an OLE system color index, so FromOle returns a system color that follows
-    ''' the Windows scheme rather than a fixed RGB value. The enable value matches the text boxes'
-    ''' Window color and the disable value matches the labels' Control color.
+    ''' The system colors as OLE values, so FromOle returns the color of the current scheme. The
+    ''' enable value matches the text boxes' Window color and the disable value matches the labels'
+    ''' Control color.
     ''' </summary>
-    Private Const constEnableBackColor As Integer = &H80000005    '有効背景色
-    Private Const constDisableBackColor As Integer = &H8000000F   '無効背景色
-    Private Const constDefaultForeColor As Integer = &H80000012
+    Private ReadOnly constEnableBackColor As Integer = System.Drawing.ColorTranslator.ToOle(System.Drawing.SystemColors.Window)    '有効背景色
+    Private ReadOnly constDisableBackColor As Integer = System.Drawing.ColorTranslator.ToOle(System.Drawing.SystemColors.Control)   '無効背景色
+    Private ReadOnly constDefaultForeColor As Integer = System.Drawing.ColorTranslator.ToOle(System.Drawing.SystemColors.ControlText)
     ''' <summary>
     ''' These numbers match the My.Resources names str101 and onward that UserControl_Initialize
     ''' reads for the captions.

@@ -26,11 +26,10 @@ Partial Friend Class frmProCfScreen
 #Region "Windows かフォーム デザイナでサポートされる定数"
 	Public bProCFScreenSheetResult As Boolean
 	''' <summary>
-	''' High-bit values are OLE system color indexes: 5 is the window color and &amp;HF is the
-	''' button face color.
+	''' The system colors as OLE values: the window color and the button face color.
 	''' </summary>
-	Private Const constEnableBackColor As Integer = &H80000005 '4列目で使用する背景色
-	Private Const constDisableBackColor As Integer = &H8000000F '4列目で使用する背景色
+	Private ReadOnly constEnableBackColor As Integer = System.Drawing.ColorTranslator.ToOle(System.Drawing.SystemColors.Window) '4列目で使用する背景色
+	Private ReadOnly constDisableBackColor As Integer = System.Drawing.ColorTranslator.ToOle(System.Drawing.SystemColors.Control) '4列目で使用する背景色
 	
 	Private Const constStartBlock As Short = 1 '処理の開始ブロック
 	Private Const constEndBlock As Short = 8 '処理の終了ブロック

@@ -32,13 +32,12 @@ Friend Class frmProCfSample
     Public bProCfSampleSheetResult As Boolean
 	
 	'背景色指定用
-	Const constEnableBackColor As Integer = &H80000005
+	ReadOnly constEnableBackColor As Integer = System.Drawing.ColorTranslator.ToOle(System.Drawing.SystemColors.Window)
 	''' <summary>
-	''' OLE colors with the high bit set are system color indexes: 5 is the window background and 15
-	''' is the button face. &amp;H8000000B below is index 11, inactive border, which matches the
-	''' designer color of txtTableName.
+	''' The system colors as OLE values: the window background and the button face. The inactive
+	''' border below matches the designer color of txtTableName.
 	''' </summary>
-	Const constDisableBackColor As Integer = &H8000000F
+	ReadOnly constDisableBackColor As Integer = System.Drawing.ColorTranslator.ToOle(System.Drawing.SystemColors.Control)
 	
 	Const constStartBlock As Short = 1 'StartBlock
 	''' <summary>
@@ -704,7 +703,7 @@ ErrorHandler_:
         ' Else, with nothing checked, is treated the same way.
         If Option2(0).Checked Or Option2(1).Checked Or Option2(2).Checked Or Option2(3).Checked Then
             txtTableName.Enabled = False
-            txtTableName.BackColor = ColorTranslator.FromOle(&H8000000B)
+            txtTableName.BackColor = ColorTranslator.FromOle(System.Drawing.ColorTranslator.ToOle(System.Drawing.SystemColors.InactiveBorder))
             cmdOK.Enabled = True
 
         ElseIf Option2(4).Checked Then
@@ -714,7 +713,7 @@ ErrorHandler_:
 
         Else
             txtTableName.Enabled = False
-            txtTableName.BackColor = ColorTranslator.FromOle(&H8000000B)
+            txtTableName.BackColor = ColorTranslator.FromOle(System.Drawing.ColorTranslator.ToOle(System.Drawing.SystemColors.InactiveBorder))
             cmdOK.Enabled = True
         End If
     End Sub
