@@ -391,16 +391,16 @@ ErrHandler:
 		If _optTableUnit_0.Checked Or _optTableUnit_1.Checked Or _optTableUnit_2.Checked Or _optTableUnit_3.Checked Then
             'Proトレンド指定時 or テーブル名指定なし
             txtTableName.Enabled = False
-            txtTableName.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000B)
+            txtTableName.BackColor = System.Drawing.SystemColors.InactiveBorder
         ElseIf _optTableUnit_4.Checked Then
             'テーブル名指定
             txtTableName.Enabled = True
-            txtTableName.BackColor = System.Drawing.ColorTranslator.FromOle(constEnableBackColor)
+            txtTableName.BackColor = System.Drawing.SystemColors.Window
             ' Switching to a named table makes Next depend on whether a name has been typed.
             CheckTableNameLen()
 		Else
 			txtTableName.Enabled = False
-            txtTableName.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000B)
+            txtTableName.BackColor = System.Drawing.SystemColors.InactiveBorder
 		End If
 	End Sub
 	

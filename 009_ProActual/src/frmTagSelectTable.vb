@@ -792,12 +792,12 @@ ErrorHandler:
                     Me.NumUdSampleRate.Enabled = True
                     ' An OLE color with the high bit set resolves to a system color, so the field
                     ' follows the current Windows color scheme.
-                    Me.NumUdSampleRate.BackColor = System.Drawing.ColorTranslator.FromOle(constEnableBackColor)
+                    Me.NumUdSampleRate.BackColor = System.Drawing.SystemColors.Window
                     ' 16ADD 03/08/20 PV20 SDC対応. END
                 Case 1
                     ' 16ADD 03/08/20 PV20 SDC対応. START
                     Me.NumUdSampleRate.Enabled = False
-                    Me.NumUdSampleRate.BackColor = System.Drawing.ColorTranslator.FromOle(constDisableBackColor)
+                    Me.NumUdSampleRate.BackColor = System.Drawing.SystemColors.Control
                     ' 16ADD 03/08/20 PV20 SDC対応. END
             End Select
         End If
