@@ -79,7 +79,7 @@ Module modErrorFunction
         Call EasyLoadErrorMessageExM(hProServerHandle, ErrorCode, strErrorMessage.Value)
 
         'パラメータの置換
-        GetProEasyMessageEx = GetFormatStrings(strErrorMessage.Value, Prams)
+        GetProEasyMessageEx = GetFormatStrings(RTrim(strErrorMessage.Value), Prams)
 
     End Function
 
@@ -98,7 +98,7 @@ Module modErrorFunction
         Call EasyLoadErrorMessageEx(ErrorCode, strErrorMessage.Value)
 
         'パラメータの置換
-        GetProEasyMessage = GetFormatStrings(strErrorMessage.Value, Prams)
+        GetProEasyMessage = GetFormatStrings(RTrim(strErrorMessage.Value), Prams)
 
     End Function
 

@@ -88,7 +88,7 @@ Module modErrorFunction
     Public Function GetProEasyMessageEx(ByVal hProServerHandle As Integer, ByVal ErrorCode As Integer, ByRef Prams() As String) As String
         Dim strFormat As New VB6.FixedLengthString(2048)
         EasyLoadErrorMessageExM(hProServerHandle, ErrorCode, strFormat.Value)
-        GetProEasyMessageEx = GetFormatStrings(strFormat.Value, Prams)
+        GetProEasyMessageEx = GetFormatStrings(RTrim(strFormat.Value), Prams)
     End Function
 
     Public Sub OutputErrorMessageEx(ByVal hProServerHandle As Integer, ByVal ErrorCode As Integer, ByRef Prams() As String, ByVal ActName As String)
@@ -100,7 +100,7 @@ Module modErrorFunction
     Public Function GetProEasyMessage(ByVal ErrorCode As Integer, ByRef Prams() As String) As String
         Dim strFormat As New VB6.FixedLengthString(2048)
         EasyLoadErrorMessageEx(ErrorCode, strFormat.Value)
-        GetProEasyMessage = GetFormatStrings(strFormat.Value, Prams)
+        GetProEasyMessage = GetFormatStrings(RTrim(strFormat.Value), Prams)
     End Function
 
     Public Function GetFormatStrings(ByVal Format_Renamed As String, ByRef Args() As String) As String

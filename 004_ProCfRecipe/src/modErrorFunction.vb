@@ -124,7 +124,7 @@ Module modErrorFunction
 	Public Function GetProEasyMessageEx(ByVal hProServerHandle As Integer, ByVal ErrorCode As Integer, ByRef Prams() As String) As String
 		Dim wMessageBuf As New VB6.FixedLengthString(2048)
 		Call EasyLoadErrorMessageExM(hProServerHandle, ErrorCode, wMessageBuf.Value)
-		GetProEasyMessageEx = GetFormatStrings(wMessageBuf.Value, Prams)
+		GetProEasyMessageEx = GetFormatStrings(RTrim(wMessageBuf.Value), Prams)
 	End Function
 	Public Sub OutputErrorMessageEx(ByVal hProServerHandle As Integer, ByVal ErrorCode As Integer, ByRef Prams() As String, ByVal ActName As String)
 		Dim wMessage As String
@@ -134,7 +134,7 @@ Module modErrorFunction
 	Public Function GetProEasyMessage(ByVal ErrorCode As Integer, ByRef Prams() As String) As String
 		Dim wMessageBuf As New VB6.FixedLengthString(2048)
 		Call EasyLoadErrorMessageEx(ErrorCode, wMessageBuf.Value)
-		GetProEasyMessage = GetFormatStrings(wMessageBuf.Value, Prams)
+		GetProEasyMessage = GetFormatStrings(RTrim(wMessageBuf.Value), Prams)
 	End Function
 
 	''' <summary>
