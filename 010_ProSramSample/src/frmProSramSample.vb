@@ -703,19 +703,19 @@ LABEL_CONNECTIONCLICK_ERR_HANDLE:
 		
 		If (Option2(0).Checked = True Or Option2(1).Checked = True) Or (Option2(2).Checked = True Or Option2(3).Checked = True) Then
 			txtTableName.Enabled = False
-			txtTableName.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000B)
+			txtTableName.BackColor = System.Drawing.SystemColors.InactiveBorder
 			cmdOK.Enabled = True
 			
 		ElseIf (Option2(4).Checked = True) Then 
 			txtTableName.Enabled = True
-			txtTableName.BackColor = System.Drawing.ColorTranslator.FromOle(constEnableBackColor)
+			txtTableName.BackColor = System.Drawing.SystemColors.Window
 			
 			'テーブル指定チェック
 			Call CheckTableNameLen()
 			
 		Else
 			txtTableName.Enabled = False
-			txtTableName.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000B)
+			txtTableName.BackColor = System.Drawing.SystemColors.InactiveBorder
 			
 			cmdOK.Enabled = True
 		End If

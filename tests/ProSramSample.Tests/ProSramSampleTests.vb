@@ -22,19 +22,22 @@ Public Class ProSramSampleTests
     ' Runs ParameterSheet; once the sheet shows, act works it. Message boxes it opens are closed and
     ' their captions added to shown.
     Private Shared Function Sheet(param As String, act As Action(Of frmProSramSample), ByRef result As Integer, Optional shown As List(Of String) = Nothing) As String
-        Dim out As String = "", done As Boolean = False
-        Dim t As New Timer With {.Interval = 300}
-        AddHandler t.Tick, Sub()
+        Dim out As String = ""
+        Dim t As New Timer With {.Interval = 300}, c As New Timer With {.Interval = 300}
+        AddHandler c.Tick, Sub()
                                For Each f As Form In Application.OpenForms
                                    If f.Visible AndAlso Not TypeOf f Is frmProSramSample Then shown?.Add(f.Text) : f.Close() : Exit Sub
                                Next
+                           End Sub
+        AddHandler t.Tick, Sub()
                                For Each f As Form In Application.OpenForms
-                                   If Not done AndAlso f.Visible AndAlso TypeOf f Is frmProSramSample Then done = True : act(f)
+                                   If f.Visible AndAlso TypeOf f Is frmProSramSample Then t.Stop() : act(f) : Exit Sub
                                Next
                            End Sub
+        c.Start()
         t.Start()
         result = New ActionContent().ParameterSheet(param, out)
-        t.Stop()
+        c.Stop()
         Return out
     End Function
 
@@ -61,8 +64,8 @@ Public Class ProSramSampleTests
         Dim ret As Integer, seen As String = ""
         Dim param = Sheet("", Sub(f)
                                   Check(f, "AGP1", "AGP1|01", "AGP1|03", "GP1")
-                                  f.Option2(4).Checked = True
                                   f.txtTableName.Text = "SramRound"
+                                  f.Option2(4).Checked = True
                                   f.insertAsString.Checked = True
                                   f.cmdOK.PerformClick()
                               End Sub, ret)
@@ -97,8 +100,8 @@ Public Class ProSramSampleTests
     Public Sub SpecifiedTableNameWithInvalidCharacterIsRefused()
         Dim ret As Integer, stayed As Boolean, shown As New List(Of String)
         Sheet("", Sub(f)
-                      f.Option2(4).Checked = True
                       f.txtTableName.Text = "bad name"
+                      f.Option2(4).Checked = True
                       f.cmdOK.PerformClick()
                       stayed = f.Visible
                       f.cmdCancel.PerformClick()
