@@ -284,6 +284,76 @@ ErrorHandler:
 		GetTreeViewNodeKey = constActionName & NodeName
 	End Function
 	
+	''' <summary>
+	''' Shows the stored settings (none on first setup): station and block checks. A stored station
+	''' the project no longer has is added in red. Errors are raised again to the caller after the
+	''' connection is closed.
+	''' </summary>
+	Private Sub SetTreeViewNodeData()
+		Dim i As Integer
+		Dim j As Integer
+		Dim errno As Integer
+		Dim strErrMsg(0) As String
+		Dim nodeX As MSComctlLib.Node
+		
+		On Error GoTo ErrorHandler
+		Call SetDBAccessProperty()
+		If IsFirstSetup Then
+			ReDim m_cSramAlarmDB(0)
+			IsFirstSetup = False
+		ElseIf m_cDBAccess.DbOpen = 0 Then
+			If m_cDBAccess.LoadParameter(m_cSramAlarmDB) <> 0 Then
+				Call GetLastError(errno, strErrMsg)
+				Call MsgBox(GetProEasyMessage(errno, strErrMsg), MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, Me.Text)
+			End If
+			Call m_cDBAccess.DbClose()
+		Else
+			Call GetLastError(errno, strErrMsg)
+			Call MsgBox(GetProEasyMessage(errno, strErrMsg), MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, Me.Text)
+			Exit Sub
+		End If
+		
+		For i = 1 To UBound(m_cSramAlarmDB)
+			For j = UBound(m_cSramAlarmNPX) To 1 Step -1
+				If m_cSramAlarmNPX(j).NodeName = m_cSramAlarmDB(i).NodeName Then Exit For
+			Next j
+			If j = 0 Then
+				ReDim Preserve m_cSramAlarmNPX(UBound(m_cSramAlarmNPX) + 1)
+				m_cSramAlarmNPX(UBound(m_cSramAlarmNPX)) = m_cSramAlarmDB(i)
+				Me.treNodeList.Nodes.Add(, , GetTreeViewNodeKey(m_cSramAlarmDB(i).NodeName), m_cSramAlarmDB(i).NodeName).ForeColor = System.Drawing.ColorTranslator.ToOle(System.Drawing.Color.Red)
+			End If
+			nodeX = Me.treNodeList.Nodes(GetTreeViewNodeKey(m_cSramAlarmDB(i).NodeName))
+			nodeX.Checked = m_cSramAlarmDB(i).Checked
+			For j = constStartBlock To constEndBlock
+				If Not nodeX.Child Is Nothing Then Me.treNodeList.Nodes(GetTreeViewNodeKey(m_cSramAlarmDB(i).NodeName) & "|" & j).Checked = m_cSramAlarmDB(i)(j)
+			Next j
+		Next i
+		Exit Sub
+		
+ErrorHandler: 
+		errno = Err.Number
+		If Not m_cDBAccess Is Nothing Then Call m_cDBAccess.DbClose()
+		Err.Clear()
+		Err.Raise(errno)
+	End Sub
+	
+	''' <summary>
+	''' Copies the tree checks into the stations SaveParameter stores.
+	''' </summary>
+	Private Sub CheckDBSaveData()
+		Dim i As Integer
+		Dim j As Short
+		Dim nodeX As MSComctlLib.Node
+		
+		For i = 1 To UBound(m_cSramAlarmNPX)
+			nodeX = Me.treNodeList.Nodes(GetTreeViewNodeKey(m_cSramAlarmNPX(i).NodeName))
+			m_cSramAlarmNPX(i).Checked = nodeX.Checked
+			For j = constStartBlock To constEndBlock
+				If Not nodeX.Child Is Nothing Then m_cSramAlarmNPX(i)(j) = Me.treNodeList.Nodes(GetTreeViewNodeKey(m_cSramAlarmNPX(i).NodeName) & "|" & j).Checked
+			Next j
+		Next i
+	End Sub
+	
 	Private Sub GetDBAccessProperty()
 		With Me.DbConnection
 			m_strSQLServerName = .ServerName

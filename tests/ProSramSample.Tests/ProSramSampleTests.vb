@@ -19,7 +19,8 @@ Public Class ProSramSampleTests
         Environment.SetEnvironmentVariable("PROEASY_WORLD", w)
     End Sub
 
-    ' Runs ParameterSheet; once the sheet shows, act works it. Message boxes it opens are closed and
+    ' Runs ParameterSheet; once the sheet shows, act works it (a sheet left open is then hidden).
+    ' Message boxes it opens are closed and
     ' their captions added to shown.
     Private Shared Function Sheet(param As String, act As Action(Of frmProSramSample), ByRef result As Integer, Optional shown As List(Of String) = Nothing) As String
         Dim out As String = ""
@@ -31,7 +32,7 @@ Public Class ProSramSampleTests
                            End Sub
         AddHandler t.Tick, Sub()
                                For Each f As Form In Application.OpenForms
-                                   If f.Visible AndAlso TypeOf f Is frmProSramSample Then t.Stop() : act(f) : Exit Sub
+                                   If f.Visible AndAlso TypeOf f Is frmProSramSample Then t.Stop() : act(f) : f.Hide() : Exit Sub
                                Next
                            End Sub
         c.Start()
