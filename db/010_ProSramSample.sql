@@ -20,9 +20,10 @@ CREATE FUNCTION SramCsvField(p_line LONGTEXT, p_i INT) RETURNS LONGTEXT DETERMIN
         TRIM(BOTH '"' FROM TRIM(SUBSTRING_INDEX(SUBSTRING_INDEX(p_line, ',', p_i), ',', -1))));
 
 -- Stores the rows of a CSV file (first line: column names) in table p_table, created when missing
--- with ID, StationName, the INT column p_keyName and one column per CSV column: text when
--- p_asString, else DOUBLE where the first data row holds a number. With p_replace the rows of the
--- station and key stored before are removed first. Also used by 012's ProcSramAlarmSave.
+-- with ID, StationName and the INT column p_keyName; a CSV column the table lacks is added, as text
+-- when p_asString, else DOUBLE where the first data row holds a number. With p_replace the rows of
+-- the station and key stored before are removed first. The rows are stored all or none. Also used
+-- by 012's ProcSramAlarmSave.
 DELIMITER //
 CREATE PROCEDURE ProcSramCsvSave(p_table VARCHAR(192), p_StationName VARCHAR(64), p_keyName VARCHAR(64),
     p_key INT, p_csv LONGBLOB, p_asString BOOLEAN, p_replace BOOLEAN)
@@ -31,23 +32,25 @@ BEGIN
     DECLARE v_table TEXT DEFAULT CONCAT('`', REPLACE(p_table, '`', '``'), '`');
     DECLARE v_head LONGTEXT DEFAULT SUBSTRING_INDEX(v_text, '\n', 1);
     DECLARE v_line LONGTEXT;
-    DECLARE v_defs LONGTEXT DEFAULT '';
     DECLARE v_n INT DEFAULT CHAR_LENGTH(v_head) - CHAR_LENGTH(REPLACE(v_head, ',', '')) + 1;
     DECLARE v_id INT;
     DECLARE v_sql LONGTEXT;
     DECLARE v_val LONGTEXT;
     DECLARE i INT DEFAULT 1;
+    DECLARE EXIT HANDLER FOR SQLEXCEPTION BEGIN ROLLBACK; RESIGNAL; END;
     SET v_text = SUBSTRING(v_text, CHAR_LENGTH(v_head) + 2);
     SET v_line = SUBSTRING_INDEX(v_text, '\n', 1);
+    SET v_sql = CONCAT('CREATE TABLE IF NOT EXISTS ', v_table, ' (ID INT AUTO_INCREMENT PRIMARY KEY, ',
+        'StationName NVARCHAR(64) NOT NULL, `', p_keyName, '` INT NOT NULL)');
+    EXECUTE IMMEDIATE v_sql;
     WHILE i <= v_n DO
-        SET v_defs = CONCAT(v_defs, ', `', REPLACE(SramCsvField(v_head, i), '`', '``'), '`',
+        SET v_sql = CONCAT('ALTER TABLE ', v_table, ' ADD COLUMN IF NOT EXISTS `', REPLACE(SramCsvField(v_head, i), '`', '``'), '`',
             IF(NOT p_asString AND SramCsvField(v_line, i) REGEXP '^[-+]?[0-9]*[.]?[0-9]+([eE][-+]?[0-9]+)?$',
                ' DOUBLE NULL', ' NVARCHAR(255) NULL'));
+        EXECUTE IMMEDIATE v_sql;
         SET i = i + 1;
     END WHILE;
-    SET v_sql = CONCAT('CREATE TABLE IF NOT EXISTS ', v_table, ' (ID INT AUTO_INCREMENT PRIMARY KEY, ',
-        'StationName NVARCHAR(64) NOT NULL, `', p_keyName, '` INT NOT NULL', v_defs, ')');
-    EXECUTE IMMEDIATE v_sql;
+    START TRANSACTION;
     IF p_replace THEN
         EXECUTE IMMEDIATE CONCAT('DELETE FROM ', v_table, ' WHERE StationName = ? AND `', p_keyName, '` = ?')
             USING p_StationName, p_key;
@@ -68,6 +71,7 @@ BEGIN
             END WHILE;
         END IF;
     END WHILE;
+    COMMIT;
 END //
 
 -- Stores one sampling CSV file of a station and group in the table its settings name:
