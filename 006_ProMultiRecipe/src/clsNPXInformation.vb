@@ -107,8 +107,8 @@ Friend Class clsNPXInformation
         Next
 
         Dim pTemp As IntPtr
-        ' Unmanaged buffer size is the struct size times the node count. For example, 3 nodes of
-        ' 120 bytes give 360 bytes.
+        ' Unmanaged buffer size is the record stride (struct size + 4, as the records are read
+        ' below) times the node count.
         iOneSize = (Marshal.SizeOf(aInfos(0)) + 4) * m_dwNodeCount
         pDataIN = Marshal.AllocHGlobal(iOneSize)
         lngRetc = modProEasyUnDoc.NPX_GetNodeInfoFromIndex(0, m_dwNodeCount, pDataIN, lwGot)
