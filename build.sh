@@ -11,11 +11,18 @@ dotnet build Suite.slnx -v q -nologo
 bash stubs/mariadb/start.sh
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
 rm -rf TestResults && mkdir TestResults
+# one X server for every test assembly, on the first free display from :90 on
+n=90; while [ -e /tmp/.X11-unix/X$n ] || [ -e /tmp/.X$n-lock ]; do n=$((n+1)); done
+Xvfb :$n -screen 0 1280x1024x24 -nolisten tcp >/dev/null 2>&1 &
+xvfb=$!
+trap 'kill $xvfb 2>/dev/null' EXIT
+for i in $(seq 50); do [ -e /tmp/.X11-unix/X$n ] && break; sleep 0.2; done
+export DISPLAY=:$n
 status=0
 for dll in tests/*/bin/Debug/*.Tests.dll; do
   name=$(basename "$dll" .dll)
   # one runner per assembly, each bounded in time, so a window left open cannot stall the run
-  timeout 600 xvfb-run -a mono "$runner" "$dll" -noshadow -parallel none -xml "TestResults/$name.xml" || status=1
+  timeout 600 mono "$runner" "$dll" -noshadow -parallel none -xml "TestResults/$name.xml" || status=1
 done
 python3 - <<'PY'
 import xml.etree.ElementTree as ET
