@@ -3,7 +3,7 @@
 # runs every test under Mono inside Xvfb. Prints "N passed, N failed" last; exits non-zero on failure.
 set -euo pipefail
 cd "$(dirname "$0")"
-export MONO_IOMAP=all
+export MONO_IOMAP=all FONTCONFIG_FILE=$PWD/stubs/fonts.conf
 for lib in stubs/ProEasy stubs/Win32; do
   [ -f "$lib/Makefile" ] && make -s -C "$lib"
 done
