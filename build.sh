@@ -21,8 +21,15 @@ export DISPLAY=:$n
 status=0
 for dll in tests/*/bin/Debug/*.Tests.dll; do
   name=$(basename "$dll" .dll)
-  # one runner per assembly, each bounded in time, so a window left open cannot stall the run
-  timeout 600 mono "$runner" "$dll" -noshadow -parallel none -xml "TestResults/$name.xml" || status=1
+  # one runner per assembly, each bounded in time; Mono now and then hangs while unloading a
+  # WinForms test domain after the tests finished, so an assembly that left no result runs again
+  for try in 1 2; do
+    rc=0
+    timeout 300 mono "$runner" "$dll" -noshadow -parallel none -xml "TestResults/$name.xml" || rc=$?
+    [ -f "TestResults/$name.xml" ] && break
+    echo "$name: no result (exit $rc), try $try"
+  done
+  [ -f "TestResults/$name.xml" ] && [ $rc -eq 0 ] || status=1
 done
 python3 - <<'PY'
 import xml.etree.ElementTree as ET
