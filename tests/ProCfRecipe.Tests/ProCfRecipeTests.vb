@@ -18,22 +18,6 @@ Public Class ProCfRecipeTests
         Return w
     End Function
 
-    Friend Shared Function Db() As modDbAccess
-        Dim d As New modDbAccess, e As String = ""
-        Assert.Equal(0S, d.DbOpen("(local)\SQLEXPRESS", True, "", "", "MESActionDB", 5, e, 30))
-        Return d
-    End Function
-
-    Friend Shared Function Exec(ByVal d As modDbAccess, ByVal sql As String, ParamArray values() As Object) As ADODB.Recordset
-        Dim cmd As New ADODB.Command
-        cmd.ActiveConnection = d.Con
-        cmd.CommandText = sql
-        For i As Integer = 0 To values.Length - 1
-            cmd.Parameters(i).Value = values(i)
-        Next
-        Return cmd.Execute()
-    End Function
-
     Private Shared Sub MakeRecipe(ByVal number As Integer, ByVal items() As String)
         Dim d As modDbAccess = Db()
         Dim t As String = "R_Recipe_" & number.ToString("00000")

@@ -17,12 +17,6 @@ Public Class ProCfScreenTests
         Return w
     End Function
 
-    Private Shared Function Db() As modDbAccess
-        Dim d As New modDbAccess, e As String = ""
-        Assert.Equal(0S, d.DbOpen("(local)\SQLEXPRESS", True, "", "", "MESActionDB", 5, e, 30))
-        Return d
-    End Function
-
     Private Shared Function Exec(ByVal sql As String, ParamArray values() As Object) As Object(,)
         Dim d As modDbAccess = Db()
         Dim cmd As New ADODB.Command

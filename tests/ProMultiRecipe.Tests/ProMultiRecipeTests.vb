@@ -25,22 +25,6 @@ Public Class ProMultiRecipeTests
         Return w
     End Function
 
-    Private Shared Function Db() As modDbAccess
-        Dim d As New modDbAccess, e As String = ""
-        Assert.Equal(0S, d.DbOpen("(local)\SQLEXPRESS", True, "", "", "MESActionDB", 5, e, 30))
-        Return d
-    End Function
-
-    Private Shared Sub Exec(ByVal d As modDbAccess, ByVal sql As String, ParamArray values() As Object)
-        Dim cmd As New ADODB.Command
-        cmd.ActiveConnection = d.Con
-        cmd.CommandText = sql
-        For i As Integer = 0 To values.Length - 1
-            cmd.Parameters(i).Value = values(i)
-        Next
-        cmd.Execute()
-    End Sub
-
     ' The words a run wrote, as the stand-in appends them to memory.txt (last write wins).
     Private Shared Function Mem(ByVal dev As String) As String
         Dim v As String = Nothing

@@ -23,22 +23,6 @@ Public Class ProProcessTests
         Return w
     End Function
 
-    Private Shared Function Db() As modDbAccess
-        Dim d As New modDbAccess, e As String = ""
-        Assert.Equal(0S, d.DbOpen("(local)\SQLEXPRESS", True, "", "", "MESActionDB", 5, e, 30))
-        Return d
-    End Function
-
-    Private Shared Function Exec(ByVal d As modDbAccess, ByVal sql As String, ParamArray values() As Object) As ADODB.Recordset
-        Dim cmd As New ADODB.Command
-        cmd.ActiveConnection = d.Con
-        cmd.CommandText = sql
-        For i As Integer = 0 To values.Length - 1
-            cmd.Parameters(i).Value = values(i)
-        Next
-        Return cmd.Execute()
-    End Function
-
     Private Sub AddTag(ByVal tag As String, ByVal address As String, ByVal type As String, ByVal count As Integer)
         Dim d As modDbAccess = Db()
         Exec(d, "INSERT INTO A_ProcessTagDevice (ActionID, TagName, StationName, EquipmentName, DeviceAddress, DataType, Count) VALUES (?, ?, 'GP1', 'PLC1', ?, ?, ?)", ActionId, tag, address, type, count)
