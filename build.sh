@@ -11,9 +11,10 @@ dotnet build Suite.slnx -v q -nologo
 bash stubs/mariadb/start.sh
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
 rm -rf TestResults && mkdir TestResults
-# one X server for every test assembly, on the first free display from :90 on
+# one X server for every test assembly, on the first free display from :90 on; -noreset keeps it
+# from regenerating when the last client leaves, which refused the next runner's connection
 n=90; while [ -e /tmp/.X11-unix/X$n ] || [ -e /tmp/.X$n-lock ]; do n=$((n+1)); done
-Xvfb :$n -screen 0 1280x1024x24 -nolisten tcp >/dev/null 2>&1 &
+Xvfb :$n -screen 0 1280x1024x24 -nolisten tcp -noreset >/dev/null 2>&1 &
 xvfb=$!
 trap 'kill $xvfb 2>/dev/null' EXIT
 for i in $(seq 50); do [ -e /tmp/.X11-unix/X$n ] && break; sleep 0.2; done
