@@ -691,7 +691,7 @@ DBConnection_ConnectionClickErrorHandler:
 
 
 			'入力パスから生成できるパスをキャッシュする。失敗した場合削除するため
-			cdirList = Split(sFolderPath, "\")
+			cdirList = Split(Replace(sFolderPath, System.IO.Path.DirectorySeparatorChar, "\"), "\")
 			strFullPath = cdirList(0)
 			For cntDirs = 1 To UBound(cdirList)
 				strFullPath = strFullPath & "\" & cdirList(cntDirs)

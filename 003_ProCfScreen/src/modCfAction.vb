@@ -635,7 +635,7 @@ CollectionError:
 
                 ' Creates the path one level at a time. Example: "D:\a\b" splits into D:, a and b,
                 ' and D:\a and then D:\a\b are created when missing.
-                ArrayFolderName = Split(sSaveFolderName, "\")
+                ArrayFolderName = Split(Replace(sSaveFolderName, System.IO.Path.DirectorySeparatorChar, "\"), "\")
 
                 FolderName = ArrayFolderName(0)
                 For i = 1 To UBound(ArrayFolderName)

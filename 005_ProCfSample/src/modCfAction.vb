@@ -1682,10 +1682,10 @@ FileReadError:
                                 TimeSerial(sTimeBuf.wHour, sTimeBuf.wMinute, sTimeBuf.wSecond).ToOADate)
 
                 ' DelBeforeDay - (DelBeforeDay * 2) equals -DelBeforeDay, so the cutoff is now
-                ' minus that many days. With DelBeforeDay 7, a file stamped 10 days ago gives a
-                ' non-negative day difference and is deleted. A file stamped 3 days ago gives a
-                ' negative difference and stays on the card.
-                If DateDiff(DateInterval.Day, OldTime, DateAdd(DateInterval.Day, CDbl(cNode.DelBeforeDay - (cNode.DelBeforeDay * 2)), Now)) >= 0 Then
+                ' minus that many days. A file is deleted once it is at least DelBeforeDay days
+                ' old: with DelBeforeDay 2, a file stamped 2.5 days ago is deleted and one stamped
+                ' 1 day ago stays on the card.
+                If OldTime <= DateAdd(DateInterval.Day, CDbl(cNode.DelBeforeDay - (cNode.DelBeforeDay * 2)), Now) Then
                     'ファイルのタイムスタンプがnodeのｎ日前以前ならば
                     ' CFカードの状態をチェックする。
                     pCfName = Marshal.StringToHGlobalAnsi(cNode.NodeName)
@@ -2464,7 +2464,7 @@ FileReadError:
                 OldTime = Date.FromOADate(DateSerial(sTimeBuf.wYear, sTimeBuf.wMonth, sTimeBuf.wDay).ToOADate +
                                 TimeSerial(sTimeBuf.wHour, sTimeBuf.wMinute, sTimeBuf.wSecond).ToOADate)
 
-                If DateDiff(DateInterval.Day, OldTime, DateAdd(DateInterval.Day, CDbl(cNode.DelBeforeDay - (cNode.DelBeforeDay * 2)), Now)) >= 0 Then
+                If OldTime <= DateAdd(DateInterval.Day, CDbl(cNode.DelBeforeDay - (cNode.DelBeforeDay * 2)), Now) Then
                     'ファイルのタイムスタンプがnodeのｎ日前以前ならば
                     ' CFカードの状態をチェックする。
                     pCfName = Marshal.StringToHGlobalAnsi(cNode.NodeName)

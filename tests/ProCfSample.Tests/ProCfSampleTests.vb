@@ -82,8 +82,8 @@ Public Class ProCfSampleTests
     <Fact>
     Public Sub WithDeleteOnAnOldCardFileIsRemovedAfterItIsStoredAndARecentOneStays()
         Dim oldFile As String = Card("GP1", "LOG/ZS000011.CSV", "Date,Time,Value1|24/05/01,08:00:00,1", 10)
-        Dim newFile As String = Card("GP1", "LOG/ZS000012.CSV", "Date,Time,Value1|24/05/09,08:00:00,2", 0)
-        Setting("GP1", 0, 2, 3)
+        Dim newFile As String = Card("GP1", "LOG/ZS000012.CSV", "Date,Time,Value1|24/05/09,08:00:00,2", 1)
+        Setting("GP1", 0, 2, 2)
         Assert.Equal(0, Run())
         Assert.Contains("GP1,0,1", Rows())
         Assert.Contains("GP1,0,2", Rows())
