@@ -303,6 +303,7 @@ FormLoadErrorHandler:
 							txtFolderSelect.Text = m_cCfScreenDB(loopDB).SaveFolder
 						End If
 					End If
+					m_cCfScreenNPX(loopNPX) = m_cCfScreenDB(loopDB)
 
 					Exit For
 
@@ -312,7 +313,7 @@ FormLoadErrorHandler:
 					' not extend this loop.
 					If loopNPX = UBound(m_cCfScreenNPX) Then    'NPXのノードの配列を1つ増やす
 						ReDim Preserve m_cCfScreenNPX(UBound(m_cCfScreenNPX) + 1)
-						m_cCfScreenNPX(UBound(m_cCfScreenNPX)) = New clsNodeManagement
+						m_cCfScreenNPX(UBound(m_cCfScreenNPX)) = m_cCfScreenDB(loopDB)
 						'NPXにDBノードを追加
 						With treNodeList
 							cNode = .Nodes.Add(, , GetTreeViewNodeKey(m_cCfScreenDB(loopDB).NodeName), m_cCfScreenDB(loopDB).NodeName)
@@ -323,8 +324,6 @@ FormLoadErrorHandler:
 							' current NPX information does not list.
 							.Nodes.Item(.Nodes.Count).ForeColor = System.Convert.ToUInt32(System.Drawing.ColorTranslator.ToOle(System.Drawing.Color.Red))
 						End With
-						m_cCfScreenNPX(UBound(m_cCfScreenNPX)).NodeName = m_cCfScreenDB(loopDB).NodeName
-						m_cCfScreenNPX(UBound(m_cCfScreenNPX)).Checked = m_cCfScreenDB(loopDB).Checked
 					End If
 
 				End If

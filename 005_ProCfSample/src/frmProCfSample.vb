@@ -285,15 +285,14 @@ ErrorHandler:
 					n = treNodeList.Nodes.Add(, , sKey, .NodeName)
 					n.ForeColor = System.Convert.ToUInt32(ColorTranslator.ToOle(Color.Red))
 					ReDim Preserve m_cCfSampleNPX(UBound(m_cCfSampleNPX) + 1)
-					m_cCfSampleNPX(UBound(m_cCfSampleNPX)) = New clsNodeManagement
-					m_cCfSampleNPX(UBound(m_cCfSampleNPX)).NodeName = .NodeName
-					m_cCfSampleNPX(UBound(m_cCfSampleNPX)).NodeType = .NodeType
+					k = UBound(m_cCfSampleNPX)
 					If .NodeType = enumNodeType.AGP Or .NodeType = enumNodeType.WinGP Then
 						For g = 1 To constEndBlock
 							treNodeList.Nodes.Add(sKey, MSComctlLib.TreeRelationshipConstants.tvwChild, sKey & "|" & Strings.Right("0" & CStr(g), 2), LoadResString(GROUP_CAPTION) & g)
 						Next
 					End If
 				End If
+				m_cCfSampleNPX(k) = m_cCfSampleDB(i)
 				treNodeList.Nodes(sKey).Checked = .Checked
 				If .NodeType = enumNodeType.AGP Or .NodeType = enumNodeType.WinGP Then
 					For g = 1 To constEndBlock
@@ -304,8 +303,8 @@ ErrorHandler:
 				chkCfFileDelete.Checked = .CheckDelCfFile
 				NumUdDelDay.Value = .DelBeforeDay
 				insertAsString.Checked = .CheckInsertType
-				Option2(InStr("DMYNS", .TableUnit) - 1).Checked = True
 				txtTableName.Text = .TableName
+				Option2(InStr("DMYNS", .TableUnit) - 1).Checked = True
 			End With
 		Next
 	End Sub

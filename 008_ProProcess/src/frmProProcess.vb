@@ -238,12 +238,12 @@ ErrorHandler:
 						Case "N"
 							Me.optTableUnit(3).Checked = True
 						Case "S"
-							Me.optTableUnit(4).Checked = True
 							' The cached value for a named table has the form "S.<name>", as built
 							' in cmdNext_Click, so the first two characters are dropped; "S.Line1"
 							' gives "Line1". This relies on that prefix being exactly two
 							' characters.
 							Me.txtTableName.Text = Strings.Right(objCache.TableUnit, Len(objCache.TableUnit) - 2)
+							Me.optTableUnit(4).Checked = True
                         Case Else
 						'特定の場合のみ処理を行う
 					End Select

@@ -189,10 +189,10 @@ ErrHandler:
                             _optTableUnit_3.Checked = True
 
                         Case "S"
-                            _optTableUnit_4.Checked = True
                             ' Drops the two-character "S." prefix written in cmdNext_Click, so
                             ' "S.Orders" gives "Orders".
                             txtTableName.Text = VB.Right(objCacheMng.TableUnit, Len(objCacheMng.TableUnit) - 2)
+                            _optTableUnit_4.Checked = True
 
                     End Select
                 End If

@@ -316,9 +316,10 @@ LABEL_FORM_LOAD_ERR:
 			Next
 			If j = 0 Then
 				ReDim Preserve m_cSramSampleNPX(UBound(m_cSramSampleNPX) + 1)
-				m_cSramSampleNPX(UBound(m_cSramSampleNPX)) = m_cSramSampleDB(i)
+				j = UBound(m_cSramSampleNPX)
 				treNodeList.Nodes.Add( , , GetTreeViewNodeKey(m_cSramSampleDB(i).NodeName), m_cSramSampleDB(i).NodeName).ForeColor = System.Drawing.ColorTranslator.ToOle(System.Drawing.Color.Red)
 			End If
+			m_cSramSampleNPX(j) = m_cSramSampleDB(i)
 			cNode = treNodeList.Nodes(GetTreeViewNodeKey(m_cSramSampleDB(i).NodeName))
 			cNode.Checked = m_cSramSampleDB(i).Checked
 			' Group nodes were added in order 1 to 64.
@@ -329,10 +330,10 @@ LABEL_FORM_LOAD_ERR:
 				cNode.Checked = m_cSramSampleDB(i)(g)
 				cNode = cNode.Next
 			Loop
+			txtTableName.Text = m_cSramSampleDB(i).TableName
 			For j = 0 To 4
 				If Option2(j).Tag = m_cSramSampleDB(i).TableUnit Then Option2(j).Checked = True
 			Next
-			txtTableName.Text = m_cSramSampleDB(i).TableName
 			insertAsString.Checked = m_cSramSampleDB(i).CheckInsertType
 		Next
 		Exit Sub

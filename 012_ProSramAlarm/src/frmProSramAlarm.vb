@@ -319,9 +319,10 @@ ErrorHandler:
 			Next j
 			If j = 0 Then
 				ReDim Preserve m_cSramAlarmNPX(UBound(m_cSramAlarmNPX) + 1)
-				m_cSramAlarmNPX(UBound(m_cSramAlarmNPX)) = m_cSramAlarmDB(i)
+				j = UBound(m_cSramAlarmNPX)
 				Me.treNodeList.Nodes.Add(, , GetTreeViewNodeKey(m_cSramAlarmDB(i).NodeName), m_cSramAlarmDB(i).NodeName).ForeColor = System.Drawing.ColorTranslator.ToOle(System.Drawing.Color.Red)
 			End If
+			m_cSramAlarmNPX(j) = m_cSramAlarmDB(i)
 			nodeX = Me.treNodeList.Nodes(GetTreeViewNodeKey(m_cSramAlarmDB(i).NodeName))
 			nodeX.Checked = m_cSramAlarmDB(i).Checked
 			For j = constStartBlock To constEndBlock

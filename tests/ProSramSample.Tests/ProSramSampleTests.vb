@@ -71,13 +71,15 @@ Public Class ProSramSampleTests
                                   f.cmdOK.PerformClick()
                               End Sub, ret)
         Assert.Equal(1, ret)
+        ' Connect on the reopened sheet, left without OK, keeps what was saved.
+        Sheet(param, Sub(f) CType(f.DbConnection.Controls("cmdConnection"), Button).PerformClick(), ret)
         Sheet(param, Sub(f)
                          seen = String.Join(",", {"AGP1", "AGP1|01", "AGP1|02", "AGP1|03", "GP1", "GP9"}.Select(Function(k) f.treNodeList.Nodes("ProSramSample" & k).Checked)) &
-                                ";" & f.Option2(4).Checked & ";" & f.txtTableName.Text & ";" & f.insertAsString.Checked & ";" & f.treNodeList.Nodes("ProSramSampleAGP1").Child.Text
+                                ";" & f.Option2(4).Checked & ";" & f.txtTableName.Text & ";" & f.insertAsString.Checked & ";" & f.treNodeList.Nodes("ProSramSampleAGP1").Child.Text & ";" & f.cmdOK.Enabled
                          f.cmdCancel.PerformClick()
                      End Sub, ret)
         Assert.Equal(2, ret)
-        Assert.Equal("True,True,False,True,True,False;True;SramRound;True;Group1", seen)
+        Assert.Equal("True,True,False,True,True,False;True;SramRound;True;Group1;True", seen)
     End Sub
 
     <Fact>
