@@ -462,7 +462,7 @@ jmpGetCfNodeInfo:
                             ' prefixed name is written back into objCFScreenFile.FileName.
                             Call FolderScreenFileSave(objDBAccessCFScreen.ActionName, sNodeName, sFileDate, sSource, objCFScreenFile.FileName, sSaveFolder)
                             OutPutFileName = objCFScreenFile.FileName
-                            sFileName = sSaveFolder & "\" & OutPutFileName
+                            sFileName = System.IO.Path.Combine(sSaveFolder, OutPutFileName)
 
                         ElseIf sSaveMethod = DF_SAVEMETHOD_STRING_D Then
                             '　スクリーンファイル保存方法が、「D」の場合、OutPutFileNameをCfファイル名にする。

@@ -84,13 +84,13 @@ Public Class ProCfScreenTests
     <Fact>
     Public Sub WithSaveMethodIEachFileIsCopiedToTheFolderAndItsPathStored()
         Dim f1() As Byte = Card("CP000001.BMP", 3000)
-        Dim folder As String = IO.Path.Combine(World, "saved_" & ActionId)
-        IO.Directory.CreateDirectory(folder)
+        Dim folder As String = IO.Path.Combine(World, "saved_" & ActionId, "sub")
         Exec("INSERT INTO A_CfScreenFileUpload (ActionID, StationName, Checked, Synchronize, SaveMethod, SaveFolder) VALUES (?, 'GP1', 1, 1, 'I', ?)", ActionId, folder)
         Assert.Equal(0, Run())
         Dim r(,) As Object = Exec("SELECT FileName, FilePath, Image FROM D_CfScreenFile_" & ActionId & " WHERE FileName LIKE '%CP000001.BMP'")
         Assert.StartsWith("T003_", r(0, 0))
         Assert.IsType(Of DBNull)(r(0, 2))
+        Assert.Equal(IO.Path.Combine(folder, r(0, 0)), r(0, 1))
         Assert.Equal(f1, IO.File.ReadAllBytes(r(0, 1)))
     End Sub
 
