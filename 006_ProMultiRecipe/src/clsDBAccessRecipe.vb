@@ -1034,7 +1034,7 @@ ERROR_PROC:
                     If (IsDBNull(values(i)) <> True) Then
                         ' Index i is passed so each item gets its own device name in objectName.
                         ' That name is then used for a single-element write.
-                        iRetCF = ChgSymbolToDevName(CType(.RecipeNodeName, String), CType(.RecipeDeviceAddress, String), objectName.Value, i, DataTypeDBStringToNum(CType(.RecipeDataType, String)))
+                        iRetCF = ChgSymbolToDevName(CType(.RecipeNodeName & "." & .RecipeMachineName, String), CType(.RecipeDeviceAddress, String), objectName.Value, i, DataTypeDBStringToNum(CType(.RecipeDataType, String)))
                         If iRetCF <> 0 Then
                             astrMessageParameter(0) = ""
                             GoTo ERROR_PROC
@@ -1042,7 +1042,7 @@ ERROR_PROC:
 
                         ' The name is converted by GetObjectName before the call. The count of 1
                         ' writes exactly one value per item.
-                        iRetCF = WriteDeviceVariantDM(m_hProServerHandle, CType(.RecipeNodeName, String), GetObjectName(objectName.Value), values(i), 1, DataTypeDBStringToNum(CType(.RecipeDataType, String)))
+                        iRetCF = WriteDeviceVariantDM(m_hProServerHandle, CType(.RecipeNodeName & "." & .RecipeMachineName, String), GetObjectName(objectName.Value), values(i), 1, DataTypeDBStringToNum(CType(.RecipeDataType, String)))
                         If iRetCF <> 0 Then
                             astrMessageParameter(0) = ""
                             GoTo ERROR_PROC
@@ -1121,7 +1121,7 @@ ERROR_PROC:
                 '''-----------------------------------------------------------------
                 ''''' データ転送セット
 
-                iRetCF = WriteDeviceVariantDM(m_hProServerHandle, CType(.TitleNodeName, String), CType(.TitleDeviceAddress, String), cRecipe.Title, CType(.TitleDataSize, Short), 12)
+                iRetCF = WriteDeviceVariantDM(m_hProServerHandle, CType(.TitleNodeName & "." & .TitleMachineName, String), CType(.TitleDeviceAddress, String), cRecipe.Title, CType(.TitleDataSize, Short), 12)
                 If iRetCF <> 0 Then
                     astrMessageParameter(0) = ""
                     GoTo ERROR_PROC
@@ -1244,7 +1244,7 @@ ERROR_HANDLER:
 
                 ' IndexDataSize is cast to Short, so it must stay within 32767.
                 Dim pVariant As IntPtr = AllocHGlobal(24) ' a VARIANT read through NativeVariant (VT_ARRAY on Mono)
-                iRetCF = ReadDeviceVariantDM(m_hProServerHandle, CType(.IndexNodeName, String), CType(.IndexDeviceAddress, String), pVariant, CType(.IndexDataSize, Short), DataTypeDBStringToNum(CType(.IndexDataType, String)))
+                iRetCF = ReadDeviceVariantDM(m_hProServerHandle, CType(.IndexNodeName & "." & .IndexMachineName, String), CType(.IndexDeviceAddress, String), pVariant, CType(.IndexDataSize, Short), DataTypeDBStringToNum(CType(.IndexDataType, String)))
                 If iRetCF = 0 Then strObjectName = NativeVariant.GetObjectForNativeVariant(pVariant)
                 FreeHGlobal(pVariant)
                 If iRetCF <> 0 Then

@@ -392,6 +392,8 @@ PRC_ERR:
 
 ' On failure the image area is emptied, so stale sizes from an earlier recipe are not shown.
 Err_Exit:
+            ' The temp file is let go here too, so the next recipe can write it again.
+            If Not objFileStream Is Nothing Then objFileStream.Close()
             ' イメージコントロールのクリア
             imgImageThumbnail.Image = Nothing
 

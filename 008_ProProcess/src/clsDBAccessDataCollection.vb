@@ -428,7 +428,7 @@ ProcessReadAction_ERROR: 'エラー検出時の処理
         Call DbOpen()
         objDbProcessDataSave.Con = modDbAccess.Con
         For m_intCnt = 1 To UBound(cTag)
-            If IsNothing(VarType(cTag(m_intCnt).RawData)) Then
+            If IsNothing(cTag(m_intCnt).RawData) Then
                 cTag(m_intCnt).ConvertValue = Nothing
             Else
                 '<ReadDeviceVariantMの取得値の型判定>

@@ -230,7 +230,7 @@ ExecPrc_ValueError:
 		'!Get number of tag set value
 		cnt = 0
 		For i = 1 To TempTagCount
-			If Not IsNothing(VarType(cTag(i).ConvertValue)) Then
+			If Not IsNothing(cTag(i).ConvertValue) Then
 				cnt = cnt + 1
 			End If
 		Next i
@@ -244,7 +244,7 @@ ExecPrc_ValueError:
 		'!Get tag name, data type, value
 		cnt = 1
 		For i = 1 To TempTagCount
-			If Not IsNothing(VarType(cTag(i).ConvertValue)) Then
+			If Not IsNothing(cTag(i).ConvertValue) Then
 				mTagName(cnt) = cTag(i).TagName
 				mTagDataType(cnt) = cTag(i).DataType
 				mTagValue(cnt) = cTag(i).ConvertValue

@@ -12,7 +12,7 @@ Public Class ProMultiRecipeTests
     Private Shared Function MakeWorld() As String
         Dim w As String = IO.Path.Combine(IO.Path.GetTempPath(), "w006_" & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(IO.Path.Combine(w, "cf", "AGP01"))
-        IO.File.WriteAllText(IO.Path.Combine(w, "project.txt"), "station AGP01 AGP" & vbLf & "machine AGP01 PLC1 d.dll" & vbLf)
+        IO.File.WriteAllText(IO.Path.Combine(w, "project.txt"), "station AGP01 AGP" & vbLf & "machine AGP01 PLC1 d.dll" & vbLf & "machine AGP01 PLC2 d.dll" & vbLf)
         IO.File.WriteAllText(IO.Path.Combine(w, "memory.txt"), "")
         Environment.SetEnvironmentVariable("PROEASY_WORLD", w)
         Dim d As modDbAccess = Db()
@@ -29,15 +29,15 @@ Public Class ProMultiRecipeTests
     Private Shared Function Mem(ByVal dev As String) As String
         Dim v As String = Nothing
         For Each l As String In IO.File.ReadAllLines(IO.Path.Combine(World, "memory.txt"))
-            If l.StartsWith("AGP01.PLC1 " & dev & " ") Then v = l.Split(" "c)(2)
+            If l.StartsWith("AGP01.PLC2 " & dev & " ") Then v = l.Split(" "c)(2)
         Next
         Return v
     End Function
 
-    ' A settings row: fixed recipe ID, or an index read as a string from D500 of AGP01.
+    ' A settings row on AGP01's second machine PLC2: fixed recipe ID, or an index read as a string from D500.
     Private Function Run(ByVal recipeId As Integer, ByVal indexSearch As Boolean, Optional ByVal indexDev As String = "D500", Optional ByVal indexType As String = "String") As Integer
         Dim d As modDbAccess = Db()
-        Exec(d, "INSERT INTO A_MultiRecipeWrite VALUES (?, ?, ?, ?, 'AGP01', 'PLC1', ?, ?, 4, 1, 'AGP01', 'PLC1', 'D120', 8, 1, 'AGP01', 'PLC1', 'D300', '16Bit(Signed)', 2, 1, 'AGP01', 1, 'AGP01')",
+        Exec(d, "INSERT INTO A_MultiRecipeWrite VALUES (?, ?, ?, ?, 'AGP01', 'PLC2', ?, ?, 4, 1, 'AGP01', 'PLC2', 'D120', 8, 1, 'AGP01', 'PLC2', 'D300', '16Bit(Signed)', 2, 1, 'AGP01', 1, 'AGP01')",
              ActionId, Table, recipeId, indexSearch, indexDev, indexType)
         d.DbClose()
         Dim a As New ActionContent
@@ -81,7 +81,7 @@ Public Class ProMultiRecipeTests
     <InlineData("ZZZ", "D500", "16Bit(Signed)", 0, "40")>
     Public Sub AnIndexSearchTransfersTheRecipeWithThatIndexOrNothing(ByVal index As String, ByVal dev As String, ByVal type As String, ByVal code As Integer, ByVal p2 As String)
         ' A number is searched as the ID; of the 4 words read (D500-D503) the last one counts.
-        IO.File.AppendAllText(IO.Path.Combine(World, "memory.txt"), String.Format("AGP01.PLC1 D500 {0}{1}AGP01.PLC1 D501 {2}{1}AGP01.PLC1 D301 0{1}AGP01.PLC1 D120 7{1}AGP01.PLC1 D503 2{1}",
+        IO.File.AppendAllText(IO.Path.Combine(World, "memory.txt"), String.Format("AGP01.PLC2 D500 {0}{1}AGP01.PLC2 D501 {2}{1}AGP01.PLC2 D301 0{1}AGP01.PLC2 D120 7{1}AGP01.PLC2 D503 2{1}",
             AscW(index(0)) + 256 * AscW(index(1)), vbLf, AscW(index(2))))
         Dim csv As String = IO.Path.Combine(World, "cf", "AGP01", "FILE", "R2.CSV")
         IO.File.Delete(csv)

@@ -11,7 +11,7 @@ Public Class ProProcessTests
     Private Shared Function MakeWorld() As String
         Dim w As String = IO.Path.Combine(IO.Path.GetTempPath(), "w008_" & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(w)
-        IO.File.WriteAllText(IO.Path.Combine(w, "project.txt"), "station SERVER Pro-Server" & vbLf & "station GP1 GP" & vbLf & "machine GP1 PLC1 drivers/PLCDRV.dll" & vbLf)
+        IO.File.WriteAllText(IO.Path.Combine(w, "project.txt"), "station SERVER Pro-Server" & vbLf & "station GP1 GP" & vbLf & "machine GP1 PLC1 drivers/PLCDRV.dll" & vbLf & "station GP2 GP offline" & vbLf & "machine GP2 PLC1 drivers/PLCDRV.dll" & vbLf)
         IO.File.WriteAllText(IO.Path.Combine(w, "memory.txt"), "GP1.PLC1 D100 1500" & vbLf & "GP1.PLC1 D110 42" & vbLf & "GP1.PLC1 D120 0x4241" & vbLf & "GP1.PLC1 D121 0x4443" & vbLf)
         Environment.SetEnvironmentVariable("PROEASY_WORLD", w)
         Dim d As modDbAccess = Db()
@@ -69,6 +69,21 @@ Public Class ProProcessTests
         AddTag("P8Count", "D110", "16Bit(UnSigned)", 1)
         Assert.Equal(0, Run())
         Assert.Equal({"NULL,1500", "42,1500"}, Rows("P8Count, P8Speed"))
+    End Sub
+
+    <Fact>
+    Public Sub ATagThatCannotBeReadLeavesItsColumnNullWhileTheOthersAreStored()
+        Dim d As modDbAccess = Db()
+        Exec(d, "INSERT INTO A_ProcessDataSampling (ActionID, TableUnit, TableName, Cache, CachePolling) VALUES (?, 'M', '', 0, 1000)", ActionId)
+        d.DbClose()
+        AddTag("P8Speed", "D100", "16Bit(Signed)", 1)
+        AddTag("P8Count", "D110", "16Bit(UnSigned)", 1)
+        Assert.Equal(0, Run())
+        d = Db()
+        Exec(d, "UPDATE A_ProcessTagDevice SET StationName = 'GP2' WHERE ActionID = ? AND TagName = 'P8Count'", ActionId) ' GP2 is offline
+        d.DbClose()
+        Assert.NotEqual(0, Run())
+        Assert.Equal({"1500,42", "1500,NULL"}, Rows("P8Speed, P8Count"))
     End Sub
 
     <Fact>
