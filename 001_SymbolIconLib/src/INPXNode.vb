@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Placeholder node. Every getter returns an empty string or a default value, and every setter
-''' discards its input.
+''' discards its input, except the two styles, which are kept.
 ''' </summary>
 Friend Class INPXNode
     Implements _INPXNode
@@ -34,25 +34,11 @@ Friend Class INPXNode
         End Set
     End Property
     ''' <summary>
-    ''' Returns the default 0 of SymbolTreeBoxStyleType.
+    ''' Keeps the style the tree gives; until then the default 0 of SymbolTreeBoxStyleType.
     ''' </summary>
     Public Property GroupStyle() As SymbolTreeBox.SymbolTreeBoxStyleType Implements _INPXNode.GroupStyle
-        Get
-
-        End Get
-        Set(ByVal Value As SymbolTreeBox.SymbolTreeBoxStyleType)
-
-        End Set
-    End Property
 
     Public Property SymbolStyle() As SymbolTreeBox.SymbolTreeBoxStyleType Implements _INPXNode.SymbolStyle
-        Get
-
-        End Get
-        Set(ByVal Value As SymbolTreeBox.SymbolTreeBoxStyleType)
-
-        End Set
-    End Property
 
     ''' <summary>
     ''' Boolean flags always read False.

@@ -100,11 +100,11 @@ Exit_Property:
             Dim C As Control
             MyBase.Enabled = value
 
-            ' Me.Controls holds only picContainer; the spin box and label sit inside it and are
-            ' not set here.
+            ' Me.Controls holds only picContainer; the spin box inside it is set as well.
             For Each C In Me.Controls
                 C.Enabled = value
             Next
+            udIndex.Enabled = value
             GoTo Exit_Property
 ErrorHandler:
             AppError(DF_FncName, "Enabled", Err.Number, Err.Description, Err.Source)

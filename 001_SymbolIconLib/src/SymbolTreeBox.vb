@@ -1100,7 +1100,7 @@ ErrorTrap:
 
 	End Sub
 
-	Private Sub SymbolTreeBox_Resize(eventSender As Object, eventArgs As EventArgs) Handles MyBase.Resize
+	Private Sub SymbolTreeBox_Resize(eventSender As Object, eventArgs As EventArgs) Handles MyBase.Resize, MyBase.Layout
 
 		On Error GoTo ErrorTrap
 		picContainer.SetBounds(0, 0, Me.ClientRectangle.Width, Me.ClientRectangle.Height)

@@ -33,11 +33,11 @@ Partial Friend Class clsSymbolInformation
         End Get
     End Property
 
-    ''' <summary>"sheet.sym[i].member": the path with the index of each array element.</summary>
+    ''' <summary>"sheet.sym[i].member": the path with the index of each array element in the element style.</summary>
     Private ReadOnly Property INPXNode_Text() As String Implements _INPXNode.Text
         Get
             Dim sText As String = m_sSymbolName
-            If m_iIndex >= 0 Then sText = sText & "[" & m_iIndex & "]"
+            If m_iIndex >= 0 And If(m_iAppKind = easyAppKind.easygroup, GroupStyle, SymbolStyle) = SymbolTreeBox.SymbolTreeBoxStyleType.ElementStyle Then sText = sText & "[" & m_iIndex & "]"
             If m_oParent Is Nothing Then Return sText
             Return CType(m_oParent, _INPXNode).Text & "." & sText
         End Get

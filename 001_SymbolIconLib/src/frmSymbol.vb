@@ -222,9 +222,9 @@ L0:
 
                 'シンボル選択
                 On Error Resume Next
-                no = tvSymbol.Nodes(GetTreeViewKey(sKey))
+                no = tvSymbol.Nodes.Find(GetTreeViewKey(sKey), True)(0)
                 If Not no Is Nothing Then
-                    no.TreeView.Select()
+                    no.TreeView.SelectedNode = no
                     ' NodeClick is called directly so it sets ibIndex.Max from the node's
                     ' DataCount before the index is assigned below. Reversing the order could put
                     ' the value outside the old range.
@@ -250,10 +250,11 @@ L0:
         '最後は全て含む
         On Error Resume Next
         ' The final lookup uses the whole path, including the last segment, which has no index.
-        no = tvSymbol.Nodes(GetTreeViewKey(sKey))
+        no = tvSymbol.Nodes.Find(GetTreeViewKey(sKey), True)(0)
 
         If Not no Is Nothing Then
             no.TreeView.Sort()
+            no.TreeView.SelectedNode = no
             tvSymbol_NodeClick(tvSymbol, New System.Windows.Forms.TreeNodeMouseClickEventArgs(no, Windows.Forms.MouseButtons.None, 0, 0, 0))
         End If
 
@@ -542,7 +543,7 @@ L0:
 
     '----------------------------------------------------------------------------
 
-    Private Sub frmSymbol_Resize(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Resize
+    Private Sub frmSymbol_Resize(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Resize, MyBase.Load
         'UPGRADE_WARNING: オブジェクト eventArgs の既定プロパティを解決できませんでした。 詳細についてはこちらをクリックしてください:'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm
         'UPGRADE_WARNING: オブジェクト eventSender の既定プロパティを解決できませんでした。 詳細についてはこちらをクリックしてください:'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm
         On Error GoTo L0
@@ -590,7 +591,7 @@ L0:
     ''' Writes the index box value back into the selected symbol and refreshes the node text, which
     ''' shows the index. The value must fit in a Short.
     ''' </summary>
-    Private Sub ibIndex_ValueChanged(ByVal Sender As Object, ByVal e As System.EventArgs)
+    Private Sub ibIndex_ValueChanged(ByVal Sender As Object, ByVal e As System.EventArgs) Handles ibIndex.ValueChanged
         On Error GoTo L0
 
         '----------------------------------------------------------------------------

@@ -102,4 +102,28 @@ Public Class SymbolTreeBoxTests
         host.Close()
     End Sub
 
+    <Fact>
+    Public Sub AnArraySymbolPickedInTheTreeIsAcceptedAndTheTreeOpensOnTheCurrentSymbol()
+        Open("ST1")
+        Dim opened As String = Nothing
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               Dim dlg As frmSymbol = Application.OpenForms.OfType(Of frmSymbol).FirstOrDefault()
+                               If dlg Is Nothing Then Exit Sub
+                               t.Stop()
+                               opened = dlg.tvSymbol.SelectedNode.Text
+                               dlg.tvSymbol.SelectedNode = dlg.tvSymbol.Nodes.Find("TV_ST1.PLC1.Line1.Counts", True)(0)
+                               GetType(frmSymbol).GetMethod("tvSymbol_KeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(dlg, {dlg.tvSymbol, New KeyEventArgs(Keys.Return)})
+                           End Sub
+        box.SymbolText = "Line1.Motor.Current"
+        t.Start()
+        box.cmdSymbol.PerformClick()
+        Assert.Equal("Current", opened)
+        Assert.Equal("Line1.Counts", box.SymbolText)
+        Assert.True(box.SymbolCheckResult)
+        Assert.Equal(DataTypeTextBox.easyAppKind.easyUnsignedWord, box.DataType)
+        Assert.Equal(4, box.DataCount)
+        host.Close()
+    End Sub
+
 End Class
