@@ -606,7 +606,7 @@ DBConnection_ConnectionClickErrorHandler:
 		End If
 	End Sub
 	
-	Private Sub DBConnection_AttestationChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub DBConnection_AttestationChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DbConnection.AttestationChange
 		' DBConnectionコントロールの認証情報変更イベント
 
 		'PP DB接続に必要なパラメータが更新された事に伴い、接続結果を無効にする
@@ -614,7 +614,7 @@ DBConnection_ConnectionClickErrorHandler:
 		
 	End Sub
 	
-	Private Sub DBConnection_PasswordChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub DBConnection_PasswordChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DbConnection.PasswordChange
 		'DBConnectionコントロールの認証情報変更イベント
 		
 		'PP DB接続に必要なパラメータが更新された事に伴い、接続結果を無効にする
@@ -622,14 +622,14 @@ DBConnection_ConnectionClickErrorHandler:
 		
 	End Sub
 	
-	Private Sub DBConnection_ServerNameChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub DBConnection_ServerNameChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DbConnection.ServerNameChange
 		
 		'PP DB接続に必要なパラメータが更新された事に伴い、接続結果を無効にする
 		m_bDBConnectSuccess = False
 		
 	End Sub
 	
-	Private Sub DBConnection_UserNameChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub DBConnection_UserNameChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DbConnection.UserNameChange
 		'DBConnectionコントロールの接続情報変更イベント
 
 		m_bDBConnectSuccess = False

@@ -308,7 +308,7 @@ DBConnection_ConnectionClick_Err:
 	''' Changing any connection setting voids the earlier test, so Next stays off until a new test
 	''' succeeds.
 	''' </summary>
-	Private Sub DBConnection_AttestationChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub DBConnection_AttestationChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DbConnection.AttestationChange
 
 		'Nextボタン使用不可
 		cmdNext.Enabled = False
@@ -316,7 +316,7 @@ DBConnection_ConnectionClick_Err:
 		m_bDBConnectSuccess = False
 
 	End Sub
-	Private Sub DBConnection_PasswordChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub DBConnection_PasswordChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DbConnection.PasswordChange
 
 		'Nextボタン使用不可
 		cmdNext.Enabled = False
@@ -324,7 +324,7 @@ DBConnection_ConnectionClick_Err:
 		m_bDBConnectSuccess = False
 
 	End Sub
-	Private Sub DBConnection_ServerNameChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub DBConnection_ServerNameChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DbConnection.ServerNameChange
 
 		'Nextボタン使用不可
 		cmdNext.Enabled = False
@@ -332,7 +332,7 @@ DBConnection_ConnectionClick_Err:
 		m_bDBConnectSuccess = False
 
 	End Sub
-	Private Sub DBConnection_UserNameChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub DBConnection_UserNameChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DbConnection.UserNameChange
 
 		'Nextボタン使用不可
 		cmdNext.Enabled = False

@@ -253,7 +253,7 @@ Partial Class frmCfRecipeSetting
         Me.Name = "frmCfRecipeSetting"
         Me.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.ShowInTaskbar = False
-        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "CFカード書き込み設定"
         CType(Me.lvRecipeList, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.lvCfWriteRecipe, System.ComponentModel.ISupportInitialize).EndInit()

@@ -286,7 +286,7 @@ ErrorHandler:
 	End Sub
 	
 	'認証 Change
-	Private Sub DBConnection_AttestationChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub DBConnection_AttestationChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DbConnection.AttestationChange
 		' Any edit invalidates the earlier test. Next stays disabled until ConnectionClick reports
 		' success again.
 		Me.cmdNext.Enabled = False
@@ -295,21 +295,21 @@ ErrorHandler:
 	End Sub
 	
 	'パスワード Change
-	Private Sub DBConnection_PasswordChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub DBConnection_PasswordChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DbConnection.PasswordChange
 		Me.cmdNext.Enabled = False
 		m_bDBConnectSuccess = False
 		Me.Password = Me.DbConnection.Password
 	End Sub
 	
 	'SQLServer名 Change
-	Private Sub DBConnection_ServerNameChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub DBConnection_ServerNameChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DbConnection.ServerNameChange
 		Me.cmdNext.Enabled = False
 		m_bDBConnectSuccess = False
 		Me.SQLServerName = Me.DbConnection.ServerName
 	End Sub
 	
 	'ユーザー名 Change
-	Private Sub DBConnection_UserNameChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub DBConnection_UserNameChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DbConnection.UserNameChange
 		Me.cmdNext.Enabled = False
 		m_bDBConnectSuccess = False
 		Me.UserName = Me.DbConnection.UserName

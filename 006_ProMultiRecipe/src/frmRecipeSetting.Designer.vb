@@ -826,7 +826,7 @@ Partial Class frmRecipeSetting
         Me.Name = "frmRecipeSetting"
         Me.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.ShowInTaskbar = False
-        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "複合ドキュメント レシピ転送アクション － 転送設定"
         Me.Picture2.ResumeLayout(False)
         Me.fraRecipeParameter.ResumeLayout(False)

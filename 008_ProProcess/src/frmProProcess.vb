@@ -427,25 +427,25 @@ ErrorHandler:
 
     End Sub
 	
-	Private Sub DBConnection_AttestationChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub DBConnection_AttestationChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DbConnection.AttestationChange
         'データベース未オープン
         Me.cmdNext.Enabled = False
         Me.m_bDBConnectSuccess = False
 	End Sub
 	
-	Private Sub DBConnection_PasswordChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub DBConnection_PasswordChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DbConnection.PasswordChange
         'データベース未オープン
         Me.cmdNext.Enabled = False
         Me.m_bDBConnectSuccess = False
 	End Sub
 	
-	Private Sub DBConnection_ServerNameChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub DBConnection_ServerNameChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DbConnection.ServerNameChange
         'データベース未オープン
         Me.cmdNext.Enabled = False
         Me.m_bDBConnectSuccess = False
 	End Sub
 	
-	Private Sub DBConnection_UserNameChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub DBConnection_UserNameChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DbConnection.UserNameChange
         'データベース未オープン
         Me.cmdNext.Enabled = False
         Me.m_bDBConnectSuccess = False

@@ -341,7 +341,7 @@ Partial Class frmTagSelectTable
         Me.Location = New System.Drawing.Point(4, 21)
         Me.Name = "frmTagSelectTable"
         Me.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "タグ割付"
         CType(Me.StatusBar, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.grdTagAssignTable, System.ComponentModel.ISupportInitialize).EndInit()

@@ -351,22 +351,22 @@ ErrHandler:
         MsgBox(GetProEasyMessage(-1062205951, strParams), MsgBoxStyle.Exclamation, Me.Text)
 	End Sub
 	
-	Private Sub DBConnection_AttestationChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub DBConnection_AttestationChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DbConnection.AttestationChange
 		cmdNext.Enabled = False
 		m_bDBConnectSuccess = False
 	End Sub
 	
-	Private Sub DBConnection_PasswordChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub DBConnection_PasswordChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DbConnection.PasswordChange
 		cmdNext.Enabled = False
 		m_bDBConnectSuccess = False
 	End Sub
 	
-	Private Sub DBConnection_ServerNameChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub DBConnection_ServerNameChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DbConnection.ServerNameChange
 		cmdNext.Enabled = False
 		m_bDBConnectSuccess = False
 	End Sub
 	
-	Private Sub DBConnection_UserNameChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub DBConnection_UserNameChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DbConnection.UserNameChange
 		cmdNext.Enabled = False
 		m_bDBConnectSuccess = False
 	End Sub

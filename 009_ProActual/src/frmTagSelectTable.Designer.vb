@@ -346,7 +346,7 @@
 		Me.Location = New System.Drawing.Point(4, 25)
 		Me.Name = "frmTagSelectTable"
 		Me.RightToLeft = System.Windows.Forms.RightToLeft.No
-		Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+		Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
 		Me.Text = "タグ割付"
 		Me.picButtonPanel2.ResumeLayout(False)
 		Me.picButtonPanel1.ResumeLayout(False)

@@ -721,7 +721,7 @@ LABEL_CONNECTIONCLICK_ERR_HANDLE:
 		End If
 		'//-------------------------------------------------------------------------
 	End Sub
-	Private Sub DBConnection_AttestationChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub DBConnection_AttestationChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DbConnection.AttestationChange
 		'-----------------------------------------------------
 		'DB設定情報が変更されたイベント 2003/11/11
 		'-----------------------------------------------------
@@ -730,19 +730,19 @@ LABEL_CONNECTIONCLICK_ERR_HANDLE:
 	'-----------------------------------------------------
 	'DB設定情報が変更されたイベント 2003/11/11
 	'-----------------------------------------------------
-	Private Sub DBConnection_PasswordChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub DBConnection_PasswordChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DbConnection.PasswordChange
 		m_bDBConnectSuccess = False
 	End Sub
 	'-----------------------------------------------
 	'DB設定情報が変更されたイベント 2003/11/11
 	'-----------------------------------------------
-	Private Sub DBConnection_ServerNameChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub DBConnection_ServerNameChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DbConnection.ServerNameChange
 		m_bDBConnectSuccess = False
 	End Sub
 	'-----------------------------------------------
 	'DB設定情報が変更されたイベント 2003/11/11
 	'-----------------------------------------------
-	Private Sub DBConnection_UserNameChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub DBConnection_UserNameChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DbConnection.UserNameChange
 		m_bDBConnectSuccess = False
 	End Sub
 	''' <summary>

@@ -578,7 +578,7 @@ Db_Connection_Click_Error:
 	'           イベントパススルーする
 	'--------------------------------------------------------------------------------
 	
-	Private Sub DBConnection_AttestationChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub DBConnection_AttestationChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DbConnection.AttestationChange
 		
 		' Any change to the connection details invalidates the earlier successful test.
 		m_bDBConnectSuccess = False
@@ -593,7 +593,7 @@ Db_Connection_Click_Error:
 	'           イベントパススルーする
 	'--------------------------------------------------------------------------------
 	
-	Private Sub DBConnection_PasswordChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub DBConnection_PasswordChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DbConnection.PasswordChange
 		
 		m_bDBConnectSuccess = False
 	End Sub
@@ -607,7 +607,7 @@ Db_Connection_Click_Error:
 	'           イベントパススルーする
 	'--------------------------------------------------------------------------------
 	
-	Private Sub DBConnection_ServerNameChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub DBConnection_ServerNameChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DbConnection.ServerNameChange
 		
 		m_bDBConnectSuccess = False
 	End Sub
@@ -621,7 +621,7 @@ Db_Connection_Click_Error:
 	'           イベントパススルーする
 	'--------------------------------------------------------------------------------
 	
-	Private Sub DBConnection_UserNameChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub DBConnection_UserNameChange(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DbConnection.UserNameChange
 		
 		m_bDBConnectSuccess = False
 	End Sub

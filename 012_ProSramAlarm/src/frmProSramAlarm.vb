@@ -555,19 +555,19 @@ ErrorHandler:
 		End If
 	End Sub
 
-       Private Sub DBConnection_AttestationChange(ByVal sender As Object, ByVal e As System.EventArgs)
+       Private Sub DBConnection_AttestationChange(ByVal sender As Object, ByVal e As System.EventArgs) Handles DbConnection.AttestationChange
            m_bDBConnectSuccess = False
        End Sub
 
-       Private Sub DBConnection_PasswordChange(ByVal sender As Object, ByVal e As System.EventArgs)
+       Private Sub DBConnection_PasswordChange(ByVal sender As Object, ByVal e As System.EventArgs) Handles DbConnection.PasswordChange
            m_bDBConnectSuccess = False
        End Sub
 
-       Private Sub DBConnection_ServerNameChange(ByVal sender As Object, ByVal e As System.EventArgs)
+       Private Sub DBConnection_ServerNameChange(ByVal sender As Object, ByVal e As System.EventArgs) Handles DbConnection.ServerNameChange
            m_bDBConnectSuccess = False
        End Sub
 
-       Private Sub DBConnection_UserNameChange(ByVal sender As Object, ByVal e As System.EventArgs)
+       Private Sub DBConnection_UserNameChange(ByVal sender As Object, ByVal e As System.EventArgs) Handles DbConnection.UserNameChange
            m_bDBConnectSuccess = False
        End Sub
 

@@ -70,6 +70,16 @@ Public Class ProCfRecipeTests
         Assert.Equal(-1062205929, Run("GP01", 9104, 14))
     End Sub
 
+    <Fact>
+    Public Sub EditingTheServerNameAfterAGoodConnectionDisablesNext()
+        Using f As New frmCfRecipe With {.SQLServerName = "(local)\SQLEXPRESS", .Attestation = True, .DatabaseName = "MESActionDB", .ConnectionTime = 5, .ActionId = ActionId, .SQLTimeout = 30}
+            f.Show()
+            Assert.True(f.cmdNext.Enabled)
+            f.DbConnection.ServerName = "(local)\OTHER"
+            Assert.False(f.cmdNext.Enabled)
+        End Using
+    End Sub
+
     Private Function Sheet() As frmCfRecipeSetting
         Dim f As New frmCfRecipeSetting With {.SQLServerName = "(local)\SQLEXPRESS", .Attestation = True, .DatabaseName = "MESActionDB", .ConnectionTime = 5, .ActionId = ActionId, .SQLTimeout = 30}
         f.Show()
