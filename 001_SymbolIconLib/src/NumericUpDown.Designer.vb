@@ -59,7 +59,6 @@ Partial Public Class NumericUpDown
         Me.NumericUpDown1.Name = "NumericUpDown1"
         Me.NumericUpDown1.Size = New System.Drawing.Size(53, 16)
         Me.NumericUpDown1.TabIndex = 2
-        Me.NumericUpDown1.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         Me.NumericUpDown1.Value = New Decimal(New Integer() {1, 0, 0, 0})
         '
         'NumericUpDown

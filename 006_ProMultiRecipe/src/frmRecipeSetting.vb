@@ -262,6 +262,8 @@ Friend Class frmRecipeSetting
                 ' pixels.
                 fWidth = CSng(VB.IIf(Vdata, VB6.PixelsToTwipsX([Picture2].Width), 0))
                 Me.Width = CInt(VB6.TwipsToPixelsX(VB6.PixelsToTwipsX([Picture1].Width) + fWidth))
+                ' The widened sheet is moved left as far as it would pass the screen's right edge.
+                Me.Left = Math.Max(0, Math.Min(Me.Left, Screen.FromControl(Me).WorkingArea.Right - Me.Width))
                 '表示状態変更
                 m_bFormExpansion = Vdata
                 Picture2.Visible = Vdata

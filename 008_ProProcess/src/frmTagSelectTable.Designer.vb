@@ -174,7 +174,6 @@ Partial Class frmTagSelectTable
         Me.NumUdSampleRate.Name = "NumUdSampleRate"
         Me.NumUdSampleRate.Size = New System.Drawing.Size(64, 19)
         Me.NumUdSampleRate.TabIndex = 7
-        Me.NumUdSampleRate.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         Me.NumUdSampleRate.Value = New Decimal(New Integer() {1000, 0, 0, 0})
         '
         'lblMilliSecond

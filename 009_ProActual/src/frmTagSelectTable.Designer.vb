@@ -156,7 +156,6 @@
 		Me.NumUdSampleRate.Name = "NumUdSampleRate"
 		Me.NumUdSampleRate.Size = New System.Drawing.Size(57, 19)
 		Me.NumUdSampleRate.TabIndex = 16
-		Me.NumUdSampleRate.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
 		Me.NumUdSampleRate.Value = New Decimal(New Integer() {1000, 0, 0, 0})
 		'
 		'_optDeviceCache_1
