@@ -355,6 +355,7 @@ Partial Class frmTagAssign
         '
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Inherit
         Me.BackColor = System.Drawing.SystemColors.Control
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.ClientSize = New System.Drawing.Size(551, 239)
         Me.ControlBox = False
         Me.Controls.Add(Me.cmdCancel)
@@ -363,7 +364,6 @@ Partial Class frmTagAssign
         Me.Controls.Add(Me.fraSymbolDevice)
         Me.Cursor = System.Windows.Forms.Cursors.Default
         Me.Font = New System.Drawing.Font("MS UI Gothic", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.Location = New System.Drawing.Point(3, 24)
         Me.MaximizeBox = False
         Me.MinimizeBox = False
