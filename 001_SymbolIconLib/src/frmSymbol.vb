@@ -813,6 +813,7 @@ L0:
 
         m_ExpandState = True
         CreateNPXNode(node)
+        tvSymbol.SelectedNode = node
 
         Dim cSymbolInfo As clsSymbolInformation
 
@@ -840,9 +841,11 @@ L0:
                 End If
                 ibIndex.Enabled = IndexEnable
                 ' Max is set before value so the value stays within range. For example, a
-                ' DataCount of 5 allows indexes 0 to 4.
+                ' DataCount of 5 allows indexes 0 to 4. The index is read first, because a lower
+                ' Max clamps the box and that change is written into the selected node.
+                Dim iIndex As Short = cSymbolInfo.Index
                 ibIndex.Max = cSymbolInfo.DataCount - 1
-                ibIndex.value = cSymbolInfo.Index
+                ibIndex.value = iIndex
             Else
                 ibIndex.Enabled = False
             End If
