@@ -18,15 +18,8 @@ Public Class ProCfSampleTests
     End Function
 
     Private Shared Function Exec(ByVal sql As String, ParamArray values() As Object) As List(Of Object())
-        Dim d As New modDbAccess, e As String = ""
-        Assert.Equal(0S, d.DbOpen("(local)\SQLEXPRESS", True, "", "", "MESActionDB", 5, e, 30))
-        Dim cmd As New ADODB.Command
-        cmd.ActiveConnection = d.Con
-        cmd.CommandText = sql
-        For i As Integer = 0 To values.Length - 1
-            cmd.Parameters(i).Value = values(i)
-        Next
-        Dim rs As ADODB.Recordset = cmd.Execute()
+        Dim d As modDbAccess = Db()
+        Dim rs As ADODB.Recordset = DbHelper.Exec(d, sql, values)
         Dim rows As New List(Of Object())
         Do While rs IsNot Nothing AndAlso rs.State <> 0 AndAlso Not rs.EOF
             rows.Add(Enumerable.Range(0, rs.Fields.Count).Select(Function(i) rs.Fields(i).Value).ToArray())

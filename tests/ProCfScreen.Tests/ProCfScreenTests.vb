@@ -19,13 +19,7 @@ Public Class ProCfScreenTests
 
     Private Shared Function Exec(ByVal sql As String, ParamArray values() As Object) As Object(,)
         Dim d As modDbAccess = Db()
-        Dim cmd As New ADODB.Command
-        cmd.ActiveConnection = d.Con
-        cmd.CommandText = sql
-        For i As Integer = 0 To values.Length - 1
-            cmd.Parameters(i).Value = values(i)
-        Next
-        Dim rs As ADODB.Recordset = cmd.Execute()
+        Dim rs As ADODB.Recordset = DbHelper.Exec(d, sql, values)
         Dim rows As New List(Of Object())
         If rs IsNot Nothing AndAlso rs.State <> 0 Then
             Do While Not rs.EOF
