@@ -255,7 +255,7 @@ ErrHnd:
         NumericUpDown1.Width = Me.Width
         picContainer.Width = Me.Width
 
-        NumericUpDown1.SetBounds(0, 0, picContainer.ClientRectangle.Width, picContainer.ClientRectangle.Height, System.Windows.Forms.BoundsSpecified.None)
+        NumericUpDown1.SetBounds(0, 0, picContainer.ClientRectangle.Width, picContainer.ClientRectangle.Height, System.Windows.Forms.BoundsSpecified.All)
         Exit Sub
 ErrHnd:
         AppError(DF_FncName, "picContainer_Resize", Err.Number, Err.Description, Err.Source)
@@ -293,10 +293,10 @@ ErrHnd:
 
         fTextBoxNumberCheck(num_Value)
 
-        If Not IsNothing(num_Value.Text) Then
+        If num_Value.Text <> "" Then
             m_bTxtChange = True
 
-            ' Text that CInt cannot convert, such as an empty box, ends in ErrHnd and AppError.
+            ' Text that CInt cannot convert ends in ErrHnd and AppError.
             bRet = SizeCheckValue(CInt(num_Value.Text))
 
             ' m_txtNumeric holds the value captured at the last key press, so ValueChanged is
