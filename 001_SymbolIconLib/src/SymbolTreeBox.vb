@@ -242,6 +242,8 @@ ErrorTrap:
 			Else
 				RaiseEvent OnError(Me, New OnErrorEventArgs(m_ErrSource, m_ErrNumber, m_ErrMessage))
 			End If
+			m_bDataCount = False
+			m_bDataType = False
 			Call txtSymbolName_ValidateNG()
 			RaiseEvent InputSymbolError(Me, Nothing)
 		End If
@@ -325,6 +327,8 @@ ErrorTrap:
 			Else
 				RaiseEvent OnError(Me, New OnErrorEventArgs(m_ErrSource, m_ErrNumber, m_ErrMessage))
 			End If
+			m_bDataCount = False
+			m_bDataType = False
 			Call txtSymbolName_ValidateNG()
 			RaiseEvent InputSymbolError(Me, Nothing)
 		End If
@@ -440,6 +444,8 @@ ErrorTrap:
 			Else
 				RaiseEvent OnError(Me, New OnErrorEventArgs(m_ErrSource, m_ErrNumber, m_ErrMessage))
 			End If
+			m_bDataCount = False
+			m_bDataType = False
 			Call txtSymbolName_ValidateNG()
 			RaiseEvent InputSymbolError(Me, Nothing)
 		End If
@@ -718,6 +724,8 @@ ErrorTrap:
 			Else
 				RaiseEvent OnError(Me, New OnErrorEventArgs(m_ErrSource, m_ErrNumber, m_ErrMessage))
 			End If
+			m_bDataCount = False
+			m_bDataType = False
 			Call txtSymbolName_ValidateNG()
 			RaiseEvent InputSymbolError(Me, Nothing)
 		End If
@@ -1031,6 +1039,8 @@ ErrorTrap:
 		m_SymbolStatus = False
 		m_DevName = Nothing
 		Description = Nothing
+		m_SheetName = m_def_SheetName
+		m_SymbolFullPath = m_def_SymbolFullPath
 
 		If ErrNumber <> 0 Then
 			Call NPXError(ErrNumber)
@@ -1334,6 +1344,7 @@ ErrorTrap:
                     ReDim oTempSheets(0)
                     GetSheetInfos = VB6.CopyArray(oTempSheets)
                     NPXError(lResult)
+                    System.Runtime.InteropServices.Marshal.FreeHGlobal(lpSymbolSheetInfos)
                     ' Terminierung
                     Call Err.Raise(vbObjectError)
                 End If
@@ -1676,7 +1687,7 @@ ErrorTrap:
 
 			m_DataTypeTextControl.SetDataType(m_DataType)
 			If NumericUpDownControl Is Nothing Then Exit Property
-			GetDataTypeMinMax(DataTypeTextBox.easyAppKind.easySignedWord, lMin, lMax)
+			GetDataTypeMinMax(m_DataType, lMin, lMax)
 			m_bDataCount = True
 			NumericUpDownControl.Max = lMax
 			NumericUpDownControl.Min = lMin
@@ -1840,6 +1851,8 @@ ErrorTrap:
 			Else
 				RaiseEvent OnError(Me, New OnErrorEventArgs(m_ErrSource, m_ErrNumber, m_ErrMessage))
 			End If
+			m_bDataCount = False
+			m_bDataType = False
 			Call txtSymbolName_ValidateNG()
 			RaiseEvent InputSymbolError(Me, Nothing)
 		End Set
@@ -1934,6 +1947,8 @@ ErrorTrap:
 			Else
 				RaiseEvent OnError(Me, New OnErrorEventArgs(m_ErrSource, m_ErrNumber, m_ErrMessage))
 			End If
+			m_bDataCount = False
+			m_bDataType = False
 			Call txtSymbolName_ValidateNG()
 			RaiseEvent InputSymbolError(Me, Nothing)
 		End Set
@@ -2166,6 +2181,8 @@ ErrorTrap:
 			Else
 				RaiseEvent OnError(Me, New OnErrorEventArgs(m_ErrSource, m_ErrNumber, m_ErrMessage))
 			End If
+			m_bDataCount = False
+			m_bDataType = False
 			Call txtSymbolName_ValidateNG()
 			RaiseEvent InputSymbolError(Me, Nothing)
 		End Set
