@@ -17,8 +17,8 @@ Friend Class frmDataType
 	Event OnSetDataType(ByRef selectDataType As clsDataType) '選択されたデータタイプを通知
 	
 	''' <summary>
-	''' Current choice. Clicks and the Cancel cursor write into it, and it is passed with
-	''' OnSetDataType.
+	''' Current choice. Clicks write into it, the keyboard cursor replaces it, and it is passed
+	''' with OnSetDataType.
 	''' </summary>
 	Private m_DataType As clsDataType '選択されたデータタイプ
 	''' <summary>
@@ -79,12 +79,13 @@ Friend Class frmDataType
 		' 表示メッセージの変更
 		SetCaption()
 		
-		' ShowDialog is modal and returns only after the form has closed and FormClosed has run.
-		Me.ShowDialog()
-		
-        ' Subclassing is started only when the caller asked for modeless mode.
+        ' Modeless mode shows the form subclassed and returns at once. ShowDialog is modal and
+        ' returns only after the form has closed and FormClosed has run.
         If cDlgModal.DlgModal = DataTypeTextBox.DlgModalType.DlgModelessMode Then
             BeginSubClass(Me)
+            Me.Show()
+        Else
+            Me.ShowDialog()
         End If
 		
 		Exit Sub
@@ -324,10 +325,9 @@ ErrorHandler:
                     Me._Label1_12.backcolor = System.Drawing.ColorTranslator.FromOle(DF_SELECTBGCOLOR)
 					'選択されたデータタイプを再設定
                     cDataType.datatype = _Label1_12.Tag
-                    ' Moving onto Cancel writes its Tag into the current m_DataType object in
-                    ' place. Moving onto a type label instead swaps in a new clsDataType through
-                    ' the property.
-                    m_DataType.datatype = cDataType.datatype
+                    ' Moving onto Cancel swaps in a new clsDataType holding its Tag, as moving
+                    ' onto a type label does through the property.
+                    m_DataType = cDataType
 				End If
 			Case 1
 				If m_keyH <> -1 Then
@@ -339,7 +339,7 @@ ErrorHandler:
                     Me._Label1_12.backcolor = System.Drawing.ColorTranslator.FromOle(DF_SELECTBGCOLOR)
 					'選択されたデータタイプを再設定
                     cDataType.datatype = _Label1_12.Tag
-                    m_DataType.datatype = cDataType.datatype
+                    m_DataType = cDataType
 				End If
 			Case 2
 				If m_keyH <> -1 Then
@@ -350,7 +350,7 @@ ErrorHandler:
                     '選択されたデータタイプを再設定
                     Me._Label1_12.backcolor = System.Drawing.ColorTranslator.FromOle(DF_SELECTBGCOLOR)
                     cDataType.datatype = _Label1_12.Tag
-                    m_DataType.datatype = cDataType.datatype
+                    m_DataType = cDataType
 				End If
 				
 		End Select
@@ -526,11 +526,10 @@ ErrorHandler:
 				'データタイプの再設定を通知
 				RaiseEvent OnSetDataType(m_DataType)
 				
-			' Cancel sends easySignedWord, the same value as its Tag and as 16Bit(Signed), so the
-			' receiver sees the same thing as a 16Bit(Signed) pick.
+			' Cancel sends the type the dialog was opened with.
 			Case "_Label1_12" 'CANCEL 
 				'選択されたデータタイプを再設定
-				m_DataType.DataType = DataTypeTextBox.easyAppKind.easySignedWord
+				m_DataType.DataType = m_OldDataType.DataType
 				
 				'データタイプの再設定を通知
 				RaiseEvent OnSetDataType(m_DataType)
