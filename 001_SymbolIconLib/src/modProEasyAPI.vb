@@ -161,10 +161,10 @@ Module modProEasyAPI
    ''' </summary>
    Public Structure SymbolInformation
        Sub Initialize()
-           Dim m_sSymbolName(65) As Byte
-           Dim m_bDummy1(3) As Byte
-           Dim m_sDeviceAddress(257) As Byte
-           Dim m_bDummy2(3) As Byte
+           ReDim m_sSymbolName(64)
+           ReDim m_bDummy1(2)
+           ReDim m_sDeviceAddress(256)
+           ReDim m_bDummy2(2)
        End Sub
        ''' <summary>
        ''' A Short field holding the bit pattern &amp;H8000 widens to -32768 when compared with an
@@ -253,8 +253,8 @@ Module modProEasyAPI
    ''' </summary>
    Public Structure NPX_NPXInformation
        Sub Initialize()
-           Dim m_sNPXFilePath(522) As Byte
-           Dim m_sTitle(512) As Byte
+           ReDim m_sNPXFilePath(521)
+           ReDim m_sTitle(511)
        End Sub
        <MarshalAs(UnmanagedType.ByValArray, SizeConst:=522)> Dim m_sNPXFilePath() As Byte '; //#define MAX_PATHとしてVisualStudioとそろえる
        <MarshalAs(UnmanagedType.ByValArray, SizeConst:=512)> Dim m_sTitle() As Byte
@@ -283,7 +283,7 @@ Module modProEasyAPI
 
    Public Structure NPX_NodeInformation
        Sub Initialize()
-           Dim m_staNodeName(66) As Byte
+           ReDim m_staNodeName(65)
        End Sub
        ''' <summary>
        ''' Offsets are: m_dwIPAdr 0, m_wLocalNumbr 4, m_bNodeType 6, and m_staNodeName 7 to 72.
@@ -298,8 +298,8 @@ Module modProEasyAPI
 
    Public Structure NPX_MachineInformation
        Sub Initialize()
-           Dim m_staMachineName(66) As Byte
-           Dim m_staProtoclDriverDLLName(66) As Byte
+           ReDim m_staMachineName(65)
+           ReDim m_staProtoclDriverDLLName(65)
        End Sub
        ''' <summary>
        ''' This structure holds bytes only, so it has an alignment of 1 and is exactly 66 + 66 =
@@ -312,7 +312,7 @@ Module modProEasyAPI
 
    Public Structure NPX_SymbolSheetInformation
        Sub Initialize()
-           Dim m_staSymbolSheetName(66) As Byte
+           ReDim m_staSymbolSheetName(65)
        End Sub
 
        ''' <summary>
@@ -328,7 +328,7 @@ Module modProEasyAPI
    ''' </summary>
    Public Structure NPX_ProtoclDriverInformation
        Sub Initialize()
-           Dim m_staProtoclDriverName(514) As Byte
+           ReDim m_staProtoclDriverName(513)
        End Sub
 
        'ー命名規則の統一ー
