@@ -106,6 +106,8 @@ MyError:
 		' case no offset is applied and the time stays UTC.
 		If ret = &HFFFFFFFF Then
 			ti = 0
+		ElseIf ret = 2 Then
+			ti = tzInfo.Bias + tzInfo.DaylightBias
 		Else
 			ti = tzInfo.Bias
 		End If
@@ -316,6 +318,7 @@ MyError:
 		' A nonzero LongToInt result skips the API call, and oDevName keeps its value.
 		Dim iResult As Integer = LongToInt(dt, iDataTypeCode)
 		If (iResult > 0) Then
+			GetDevName = -1
 		Else
 			ret = modProEasyAPI.ChgSymbolToDevName(sNodeName, sSymbolName, buf.Value, enumSymbolType.esDevName, iDataTypeCode)
 			If (ret = 0) Then
@@ -357,6 +360,7 @@ MyError:
 		Dim buffer(iSize - 1) As Byte
 		System.Runtime.InteropServices.Marshal.Copy(ptrMachineInfo, buffer, 0, iSize)
 		NPX_MachineInfo = CType(System.Runtime.InteropServices.Marshal.PtrToStructure(ptrMachineInfo, GetType(modProEasyAPI.NPX_MachineInformation)), modProEasyAPI.NPX_MachineInformation)
+		System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrMachineInfo)
 		If (ret = 0) Then
 			GetMachineInfo = CreateMachineInfo(cNodeInfo, NPX_MachineInfo)
 		Else
@@ -365,7 +369,6 @@ MyError:
 			' rather than Nothing.
 			Err.Raise(vbObjectError)
 		End If
-		System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrMachineInfo)
 
 	End Function
 	'-----------------------------------------------------------------------------
@@ -429,6 +432,7 @@ MyError:
 				End If
 			Next
 
+			System.Runtime.InteropServices.Marshal.FreeHGlobal(sinfsPtr)
 			If (ret = 0) Then
 				ReDim oMachineInfos(iMachineCountofSysNPX)
 				' The returned array is 1-based. Slot 0 stays Nothing and native entry i-1 goes to
@@ -442,7 +446,6 @@ MyError:
 				modError.NPXError(ret)
 				Err.Raise(vbObjectError)
 			End If
-			System.Runtime.InteropServices.Marshal.FreeHGlobal(sinfsPtr)
 		End If
 
 	End Function
@@ -489,13 +492,13 @@ MyError:
 		Dim buffer(iSize - 1) As Byte
 		System.Runtime.InteropServices.Marshal.Copy(ptrProtoclDriverInfo, buffer, 0, iSize)
 		NPX_ProtoclDriverInfo = CType(System.Runtime.InteropServices.Marshal.PtrToStructure(ptrProtoclDriverInfo, GetType(modProEasyAPI.NPX_ProtoclDriverInformation)), modProEasyAPI.NPX_ProtoclDriverInformation)
+		System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrProtoclDriverInfo)
 		If (ret = 0) Then
 			GetProtocolDriverInfo = GetStringtoBytes(NPX_ProtoclDriverInfo.m_staProtoclDriverName)
 		Else
 			modError.NPXError(ret)
 			Err.Raise(vbObjectError)
 		End If
-		System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrProtoclDriverInfo)
 	End Function
 	'-----------------------------------------------------------------------------
 	Public Function GetNodeInfo(ByRef sNodeName As String) As clsNodeInformation
@@ -526,13 +529,13 @@ MyError:
 		System.Runtime.InteropServices.Marshal.Copy(ptrNodeInfo, buffer, 0, iSize)
 		NPX_NodeInfo = CType(System.Runtime.InteropServices.Marshal.PtrToStructure(ptrNodeInfo, GetType(modProEasyAPI.NPX_NodeInformation)), modProEasyAPI.NPX_NodeInformation)
 
+		System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrNodeInfo)
 		If (ret = 0) Then
 			GetNodeInfo = CreateNodeInfo(NPX_NodeInfo)
 		Else
 			modError.NPXError(ret)
 			Err.Raise(vbObjectError)
 		End If
-		System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrNodeInfo)
 
 	End Function
 	'-----------------------------------------------------------------------------
@@ -588,6 +591,7 @@ MyError:
 
 			Next
 
+			System.Runtime.InteropServices.Marshal.FreeHGlobal(ntinfsPtr)
 			If (ret = 0) Then
 				ReDim oInfos(iNodeCountofNPX)
 				' Same 1-based layout as the machine list: slot 0 is Nothing and node i-1 lands in
@@ -600,7 +604,6 @@ MyError:
 				modError.NPXError(ret)
 				Err.Raise(vbObjectError)
 			End If
-			System.Runtime.InteropServices.Marshal.FreeHGlobal(ntinfsPtr)
 		End If
 	End Function
 	'-----------------------------------------------------------------------------
@@ -633,6 +636,7 @@ MyError:
 		System.Runtime.InteropServices.Marshal.Copy(ptrNPX_Info, buffer, 0, iSize)
 		NPX_Info = CType(System.Runtime.InteropServices.Marshal.PtrToStructure(ptrNPX_Info, GetType(modProEasyAPI.NPX_NPXInformation)), modProEasyAPI.NPX_NPXInformation)
 
+		System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrNPX_Info)
 		If (ret = 0) Then
 			oInfos = New clsNPXInformation
 			With oInfos
@@ -655,7 +659,6 @@ MyError:
 			GetInformation = Nothing
 			Err.Raise(vbObjectError)
 		End If
-		System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrNPX_Info)
 	End Function
 
 	'-----------------------------------------------------------------------------
@@ -690,8 +693,7 @@ MyError:
 		If (lngCode > 65535) Then
 			Exit Function
 		End If
-		ZeroMemory(intCode, Len(intCode))
-		CopyMemory(intCode, lngCode, Len(intCode))
+		intCode = BitConverter.ToInt16(BitConverter.GetBytes(lngCode), 0)
 Exit_Function:
 		Exit Function
 MyError:
