@@ -38,7 +38,12 @@ Friend Module modWinProc
     Private m_NodeListBox As NodeListBox
 
     ''メンバー関数のdelegateとシグネイチャー
-    Public Delegate Sub WndProcCallBackDelegate(ByVal hWnd As Integer, ByVal lMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer)
+    Public Delegate Function WndProcCallBackDelegate(ByVal hWnd As Integer, ByVal lMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
+
+    Private m_WndProcDelegate As WndProcCallBackDelegate = AddressOf WndProc
+    Private m_WndProcDelegate_DataTypeTextControl As WndProcCallBackDelegate = AddressOf WndProc_DataTypeTextControl
+    Private m_WndProcDelegate_txtSymbolName As WndProcCallBackDelegate = AddressOf WndProc_txtSymbolName
+    Private m_WndProcDelegate_NodeListBox As WndProcCallBackDelegate = AddressOf WndProc_NodeListBox
 
     Public Sub BeginSubClass(ByRef oForm As Form)
         On Error GoTo ErrorHandler
@@ -46,7 +51,7 @@ Friend Module modWinProc
         ' The current procedure must be read before it is replaced, because every handler forwards
         ' to it.
         m_lOldWndProc = GetWindowLong(oForm.Handle.ToInt32, GWL_WNDPROC)
-        SetWindowLong(oForm.Handle.ToInt32, GWL_WNDPROC, AddressOf WndProc)
+        SetWindowLong(oForm.Handle.ToInt32, GWL_WNDPROC, m_WndProcDelegate)
         m_oForm = oForm
 
         Exit Sub
@@ -116,7 +121,7 @@ ErrorHandler:
     Public Sub BeginSubClass_DataTypeTextControl(ByRef hWnd As Integer)
         On Error GoTo ErrorHandler
         m_lOldWndProc_DataTypeTextControl = GetWindowLong(hWnd, GWL_WNDPROC)
-        SetWindowLong(hWnd, GWL_WNDPROC, AddressOf WndProc_DataTypeTextControl)
+        SetWindowLong(hWnd, GWL_WNDPROC, m_WndProcDelegate_DataTypeTextControl)
         m_hWnd = hWnd
 
         Exit Sub
@@ -160,7 +165,7 @@ ErrorHandler:
         m_txtSymbolNameObject = txtSymbolNameObject
         m_SymbolTreeBoxObject = SymbolTreeBoxObject
         m_lOldWndProc_txtSymbolName = GetWindowLong(txtSymbolNameObject.Handle.ToInt32, GWL_WNDPROC)
-        SetWindowLong(txtSymbolNameObject.Handle.ToInt32, GWL_WNDPROC, AddressOf WndProc_txtSymbolName)
+        SetWindowLong(txtSymbolNameObject.Handle.ToInt32, GWL_WNDPROC, m_WndProcDelegate_txtSymbolName)
         Exit Sub
 ErrorHandler:
         If Err.Number <> 0 Then
@@ -213,7 +218,7 @@ ErrorHandler:
         If oNodeListBox.hWnd = 0 Then Exit Sub
 
         m_lOldWndProc_NodeListBox = GetWindowLong(oNodeListBox.hWnd, GWL_WNDPROC)
-        SetWindowLong(oNodeListBox.hWnd, GWL_WNDPROC, AddressOf WndProc_NodeListBox)
+        SetWindowLong(oNodeListBox.hWnd, GWL_WNDPROC, m_WndProcDelegate_NodeListBox)
         m_NodeListBox = oNodeListBox
 
         Exit Sub
