@@ -160,6 +160,7 @@ Public Class DBConnection
         End If
 
         ' オブジェクト解放
+        frmDetailSetting.Dispose()
         frmDetailSetting = Nothing
 
     End Sub
