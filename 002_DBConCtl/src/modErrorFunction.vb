@@ -158,19 +158,23 @@ ErrorHandle:
     '//------------------------------------------------------------------
     Private Function ReplaceString(ByVal ReplaceValue As String, ByVal OldValue As String, ByVal NewValue As String) As String
         Dim iFindPos As Short
+        Dim iStartPos As Short
 
         On Error GoTo ErrorHandle
 
-        ' Each pass searches again from the start until no match is left. If a position exceeds
-        ' the Short range, the error jumps to the handler, which returns the text replaced so far.
+        ' Each pass searches again from just after the last inserted text until no match is left.
+        ' If a position exceeds the Short range, the error jumps to the handler, which returns the
+        ' text replaced so far.
+        iStartPos = 1
         Do
-            iFindPos = InStr(ReplaceValue, OldValue)
+            iFindPos = InStr(iStartPos, ReplaceValue, OldValue)
             If iFindPos > 0 Then
                 ' For "ab{0:s}cd" with "x": the match is at 3 and is 5 long, so the result is "ab"
                 ' & "x" & "cd".
                 ReplaceValue = Left(ReplaceValue, iFindPos - 1) _
                              & NewValue _
                              & Mid(ReplaceValue, iFindPos + Len(OldValue))
+                iStartPos = iFindPos + Len(NewValue)
             Else
                 Exit Do
             End If
