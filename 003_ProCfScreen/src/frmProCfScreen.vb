@@ -140,7 +140,9 @@ FormLoadErrorHandler:
 			.SQLTimeout = m_lngSQLTimeout
 		End With
 		
-		LoadNPXNode()
+		If LoadNPXNode() <> RET_SUCCESS Then
+			ReDim m_cCfScreenNPX(0)
+		End If
 
 		' This object must exist before SetTreeViewNodeData, because SetDBAccessProperty silently
 		' does nothing while it is Nothing.
@@ -412,7 +414,7 @@ SetTreeViewNodeDataErrorHandler:
 		' only for folder storage.
 		If (Option2(0).Checked = True) Then
 			'フォルダ名の指定がない場合は中止
-			If (IsNothing(txtFolderSelect.Text)) Then
+			If (txtFolderSelect.Text = "") Then
 				MsgBox(GetProEasyMessage(-1062205932, aryParameter), MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation, Me.Text)
 				Exit Sub
 			End If
@@ -577,8 +579,6 @@ cmdFolderSelect_ClickErrorHandler:
 			Call SetDBAccessProperty()
 			'データベースオープン処理
 			If m_cDBAccess.DbOpen() = RET_SUCCESS Then
-				'読込み格納用データの更新
-				m_cDBAccess.SaveParameter(m_cCfScreenNPX)
 				m_cDBAccess.DbClose()
 				'ツリーノード設定
 				'ポイント10：ツリーに情報を記録する際のサブルーチンのコールを行います
