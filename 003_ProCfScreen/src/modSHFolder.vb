@@ -9,6 +9,9 @@ Module modSHFolder
     Private Declare Function SHGetPathFromIDList Lib "Shell32" (ByVal pidl As Integer, ByVal pszPath As String) As Integer
     Private Declare Function SHSimpleIDListFromPath Lib "shell32.dll" Alias "#162" (ByVal strPath As String) As Integer
     Private Declare Function SendMessage Lib "user32" Alias "SendMessageA" (ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByRef lParam As Integer) As Integer
+    Private Declare Function SendMessageByVal Lib "user32" Alias "SendMessageA" (ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
+    Private Declare Function SHGetSpecialFolderLocation Lib "Shell32" (ByVal hwndOwner As Integer, ByVal nFolder As Integer, ByRef ppidl As Integer) As Integer
+    Private Declare Sub CoTaskMemFree Lib "ole32" (ByVal pv As Integer)
     Private Const MAX_PATH As Integer = 260
     Private Const WM_USER As Short = &H400S
     Private Const BFFM_INITIALIZED As Short = 1
@@ -118,6 +121,7 @@ Module modSHFolder
         Dim lpIDList As Integer
         Dim pszPath As String
         Dim udtBI As BROWSEINFO
+        Dim pidlRoot As Integer
 
         pszPath = New String(Chr(0), MAX_PATH)
 
@@ -127,7 +131,8 @@ Module modSHFolder
 
         With udtBI
             .hWndOwner = m_hWnd
-            .pidlRoot = m_RootFolder
+            SHGetSpecialFolderLocation(m_hWnd, m_RootFolder, pidlRoot)
+            .pidlRoot = pidlRoot
             .lpfn = GetPointer(AddressOf BFFCallback)
             ' The shell hands lParam back to the callback as lpData. This makes UserRootFolder,
             ' NUL-terminated, the folder selected when the dialog opens.
@@ -140,6 +145,7 @@ Module modSHFolder
         End With
 
         lpIDList = SHBrowseForFolder(udtBI)
+        If pidlRoot <> 0 Then CoTaskMemFree(pidlRoot)
 
         ' A computer has no file-system path, so in computer-browse mode the result comes only
         ' from pszDisplayName, cut at its first NUL.
@@ -159,6 +165,8 @@ Module modSHFolder
             End If
         End If
 
+        If lpIDList <> 0 Then CoTaskMemFree(lpIDList)
+
         Show = pszPath
         Exit Function
 
@@ -176,7 +184,7 @@ Show_Err:
     ''' </summary>
     Private Function BFFCallback(ByVal hwnd As Integer, ByVal uMsg As Integer, ByVal lParam As Integer, ByVal lpData As Integer) As Integer
         If uMsg = BFFM_INITIALIZED Then
-            SendMessage(hwnd, BFFM_SETSELECTIONA, -1, lpData)
+            SendMessageByVal(hwnd, BFFM_SETSELECTIONA, -1, lpData)
         End If
 
     End Function
