@@ -8,7 +8,7 @@ Friend Class INPXNode
 
     Public Function GetChiledNodeInfo() As Object() Implements _INPXNode.GetChiledNodeInfo
 
-        Dim Result As New Object
+        Dim Result As Object() = New Object() {}
         Return Result
 
     End Function
