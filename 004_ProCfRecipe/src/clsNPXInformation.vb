@@ -121,9 +121,9 @@ Friend Class clsNPXInformation
             Next i
 
 
-            ' The buffer is one structure size times the node count. For example, a 40-byte
-            ' structure and 3 nodes give 120 bytes.
-            lNodeInfoSize = Marshal.SizeOf(sNodeInfos(0)) * m_dwNodeCount
+            ' The library writes one record of the structure size plus 4 bytes per node. For
+            ' example, a 76-byte structure and 3 nodes give 240 bytes.
+            lNodeInfoSize = (Marshal.SizeOf(sNodeInfos(0)) + 4) * m_dwNodeCount
             pointer = Marshal.AllocHGlobal(lNodeInfoSize)
             ' The library fills the buffer from index 0 and reports in returnCount how many
             ' entries it wrote.
