@@ -182,8 +182,8 @@ Friend Class clsNodeInformation
    End Function
 
    Private Function GetChiledNodeInfo() As Object() Implements _INPXNode.GetChiledNodeInfo
-      ' Sized from MachineCount, so MachineCount must be at least 1 before this runs. With 0 the
-      ' array is empty and element 0 cannot be passed.
+      ' Sized from MachineCount. With 0 the array is empty, so the query below is skipped and no
+      ' machines are listed.
       Dim oMachineInformation(MachineCount - 1) As modProEasyUnDoc.NPX_MachineInformation
       Dim iResultCode As Integer
       Dim oResult() As Object
@@ -193,7 +193,7 @@ Friend Class clsNodeInformation
 
       ' Requests MachineCount entries starting at index 0. iActual receives the number actually
       ' read.
-      iResultCode = modProEasyUnDoc.NPX_GetMachineInfoFromIndex(Name, 0, MachineCount, oMachineInformation(0), iActual)
+      If MachineCount > 0 Then iResultCode = modProEasyUnDoc.NPX_GetMachineInfoFromIndex(Name, 0, MachineCount, oMachineInformation(0), iActual)
 
       If iResultCode = 0 Then
          '　　　（取得したマシン数を要素として配列を初期設定）
