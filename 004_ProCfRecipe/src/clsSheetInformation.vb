@@ -111,7 +111,7 @@ Friend Class clsSheetInformation
         ReDim ObjectInfos(ChiledNodeCount)
 
         For i = 1 To ChiledNodeCount
-            ReDim SymbolInfo(ChiledNodeCount)
+            ReDim Preserve SymbolInfo(ChiledNodeCount)
             ObjectInfos(i) = New clsSymbolInformation
             ObjectInfos(i).Parent = Me
             ObjectInfos(i).Name = GetStringtoBytes(SymbolInfo(i).m_sSymbolName)
