@@ -209,7 +209,7 @@ Friend Class clsSymbolInformation
         ' The result is 1-based with slot 0 left as Nothing. A reported count of 0 or 1 yields no
         ' children.
         If ChiledNodeCount > 0 Then ChiledNodeCount = ChiledNodeCount - 1
-        ReDim SymbolInfo(ChiledNodeCount)
+        ReDim Preserve SymbolInfo(ChiledNodeCount)
         ReDim ObjectInfos(ChiledNodeCount)
         For i = 1 To ChiledNodeCount
             ObjectInfos(i) = New clsSymbolInformation
