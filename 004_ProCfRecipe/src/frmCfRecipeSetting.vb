@@ -665,6 +665,7 @@ ErrorHandler:
 			End If
 			m_cDBAccess.DbClose()
 		Else
+			GetRecipeDisp = -1
 			Exit Function
 		End If
 		
