@@ -86,10 +86,10 @@ Module modAPICommonFunction
         ' null characters.
         PathList = SHBrowseForFolder(BI)
         ' The buffer must exist before the call because the API writes into it in place.
-        strBuf = New String(Chr(0), 128)
+        strBuf = New String(Chr(0), 260)
         Call SHGetPathFromIDList(PathList, strBuf)
 
-        ' The result is always 128 characters: the path followed by Chr(0) padding, which callers
+        ' The result is always 260 characters: the path followed by Chr(0) padding, which callers
         ' must cut at the first null.
         CallSHBrowseForFolder = strBuf
 
@@ -105,7 +105,11 @@ Module modAPICommonFunction
 
         ' The default GUID text is 36 characters. Removing the four hyphens leaves 32 uppercase
         ' hex digits.
-        GenerateGUID = System.Guid.NewGuid.ToString().ToUpper().Replace("-", "")
+        Dim strGUID As String = System.Guid.NewGuid.ToString().ToUpper()
+        For Each ch As Char In If(strRemoveChars, "")
+            strGUID = strGUID.Replace(ch.ToString(), "")
+        Next
+        GenerateGUID = strGUID
 
     End Function
 End Module
