@@ -176,7 +176,7 @@ ChangeData_Err:
         'テーブル名正当性チェック関係
         Dim S1 As Short
         'Ａ_00137
-        S1 = Asc(Left(TableName, 1))            '先頭文字チェック
+        S1 = Asc(Left(TableName & " ", 1))      '先頭文字チェック
         If 48 <= S1 And S1 <= 57 Then           'テーブル名の先頭はアルファベット始まり
             ValidateTableName = constTableNameError
         End If
