@@ -161,6 +161,8 @@ L0:
 
         If IsDBNull(rs.Fields("LastDateTime").Value) Then
             '処理実行履歴が無い場合
+            rs.Close()
+            rs = Nothing
             DbMonthChangeCheck = 0
             Exit Function
         End If
@@ -285,7 +287,8 @@ L3:
 
 
         ' The second result set of sp_helpdb lists the files. The first row is taken as the data
-        ' file and the second as the log. On error the paths are left as the caller set them.
+        ' file and the second as the log. On error the paths are left as the caller set them and
+        ' the error is passed on to the caller.
         cmd = "exec sp_helpdb '" & mDatabase & "'"
         rs = Con.Execute(cmd)
         rs = rs.NextRecordset()
@@ -305,12 +308,17 @@ L3:
 
 L0:
 
+        Dim PathErrNum As Integer = Err.Number
+        Dim PathErrDesc As String = Err.Description
+
         If rs IsNot Nothing Then
             If rs.State <> 0 Then
                 rs.Close()
             End If
             rs = Nothing
         End If
+
+        Err.Raise(PathErrNum, , PathErrDesc)
 
     End Sub
 
