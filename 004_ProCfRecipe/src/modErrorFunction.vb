@@ -168,15 +168,17 @@ ErrorHandler:
 	End Function
 
 	''' <summary>
-	''' Replaces every occurrence, rescanning from the start after each one.
+	''' Replaces every occurrence, continuing the search after each inserted value.
 	''' </summary>
 	Private Function ReplaceString(ByVal ReplaceValue As String, ByVal OldValue As String, ByVal NewValue As String) As String
 		Dim i As Short
+		Dim p As Integer = 1
 		On Error GoTo ErrorHandler
 		Do While True
-			i = InStr(ReplaceValue, OldValue)
+			i = InStr(p, ReplaceValue, OldValue)
 			If i > 0 Then
 				ReplaceValue = Left(ReplaceValue, i - 1) & NewValue & Mid(ReplaceValue, i + Len(OldValue))
+				p = i + Len(NewValue)
 			Else
 				Exit Do
 			End If
