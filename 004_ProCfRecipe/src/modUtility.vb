@@ -51,7 +51,7 @@ Module modUtility
 			intLenWork = UBound(bytes) + 1
 		End If
 		ReDim abytWork(intLenWork - 1)
-		CopyMemory(abytWork(0), bytes(0), intLenWork)
+		If intLenWork > 0 Then CopyMemory(abytWork(0), bytes(0), intLenWork)
 		'アンマネージドコード
         GetStringtoBytes = System.Text.Encoding.Default.GetString(abytWork)
         '終了処理
@@ -64,7 +64,7 @@ ErrorHandler:
 	Public Function IsNumber(ByRef sText As String) As Boolean
 		'文字列が数字で構成されているか調べる
 		'戻り値True : 数字 False : 非数字
-		Dim nText As Short
+		Dim nText As Integer
 		Dim i As Short
 		IsNumber = True
 		nText = Len(sText)
@@ -84,8 +84,9 @@ ErrorHandler:
 	End Function
 	
 	''' <summary>
-	''' Bias is UTC minus local time in minutes, so local time is UTC minus Bias * 60 seconds. For
-	''' UTC+9 the Bias is -540, and time_t 0 gives 1970-01-01 09:00.
+	''' Bias is UTC minus local time in minutes, so local time is UTC minus Bias * 60 seconds, with
+	''' DaylightBias added to Bias during daylight time. For UTC+9 the Bias is -540, and time_t 0
+	''' gives 1970-01-01 09:00.
 	''' </summary>
 	Public Function GetDateTime(ByVal time_t As Integer) As Date
 		'time_tをローカルタイムで取得する
@@ -98,6 +99,7 @@ ErrorHandler:
 		' A result of -1 means the call failed, and the time is then returned as UTC.
 		If res <> -1 Then
 			TimeZoneBias = TimeZoneInfo.Bias
+			If res = 2 Then TimeZoneBias = TimeZoneBias + TimeZoneInfo.DaylightBias
 		Else
 			TimeZoneBias = 0
 		End If
