@@ -162,7 +162,9 @@ ErrorHandler:
         Call CFFileDeleteEnable(False) 'サンプリングファイル削除日指定の状態を初期化
 
         '階層状態をセット
-        Call LoadNPXNode() 'NPX のノードをセットする
+        If LoadNPXNode() <> 0 Then 'NPX のノードをセットする
+            ReDim m_cCfSampleNPX(0)
+        End If
 
         'クラス初期化
         m_cDBAccess = New clsDBAccessSampling
@@ -575,7 +577,7 @@ ErrorHandler_:
         If chkCfFileDelete.CheckState = System.Windows.Forms.CheckState.Checked Then
 
             '何もセットされていなかったら
-            If IsNothing(NumUdDelDay.Text) Then
+            If Len(NumUdDelDay.Text) = 0 Then
 
                 CheckDelBeforeDay = -1062205934
 
