@@ -961,6 +961,9 @@ JumpError:
                             Exit For
                         End If
                     Next RecCount
+                    If iDbOpenResult <> 0 Or RetCode <> 0 Then
+                        CfErrorListCollection.Add(CfFileListData, CfFileListData.FileName)
+                    End If
                     ' 変更： <-
 
                 Else
@@ -1523,7 +1526,7 @@ FileReadError:
 
             HexToNum2 = CUShort("&h" & sWork2)
             If HexToNum2 > 32767 Then
-                NumToInt = CLng(HexToNum And &H7FFF) + Short.MinValue
+                NumToInt = CLng(HexToNum2 And &H7FFF) + Short.MinValue
                 iDate = CShort(NumToInt)
             Else
                 iDate = CShort(HexToNum2)
@@ -1914,6 +1917,7 @@ FileOpenError:
                 CfFileListData = CType(Value, clsCfFileListAGP)
 
                 FileNumber = 0
+                bExecFlag = False
                 'CFカードが接続されていないときはエラーとする
                 '-----CF上のファイルがオープンされていないことを確認
                 pNodeName = Marshal.StringToHGlobalAnsi(cNode.NodeName)
@@ -1997,6 +2001,9 @@ FileOpenError:
                             Exit For
                         End If
                     Next RecCount
+                    If iDbOpenResult <> 0 Or RetCode <> 0 Then
+                        CfErrorListCollection.Add(CfFileListData, CfFileListData.FilePath)
+                    End If
                 Else
                     ' Here the error list is keyed by FilePath, which matches the FilePath
                     ' comparison in CompareErrorFileName_AGP.
