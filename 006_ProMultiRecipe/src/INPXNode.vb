@@ -46,7 +46,7 @@ Friend Class INPXNode
 
 
     Public Overloads Function GetChiledNodeInfo() As Object()
-        GetChiledNodeInfo = CType(New Object, Object())
+        GetChiledNodeInfo = New Object() {}
     End Function
 
 
