@@ -812,6 +812,7 @@ ERROR_HANDLER:
                 ' A file larger than the free space is rejected before any write to the card. The
                 ' fixed negative code is what SetLastError records for this case.
                 If iRevSize > dbFreeSpace Then
+                    Kill(tempFileName)
                     iRetCF = -1062205950
                     astrMessageParameter(0) = ""
                     GoTo ERROR_PROC
@@ -938,6 +939,7 @@ ERROR_PROC:
                 End If
 
                 If iRevSize > dbFreeSpace Then
+                    Kill(tempFileName)
                     iRetCF = -1062205950
                     astrMessageParameter(0) = ""
                     GoTo ERROR_PROC
