@@ -163,7 +163,7 @@ ERROR_:
             Do Until .EOF
                 i = i + 1
                 ReDim Preserve RecipeIndex_List(i)
-                RecipeIndex_List(i) = CType(.Fields("Index").Value, String)
+                RecipeIndex_List(i) = VarToStr(.Fields("Index"))
                 Call .MoveNext()
             Loop
         End With
