@@ -293,10 +293,11 @@ Friend Class frmRecipeSetting
         Dim IndexArray As Object
         ' Item text is "ID / Index", as built in cmbRecipeTable_SelectedIndexChanged. With a limit
         ' of 2, element 1 is everything after the first " / ", so an index that itself holds " / "
-        ' stays whole. For "12 / A / B" the lookup key is "A / B". Note that the lookup uses the
-        ' index part, while GetParameterFromForm saves element 0, the ID part.
+        ' stays whole. For "12 / A / B" the lookup key is the ID 12. The lookup uses element 0, the
+        ' ID part, which is also what GetParameterFromForm saves. It is passed as a number, since
+        ' LoadRecipeParameter searches a String as an index.
         IndexArray = Split(cmbRecipeID.Text, " / ", 2)
-        cRecipeParam = GetRecipeParameter(cmbRecipeTable.Text, IndexArray(1))
+        cRecipeParam = GetRecipeParameter(cmbRecipeTable.Text, CInt(IndexArray(0)))
         ctrlRecipeViewer.SetRecipeParameter(cRecipeParam, m_strActionID)
 
         '
@@ -637,7 +638,7 @@ Err_Handle:
             For iLCount = 0 To cmbRecipeID.Items.Count - 1
                 If .RecipeID = Split(VB6.GetItemString(cmbRecipeID, iLCount), " / ")(0) Then Exit For
             Next
-            cmbRecipeID.SelectedIndex = iLCount
+            If iLCount < cmbRecipeID.Items.Count Then cmbRecipeID.SelectedIndex = iLCount
             '-----------------------------------------------
             '   サーチ行設定
             '-----------------------------------------------
@@ -907,9 +908,9 @@ Err_Handle:
         '
         Exit Function
 ' On any failure, such as a non-numeric count in CShort or an address without two dots, the
-' function returns Nothing and the partly filled object is dropped.
+' error is raised again to the caller and the partly filled object is dropped.
 Err_Handle:
-        Exit Function
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Function
     '------------------------------------------------------------------------------
     '   インデックスサーチチェックイベント
@@ -1093,7 +1094,9 @@ Err_Handle:
                     ' DataType.
                     .SymbolDataType = 12
                 End If
+                On Error Resume Next
                 .SymbolDataSize = CShort(DataSize.Text)
+                On Error GoTo 0
             End With
         End If
         ' Group is one of constIndexSearch, constTitle or constRecipe. The style must match the
