@@ -32,6 +32,8 @@ Friend Class clsT_TagName
         End With
         ' A static cursor gives a real RecordCount and allows MoveFirst and Move for random
         ' access.
+        If rs Is Nothing Then rs = New ADODB.Recordset
+        If rs.State <> ADODB.ObjectStateEnum.adStateClosed Then rs.Close()
         rs.Open(cmd, , CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
         mRecordCount = rs.RecordCount
         DbTagRead = 0
@@ -65,7 +67,7 @@ DbTagRead_Error:
             ReadValue = rs.Fields(FieldName).Value
             Exit Property
 ReadValue_Error:
-            ReadValue = Microsoft.VisualBasic.VariantType.Null
+            ReadValue = System.DBNull.Value
         End Get
     End Property
 
