@@ -629,6 +629,7 @@ ErrorHandler:
                     Call GetLastError(lngErrorNo, strError)
                     MsgBox(GetProEasyMessage(lngErrorNo, strError), MsgBoxStyle.Exclamation, Me.Text)
                     m_cDBAccess.DbClose()
+                    Exit Sub
                 End If
                 If m_cDBAccess.SaveProcessTagParameter(ProcessTagParameter) <> 0 Then
                     Call GetLastError(lngErrorNo, strError)
@@ -785,7 +786,7 @@ ErrorHandler:
                     End If
                 End If
                 '新規追加
-                If AdditionRequest = True Then
+                If AdditionRequest = True Or .Rows = .FixedRows Then
                     '行数を増やす
                     .Rows = .Rows + 1
                     'カレント行修正
