@@ -154,6 +154,10 @@ Imports DBConCtl
 
             Call EasyOutputLog(4, API_NAME & m_varActionName, "Can't create Pro-Server handle.")
             InitAction = 1
+            If m_hProServerHandle <> 0 Then Call DeleteProServerHandle(m_hProServerHandle)
+            If m_hProServerHandleWR <> 0 Then Call DeleteProServerHandle(m_hProServerHandleWR)
+            m_hProServerHandle = 0
+            m_hProServerHandleWR = 0
 
         End If
 
@@ -221,7 +225,7 @@ ErrorHandler:
             ' The returned code and the logged code are the same value.
             WriteAction = &HC0B00635
             Call OutputErrorMessageEx(m_hProServerHandle, &HC0B00635, strMessage, _
-                                     API_NAME & m_cDBAccess.ActionName)
+                                     API_NAME & If(m_cDBAccess Is Nothing, "", m_cDBAccess.ActionName))
 
         End If
 
@@ -236,7 +240,7 @@ ErrorHandler:
         strMessage(0) = Err.Description
         ' This handler returns -1, while InitAction reports failures as 1.
         WriteAction = -1
-        Call OutputErrorMessageEx(m_hProServerHandle, &HC0B00601, strMessage, API_NAME & m_cDBAccess.ActionName)
+        Call OutputErrorMessageEx(m_hProServerHandle, &HC0B00601, strMessage, API_NAME & If(m_cDBAccess Is Nothing, "", m_cDBAccess.ActionName))
         Call UnLock()
     End Function
 	
@@ -376,6 +380,7 @@ ErrorHandler:
 
         End If
 
+        m_cfrmProActual.Dispose()
         m_cfrmProActual = Nothing
 
     End Function
