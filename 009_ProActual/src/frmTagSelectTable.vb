@@ -490,6 +490,7 @@ ErrorHandler:
 					Call modErrorFunction.GetLastError(lngError, strErr)
 					MsgBox(modErrorFunction.GetProEasyMessage(lngError, strErr), MsgBoxStyle.Exclamation, Me.Text)
 					m_cDBAccess.DbClose()
+					Exit Sub
 				End If
 				
 				If m_cDBAccess.SaveActualTagParameter(udtTagManagements) <> 0 Then
