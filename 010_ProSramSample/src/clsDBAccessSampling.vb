@@ -160,6 +160,7 @@ Friend Class clsDBAccessSampling
 												' still runs the after-process step when
 												' DbPreProcess itself raises.
 												dbRet_PreProc = ERR_SUCCESS
+												dbRet_SQLRead = ERR_FAILURE
 												' While pre-process, save and after-process run, a
 												' raised error goes to ErrSQLServerNoExist so that
 												' after-process and DbClose still happen.
@@ -238,6 +239,7 @@ Friend Class clsDBAccessSampling
 									If dbRet_Open = ERR_SUCCESS Then
 										
 										dbRet_PreProc = ERR_SUCCESS
+										dbRet_SQLRead = ERR_FAILURE
 										On Error GoTo ErrSQLServerNoExist
 										dbRet_PreProc = modDbAccess.DbPreProcess(strOtherErrMsg)
 										If dbRet_PreProc < 0 Then
