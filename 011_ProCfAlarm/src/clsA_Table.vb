@@ -45,7 +45,7 @@ Friend Class clsA_Table
 	''' <summary>
 	''' record is a zero-based offset from the first row, so 0 is the first record. Any failure,
 	''' such as an offset past the end, an unknown field or no open recordset, returns
-	''' VariantType.Null instead of raising.
+	''' DBNull.Value instead of raising.
 	''' </summary>
 	Public ReadOnly Property ReadValue(ByVal record As Integer, ByVal FieldName As String) As Object
 	    Get
@@ -55,7 +55,7 @@ Friend Class clsA_Table
             ReadValue = rs.Fields(FieldName).Value
             Exit Property
 Err_:
-            ReadValue = VariantType.Null
+            ReadValue = System.DBNull.Value
         End Get
     End Property
     'データフィールドのクリア
