@@ -638,6 +638,7 @@ WriteCfAlamFileList_PUT_ERROR:
                         If lDBFuncStatus = 0 Then
                             'DB日次更新処理の実行
                             On Error GoTo DB_GetValue_Error
+                            lSaveStatus = -1
                             '前処理
                             lPreProcStatus = modDbAccess.DbPreProcess(sQuery)
                             If lPreProcStatus < 0 Then
@@ -666,6 +667,11 @@ WriteCfAlamFileList_PUT_ERROR:
                                 If lSaveStatus = -3 Then
                                     i = objDBAccessAlarmHistory.RetryCount
                                 End If
+                            End If
+
+                            'エラーとなったレコードを格納
+                            If lSaveStatus <> 0 And i = objDBAccessAlarmHistory.RetryCount Then
+                                CfErrorListCollection.Add(objFileList, objFileList.FileName)
                             End If
 
                             '後処理
@@ -704,6 +710,7 @@ WriteCfAlamFileList_PUT_ERROR:
                     Next 'Retryのループ終了
                 Else
                     '--- エラー情報格納 ---
+                    CfErrorListCollection.Add(objFileList, objFileList.FileName)
                     OutputErrorMessageEx(objDBAccessAlarmHistory.ProServerHandle, lFuncStatus, aSearchCriteria, objDBAccessAlarmHistory.ApiName & objDBAccessAlarmHistory.ActionName)
                     If lRtStatus = 0 Then
                         lRtStatus = lFuncStatus
@@ -970,7 +977,7 @@ WriteDB_CfFile_ERROR:
             End If
             'レコード数の指定がある場合
             If lRecordSize <> 0 Then
-                If lFileLen Mod Len(tmpFileList) <> 0 Then
+                If Not lFileLen / Len(tmpFileList) = lRecordSize Then
                     Call SetError(-1062205946, "")
                     ReadCfFileListData = -1062205947
                     Exit Function
@@ -1170,7 +1177,7 @@ ReadCfFileListData_Read_ERROR:
 
             If checkNegativeNumber2 > 32767 Then
                 '符号付きの値に変換する
-                wHex = checkNegativeNumber And &H7FFF
+                wHex = checkNegativeNumber2 And &H7FFF
                 lDec = wHex - &H8000
                 wFatDate = CShort(lDec)
             Else
@@ -1568,6 +1575,7 @@ UpdateCfFileList_AGP_PUT_ERROR:
                 If lFuncStatus <> 0 Then 'CFカード取り出し中
                     sErrorMessage = ""
                     SetError(lFuncStatus, sErrorMessage)
+                    CfErrorListCollection.Add(objFileList, objFileList.FilePath)
                 Else
                     '収集対象フォルダの場合のみ
                     If IsCollectTargetFolder(lDivFileCount, objFileList.FolderName) = True Then
@@ -1593,6 +1601,7 @@ UpdateCfFileList_AGP_PUT_ERROR:
                         If lDBFuncStatus = 0 Then
                             'DB日次更新処理の実行
                             On Error GoTo DB_GetValue_AGP_Error
+                            lSaveStatus = -1
 
                             '前処理
                             lPreProcStatus = modDbAccess.DbPreProcess(sQuery)
@@ -1621,6 +1630,10 @@ UpdateCfFileList_AGP_PUT_ERROR:
                                 End If
                             End If
 
+                            'エラーとなったレコードを格納
+                            If lSaveStatus <> 0 And i = objDBAccessAlarmHistory.RetryCount Then
+                                CfErrorListCollection.Add(objFileList, objFileList.FilePath)
+                            End If
 
                             '後処理
                             If lPreProcStatus <> -1 Then
@@ -1660,6 +1673,7 @@ UpdateCfFileList_AGP_PUT_ERROR:
 
                 ElseIf bCfOnline = True Then 'ファイルコピー実施中のエラー
                     '--- エラー情報格納 ---
+                    CfErrorListCollection.Add(objFileList, objFileList.FilePath)
                     OutputErrorMessageEx(objDBAccessAlarmHistory.ProServerHandle, lFuncStatus, aSearchCriteria, objDBAccessAlarmHistory.ApiName & objDBAccessAlarmHistory.ActionName)
                     If lRtStatus = 0 Then
                         lRtStatus = lFuncStatus
