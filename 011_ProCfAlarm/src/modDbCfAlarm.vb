@@ -149,6 +149,7 @@ ERR_0511_DateFormat_GetDateFormatId:
 		Args(3) = CsvPath
 		Call SetLastError(&HC0B00636, Args)
 		ErrMsg = Err.Description
+		Marshal.FreeHGlobal(hStationName)
 		DbCfAlarmSave = -3
 		Exit Function
 		
