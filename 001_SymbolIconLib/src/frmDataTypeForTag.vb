@@ -57,19 +57,22 @@ Friend Class frmDataTypeForTag
         ' LabelOkikae.
         InitLabel()
         SetLabel_AppKind()
-        ' Both fields hold the caller's object itself, not a copy, so a click or a move to the
-        ' Cancel bar changes selectDataType directly until a key moves to another type.
+        ' Both fields hold the caller's object itself, not a copy, so a click changes
+        ' selectDataType directly until a key moves to another type.
         m_DataType = selectDataType
         m_OldDataType = selectDataType
 
         DataType = m_DataType
 
         Call SetCaption()
-        ' ShowDialog blocks until the form closes, so the choice has already been delivered
-        ' through OnSetDataType when it returns.
-        Me.ShowDialog()
+        ' Modeless mode shows the form subclassed and returns at once. ShowDialog blocks until the
+        ' form closes, so the choice has already been delivered through OnSetDataType when it
+        ' returns.
         If cDlgModal.DlgModal = DataTypeTextBox.DlgModalType.DlgModelessMode Then
             BeginSubClass(Me)   '<<<デバッグ時はコメントにしておくこと
+            Me.Show()
+        Else
+            Me.ShowDialog()
         End If
 
         Exit Sub
@@ -290,8 +293,8 @@ ErrorHandle:
 
         ' Every column is handled the same way. A real row goes through the DataType setter with a
         ' new clsDataType, which highlights that label and sets m_keyV and m_keyH again. Row -1
-        ' highlights the Cancel bar and writes its Tag, easySignedWord, into the current
-        ' m_DataType in place, leaving the cursor where it is.
+        ' highlights the Cancel bar and swaps in a new clsDataType holding its Tag,
+        ' easySignedWord, leaving the cursor where it is.
         Select Case m_keyV
             Case 0
                 If (m_keyH <> -1) Then
@@ -300,9 +303,7 @@ ErrorHandle:
                 Else
                     Me._Label1_12.BackColor = System.Drawing.ColorTranslator.FromOle(DF_SELECTBGCOLOR)
                     tempDataType.DataType = Me._Label1_12.Tag
-                    ' This writes into whatever object m_DataType holds, which is the caller's
-                    ' selectDataType until a key has moved onto a real label.
-                    m_DataType.DataType = tempDataType.DataType
+                    m_DataType = tempDataType
                 End If
             Case 1
                 If (m_keyH <> -1) Then
@@ -311,7 +312,7 @@ ErrorHandle:
                 Else
                     Me._Label1_12.BackColor = System.Drawing.ColorTranslator.FromOle(DF_SELECTBGCOLOR)
                     tempDataType.DataType = Me._Label1_12.Tag
-                    m_DataType.DataType = tempDataType.DataType
+                    m_DataType = tempDataType
                 End If
             Case 2
                 If (m_keyH <> -1) Then
@@ -320,7 +321,7 @@ ErrorHandle:
                 Else
                     Me._Label1_12.BackColor = System.Drawing.ColorTranslator.FromOle(DF_SELECTBGCOLOR)
                     tempDataType.DataType = Me._Label1_12.Tag
-                    m_DataType.DataType = tempDataType.DataType
+                    m_DataType = tempDataType
                 End If
             Case 3
                 If (m_keyH <> -1) Then
@@ -329,7 +330,7 @@ ErrorHandle:
                 Else
                     Me._Label1_12.BackColor = System.Drawing.ColorTranslator.FromOle(DF_SELECTBGCOLOR)
                     tempDataType.DataType = Me._Label1_12.Tag
-                    m_DataType.DataType = tempDataType.DataType
+                    m_DataType = tempDataType
                 End If
             Case 4
                 If (m_keyH <> -1) Then
@@ -338,7 +339,7 @@ ErrorHandle:
                 Else
                     Me._Label1_12.BackColor = System.Drawing.ColorTranslator.FromOle(DF_SELECTBGCOLOR)
                     tempDataType.DataType = Me._Label1_12.Tag
-                    m_DataType.DataType = tempDataType.DataType
+                    m_DataType = tempDataType
                 End If
         End Select
         tempDataType = Nothing
@@ -435,7 +436,7 @@ ErrorHandle:
         On Error GoTo ErrorHandle
 
         ' Every label, the Cancel bar included, reports a type and closes the form; _Label1_12
-        ' reports easySignedWord, the same as its Tag.
+        ' reports the type the dialog was opened with.
         Select Case Index
 
             Case "_Label1_0"
@@ -499,7 +500,7 @@ ErrorHandle:
 
             Case "_Label1_12"
 
-                m_DataType.DataType = DataTypeTextBox.easyAppKind.easySignedWord
+                m_DataType.DataType = m_OldDataType.DataType
                 RaiseEvent OnSetDataType(m_DataType)
 
             Case "_Label1_13"
