@@ -106,8 +106,8 @@ Friend Class frmSymbol
 #Region "публичные функции"
     ''' <summary>
     ''' Copies the sheet list and the owner's options, builds the tree, preselects SelectSymbol and
-    ''' shows the form modally. A Nothing owner returns without showing anything and without raising
-    ''' Closed_Renamed.
+    ''' shows the form, modeless when the owner asks for it. A Nothing owner returns without showing
+    ''' anything and without raising Closed_Renamed.
     ''' </summary>
     Public Sub ShowDialog_Renamed(ByRef owner_Renamed As SymbolTreeBox, _
             ByRef cSheetInfos() As clsSheetInformation, _
@@ -158,10 +158,11 @@ Friend Class frmSymbol
         End If
 
         'モードレスの場合、Point属性を設定する
-        ShowDialog()
-
         If cDlgModalMode.DlgModal = DataTypeTextBox.DlgModalType.DlgModelessMode Then
             BeginSubClass(Me)
+            Show()
+        Else
+            ShowDialog()
         End If
         Exit Sub
 

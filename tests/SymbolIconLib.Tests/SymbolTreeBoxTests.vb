@@ -22,6 +22,15 @@ Public Class SymbolTreeBoxTests
     Private ReadOnly dtype As New DataTypeTextBox, count As New NumericUpDown
     Private refused As Integer
 
+    ' The box is modeless, as in 008's frmTagAssign, so the click returns with the tree open and the
+    ' pick arrives when the tree closes.
+    Private Shared Sub WaitForPick()
+        Dim limit As Date = Now.AddSeconds(10)
+        Do While Application.OpenForms.OfType(Of frmSymbol).Any() AndAlso Now < limit
+            Application.DoEvents()
+        Loop
+    End Sub
+
     Private Sub Open(ByVal station As String)
         host.Controls.AddRange(New Control() {node, machine, box, dtype, count})
         host.Show()
@@ -93,6 +102,7 @@ Public Class SymbolTreeBoxTests
         box.SymbolText = "Line1.Counts"
         t.Start()
         box.cmdSymbol.PerformClick()
+        WaitForPick()
         Assert.Equal({"Global:Common", "Recipe", "Local:Line1", "Counts", "Motor", "Current", "Running", "Speed"}, shown)
         Assert.Equal("Line1.Speed", box.SymbolText)
         Assert.True(box.SymbolCheckResult)
@@ -118,6 +128,7 @@ Public Class SymbolTreeBoxTests
         box.SymbolText = "Line1.Motor.Current"
         t.Start()
         box.cmdSymbol.PerformClick()
+        WaitForPick()
         Assert.Equal("Current", opened)
         Assert.Equal("Line1.Counts", box.SymbolText)
         Assert.True(box.SymbolCheckResult)
