@@ -137,14 +137,15 @@ InternalGetFormatString_Err:
     Private Function ReplaceString(ByVal ReplaceValue As String, ByVal OldValue As String, ByVal NewValue As String) As String
         On Error GoTo ReplaceString_Err
         Dim iPoint As Short
+        Dim iStart As Short = 1
         Dim blnLoopFlag As Boolean
         blnLoopFlag = True
         Do While blnLoopFlag
-            ' Each pass searches from the start again, so NewValue must not contain OldValue or
-            ' matches keep recurring.
-            iPoint = InStr(ReplaceValue, OldValue)
+            ' Each pass searches from just after the text inserted by the last one.
+            iPoint = InStr(iStart, ReplaceValue, OldValue)
             If iPoint > 0 Then
                 ReplaceValue = Left(ReplaceValue, iPoint - 1) & NewValue & Mid(ReplaceValue, iPoint + Len(OldValue))
+                iStart = iPoint + Len(NewValue)
             Else
                 blnLoopFlag = False
             End If
