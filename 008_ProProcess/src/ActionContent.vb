@@ -106,6 +106,10 @@ Imports DBConCtl
 		Else
 			Call EasyOutputLog(4, API_NAME & m_varActionName, "Can't create Pro-Server handle.")
 			InitAction = 1
+			If m_hProServerHandle <> 0 Then Call DeleteProServerHandle(m_hProServerHandle)
+			If m_hProServerHandleWR <> 0 Then Call DeleteProServerHandle(m_hProServerHandleWR)
+			m_hProServerHandle = 0
+			m_hProServerHandleWR = 0
 		End If
 
 		m_bInitStatus = (InitAction = OK)
@@ -136,7 +140,7 @@ ErrorHandler:
 			WriteAction = m_cDBAccess.ProcessReadAction(m_hProServerHandle, m_hProServerHandleWR, m_cProcessDB)
 		Else
 			WriteAction = &HC0B00635
-			Call OutputErrorMessageEx(m_hProServerHandle, &HC0B00635, strMessage, API_NAME & m_cDBAccess.ActionName)
+			Call OutputErrorMessageEx(m_hProServerHandle, &HC0B00635, strMessage, API_NAME & If(m_cDBAccess Is Nothing, "", m_cDBAccess.ActionName))
 		End If
 		Call UnLock()
 		Call EasyOutputLog(16, API_NAME & m_varActionName, "Write Action End")
@@ -145,7 +149,7 @@ ErrorHandler:
 		ReDim strMessage(0)
 		strMessage(0) = Err.Description
 		WriteAction = -1
-		Call OutputErrorMessageEx(m_hProServerHandle, &HC0B00601, strMessage, API_NAME & m_cDBAccess.ActionName)
+		Call OutputErrorMessageEx(m_hProServerHandle, &HC0B00601, strMessage, API_NAME & If(m_cDBAccess Is Nothing, "", m_cDBAccess.ActionName))
 		Call UnLock()
 	End Function
 
@@ -225,6 +229,7 @@ ErrorHandler:
 		Else
 			ParameterSheet = 2
 		End If
+		m_cfrmProProcess.Dispose()
 		m_cfrmProProcess = Nothing
 	End Function
 
