@@ -643,7 +643,7 @@ ErrorHandler:
 				End If
 				
 				' An addition appends a row; an edit overwrites the currently selected row.
-				If AdditionRequest Then
+				If AdditionRequest Or .Rows = .FixedRows Then
 					.Rows = .Rows + 1
 					intRow = CShort(.Rows - .FixedRows)
 				Else
