@@ -104,7 +104,7 @@ ErrorHandler:
 			WriteAction = m_cDBAccess.CfScreenReadAction(m_cCfScreenDB)
 		Else
 			WriteAction = &HC0B00635
-			Call OutputErrorMessageEx(m_hProServerHandle, &HC0B00635, strMessage, API_NAME & m_cDBAccess.ActionName)
+			Call OutputErrorMessageEx(m_hProServerHandle, &HC0B00635, strMessage, API_NAME & If(m_cDBAccess Is Nothing, "", m_cDBAccess.ActionName))
 		End If
 		Call UnLock()
 		Call EasyOutputLog(16, API_NAME & m_varActionName, "Write Action End")
@@ -114,7 +114,7 @@ ErrorHandler:
 		ReDim strMessage(0)
 		strMessage(0) = Err.Description
 		WriteAction = -1
-		Call OutputErrorMessageEx(m_hProServerHandle, MSG_SYSTEM_ERROR, strMessage, API_NAME & m_cDBAccess.ActionName)
+		Call OutputErrorMessageEx(m_hProServerHandle, MSG_SYSTEM_ERROR, strMessage, API_NAME & If(m_cDBAccess Is Nothing, "", m_cDBAccess.ActionName))
 		Call UnLock()
 	End Function
 
@@ -171,6 +171,7 @@ ErrorHandler:
 		Else
 			ParameterSheet = 2
 		End If
+		m_cfrmProCfScreen.Dispose()
 		m_cfrmProCfScreen = Nothing
 	End Function
 

@@ -176,6 +176,7 @@ ErrorHandler:
 			ParameterSheet = 2
 		End If
 
+		m_cfrmProCfRecipe.Dispose()
 		m_cfrmProCfRecipe = Nothing
 	End Function
 

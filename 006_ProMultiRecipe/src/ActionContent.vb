@@ -158,6 +158,7 @@ ErrorHandler:
 			ParameterSheet = 2
 		End If
 
+		m_cfrmProMultiRecipe.Dispose()
 		m_cfrmProMultiRecipe = Nothing
 	End Function
 

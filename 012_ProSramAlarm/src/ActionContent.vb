@@ -100,7 +100,7 @@ ErrorHandler:
 			WriteAction = m_cDBAccess.SramAlarmReadAction(m_hProServerHandle, API_NAME, m_cNode)
 		Else
 			WriteAction = &HC0B00635
-			Call OutputErrorMessageEx(m_hProServerHandle, &HC0B00635, strMessage, API_NAME & m_cDBAccess.ActionName)
+			Call OutputErrorMessageEx(m_hProServerHandle, &HC0B00635, strMessage, API_NAME & If(m_cDBAccess Is Nothing, "", m_cDBAccess.ActionName))
 		End If
 		Call UnLock()
 		Call EasyOutputLog(16, API_NAME & m_varActionName, "Write Action End")
@@ -109,7 +109,7 @@ ErrorHandler:
 		ReDim strMessage(0)
 		strMessage(0) = Err.Description
 		WriteAction = -1
-		Call OutputErrorMessageEx(m_hProServerHandle, &HC0B00601, strMessage, API_NAME & m_cDBAccess.ActionName)
+		Call OutputErrorMessageEx(m_hProServerHandle, &HC0B00601, strMessage, API_NAME & If(m_cDBAccess Is Nothing, "", m_cDBAccess.ActionName))
 		Call UnLock()
 	End Function
 
@@ -168,6 +168,7 @@ ErrorHandler:
 		Else
 			ParameterSheet = 2
 		End If
+		m_cfrmProSramAlarm.Dispose()
 		m_cfrmProSramAlarm = Nothing
 	End Function
 
