@@ -88,6 +88,26 @@ Public Class ProCfAlarmTests
         Assert.Equal("New", r(0)(3))
     End Sub
 
+    <Fact>
+    Public Sub AFileThatCannotBeCopiedFromTheCardIsStoredOnTheNextTrigger()
+        Card("GP2", "ZH00001.CSV", "h", "h", "h", "24/07/01,06:00:00,Copied later")
+        Exec("INSERT INTO A_CfAlarmUpload VALUES (?, 'GP2', 2, 1)", ActionId)
+        ' A folder where the local copy of the card file goes makes the copy fail on this trigger.
+        Dim blocker As String = IO.Path.Combine(IO.Path.GetTempPath(), "T011_GP2_2.csv")
+        IO.Directory.CreateDirectory(blocker)
+        Dim a As ActionContent = Action()
+        Try
+            Assert.NotEqual(0, a.WriteAction("", 0, Nothing, 0))
+        Finally
+            IO.Directory.Delete(blocker)
+        End Try
+        Assert.Equal(0, a.WriteAction("", 0, Nothing, 0))
+        a.DeleteAction()
+        Dim r As List(Of Object()) = Stored()
+        Assert.Single(r)
+        Assert.Equal("Copied later", r(0)(3))
+    End Sub
+
     ' Runs ParameterSheet while a timer hands the shown sheet to act.
     Private Shared Function Sheet(ByVal a As ActionContent, ByRef text As String, ByVal act As Action(Of frmProCfAlarm)) As Integer
         Dim t As New Timer With {.Interval = 300}

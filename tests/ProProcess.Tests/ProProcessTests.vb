@@ -142,4 +142,38 @@ Public Class ProProcessTests
         d.DbClose()
     End Sub
 
+    <Fact>
+    Public Sub ModifyOnAnEmptyTagTableAddsTheTagAndKeepsTheHeader()
+        Using f As frmTagSelectTable = Sheet()
+            Dim header As String = f.grdTagAssignTable.TextMatrix(0, 1)
+            Dim t As New Timer With {.Interval = 300}
+            AddHandler t.Tick, Sub()
+                                   For Each n As Form In Application.OpenForms
+                                       If TypeOf n Is frmTagAssign AndAlso n.Visible Then
+                                           t.Stop()
+                                           Dim a As frmTagAssign = CType(n, frmTagAssign)
+                                           a.cmbTagName.Text = "P8Speed"
+                                           a.NodeListBox.NodeName = "GP1"
+                                           a.MachineListBox.MachineName = "PLC1"
+                                           a.DataTypeTextBox.DataType = SymbolIconLib.DataTypeTextBox.easyAppKind.easySignedWord
+                                           a.SymbolTreeBox.SymbolText = "D100"
+                                           a.NumericUpDown.Value = 1
+                                           a.cmdOK.PerformClick()
+                                           If a.Visible Then a.cmdCancel.PerformClick()
+                                           Exit For
+                                       End If
+                                   Next
+                               End Sub
+            t.Start()
+            f.cmdModify.PerformClick()
+            t.Dispose()
+            Assert.Equal(header, f.grdTagAssignTable.TextMatrix(0, 1))
+            f.cmdOK.PerformClick()
+            Assert.True(f.SheetResult)
+        End Using
+        Using f As frmTagSelectTable = Sheet()
+            Assert.Equal("P8Speed|GP1.PLC1.D100", String.Join("|", Enumerable.Range(1, 2).Select(Function(c) f.grdTagAssignTable.TextMatrix(1, c))))
+        End Using
+    End Sub
+
 End Class
