@@ -38,14 +38,14 @@ Module modUtility
         For i = 0 To UBound(bytes)
             If bytes(i) = 0 Then Exit For
         Next
-        ' Example: bytes 65,66,0,67 give i = 2, so "AB" is decoded. With a leading zero byte the
-        ' copy target is empty, indexing it raises an error, and the function returns Nothing.
+        ' Example: bytes 65,66,0,67 give i = 2, so "AB" is decoded. With a leading zero byte
+        ' nothing is copied and "" is returned.
         If i > UBound(bytes) Then
             i = UBound(bytes) + 1
         End If
         Dim byNewData() As Byte
         ReDim byNewData(i - 1)
-        CopyMemory(byNewData(0), bytes(0), i)
+        If i > 0 Then CopyMemory(byNewData(0), bytes(0), i)
         Return System.Text.Encoding.Default.GetString(byNewData)
 
 GetStringtoBytes_Err:
