@@ -10,10 +10,10 @@ Public Class ProCfAlarmTests
 
     Private Shared Function MakeWorld() As String
         Dim w As String = IO.Path.Combine(IO.Path.GetTempPath(), "w011_" & Guid.NewGuid().ToString("N"))
-        For Each s As String In {"GP0", "GP1", "GP2"}
+        For Each s As String In {"GP0", "GP1", "GP2", "GP3"}
             IO.Directory.CreateDirectory(IO.Path.Combine(w, "cf", s, "ALARM"))
         Next
-        IO.File.WriteAllText(IO.Path.Combine(w, "project.txt"), "station GP0 GP offline" & vbLf & "station GP1 GP" & vbLf & "station GP2 GP" & vbLf)
+        IO.File.WriteAllText(IO.Path.Combine(w, "project.txt"), "station GP0 GP offline" & vbLf & "station GP1 GP" & vbLf & "station GP2 GP" & vbLf & "station GP3 GP" & vbLf)
         IO.File.Copy(IO.Path.Combine(AppContext.BaseDirectory, "..", "..", "..", "..", "stubs", "ProEasy", "sample", "errors.txt"), IO.Path.Combine(w, "errors.txt"))
         Environment.SetEnvironmentVariable("PROEASY_WORLD", w)
         Return w
@@ -138,6 +138,17 @@ Public Class ProCfAlarmTests
                                                           f.cmdCancel.PerformClick()
                                                       End Sub))
         Assert.Equal("(local)\SQLEXPRESS,7,45,True,False,True,True,False,True", seen)
+    End Sub
+
+    <Fact>
+    Public Sub AFileWithoutExtensionOnTheCardDoesNotStopTheCollection()
+        Card("GP3", "README", "notes")
+        Card("GP3", "ZA00001.CSV", "h", "h", "h", "24/05/04,07:00:00,Fan stopped")
+        Exec("INSERT INTO A_CfAlarmUpload VALUES (?, 'GP3', 1, 1)", ActionId)
+        Dim a As ActionContent = Action()
+        Assert.Equal(0, a.WriteAction("", 0, Nothing, 0))
+        a.DeleteAction()
+        Assert.Equal({"GP3", 1, New Date(2024, 5, 4, 7, 0, 0), "Fan stopped"}, Stored().Single())
     End Sub
 
 End Class
