@@ -54,8 +54,8 @@ GetStringtoBytes_Err:
 
     ''' <summary>
     ''' time_t is seconds since 1970-01-01 UTC. Bias is in minutes with UTC = local + Bias. For
-    ''' UTC+9, Bias = -540, which adds 32400 seconds. Only the standard Bias is applied;
-    ''' DaylightBias is not.
+    ''' UTC+9, Bias = -540, which adds 32400 seconds. During daylight time DaylightBias is added
+    ''' to Bias.
     ''' </summary>
     Public Function GetDateTime(ByVal time_t As Integer) As Date
         Dim tzi As TIME_ZONE_INFORMATION
@@ -65,6 +65,7 @@ GetStringtoBytes_Err:
         ' &HFFFFFFFF signals failure. Bias 0 is then used, so the result stays in UTC.
         If lngResult <> &HFFFFFFFF Then
             lngBias = tzi.Bias
+            If lngResult = 2 Then lngBias = lngBias + tzi.DaylightBias
         Else
             lngBias = 0
         End If
@@ -79,7 +80,7 @@ GetStringtoBytes_Err:
     Public Function IsNumber(ByRef sText As String) As Boolean
         Dim iLoop As Short
         Dim iTextLen As Short
-        Dim iAscii As Short
+        Dim iAscii As Integer
 
         IsNumber = True
 
