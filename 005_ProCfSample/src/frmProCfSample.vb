@@ -505,10 +505,8 @@ ErrorHandler_:
             m_bDBConnectSuccess = True
             Call GetDBAccessProperty()
             Call SetDBAccessProperty()
-            ' A successful test also saves the current settings. SaveParameter's result is not
-            ' checked here, and the tree is refreshed whenever DbOpen succeeded.
+            ' The tree is refreshed whenever DbOpen succeeded.
             If m_cDBAccess.DbOpen() = 0 Then
-                m_cDBAccess.SaveParameter(Me.m_cCfSampleNPX)
                 Call m_cDBAccess.DbClose()
 
                 'テーブルからのセット

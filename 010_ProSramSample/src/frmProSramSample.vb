@@ -665,9 +665,7 @@ LABEL_OK_CLICK_ERR_HANDLE:
 			Call SetDBAccessProperty()
 			'DBコントロールクラス オープン
 			If (m_cDBAccess.DbOpen() = 0) Then
-				' SaveParameter's result is not checked here. The tree is refreshed only when the
-				' open succeeded.
-				m_cDBAccess.SaveParameter(m_cSramSampleNPX)
+				' The tree is refreshed only when the open succeeded.
 				'DBコントロールクラス クローズ
 				m_cDBAccess.DbClose()
 				

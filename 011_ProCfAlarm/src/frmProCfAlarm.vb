@@ -536,8 +536,6 @@ ErrorHandler:
 
                 'データベースへの接続状態をテスト
                 If m_cDBAccess.DbOpen() = False Then
-                    'メンバ変数の状態をDBへ保存
-                    m_cDBAccess.SaveParameter(m_cCfAlarmNPX)
                     'データベースのクローズ
                     Call m_cDBAccess.DbClose()
 

@@ -525,8 +525,8 @@ ErrorHandler:
 		
 		Dim strErrMsg(0) As String
 		
-		' A result of 0 means the test connection succeeded. The current node list is then
-		' written to the table before the tree is refilled from it.
+		' A result of 0 means the test connection succeeded. The tree is then refilled from the
+		' table.
 		If eventArgs.intResult = 0 Then
 			Call MsgBox(LoadResString(CONNECT_SUCCESS_MSG), MsgBoxStyle.Information + MsgBoxStyle.OkOnly, Me.Text)
 			Call Me.cmdOK.Focus()
@@ -534,7 +534,6 @@ ErrorHandler:
 			Call GetDBAccessProperty()
 			Call SetDBAccessProperty()
 			If m_cDBAccess.DbOpen = 0 Then
-				Call m_cDBAccess.SaveParameter(m_cSramAlarmNPX)
 				Call m_cDBAccess.DbClose()
 				Call SetTreeViewNodeData()
 			End If
