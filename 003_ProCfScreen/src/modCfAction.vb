@@ -1179,7 +1179,7 @@ ReadError:
             uHighValue = CUShort(wkBlock_Hex)
 
             If uHighValue > 32767 Then
-                wkBlock_Long = uLowValue And 32767 'Sign bitが０より
+                wkBlock_Long = uHighValue And 32767 'Sign bitが０より
                 wkBlock_Long = wkBlock_Long + -32767 - 1
                 HighDateTime = CShort(wkBlock_Long)
             Else
