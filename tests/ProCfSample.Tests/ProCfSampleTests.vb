@@ -98,6 +98,22 @@ Public Class ProCfSampleTests
         Assert.Equal("AGP1,7,71|AGP1,8,81", Rows())
     End Sub
 
+    <Fact>
+    Public Sub AFileWhoseSaveFailedIsStoredByTheNextRun()
+        IO.Directory.CreateDirectory(IO.Path.Combine(World, "cf", "GP1", "LOG"))
+        Setting("GP1", 0, 2, 0, False)
+        Assert.Equal(0, Run())
+        Dim f As String = Card("GP1", "LOG/ZS000031.CSV", "Date,Time,Value1|24/05/03,08:00:00,31", 0)
+        ' The table name is taken by a view, so the save fails; once it is gone the next run stores the file.
+        Exec("CREATE VIEW D_CfSampling_" & ActionId & " AS SELECT 1 AS x")
+        Assert.NotEqual(0, Run())
+        Exec("DROP VIEW D_CfSampling_" & ActionId)
+        Dim ret As Integer = Run()
+        IO.File.Delete(f)
+        Assert.Equal(0, ret)
+        Assert.Equal("GP1,0,31", Rows())
+    End Sub
+
     Private Function Sheet(ByVal first As Boolean) As frmProCfSample
         Dim f As New frmProCfSample With {.SQLServerName = "(local)\SQLEXPRESS", .Attestation = True, .DatabaseName = "MESActionDB", .ConnectionTime = 5, .ActionId = ActionId, .SQLTimeout = 30, .IsFirstSetup = first}
         f.Show()

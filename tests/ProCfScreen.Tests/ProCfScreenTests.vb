@@ -114,4 +114,15 @@ Public Class ProCfScreenTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ConnectOnAReopenedSheetKeepsTheSavedStationsWhenTheProjectHasANewOne()
+        Exec("INSERT INTO A_CfScreenFileUpload (ActionID, StationName, Checked, Synchronize, SaveMethod) VALUES (?, 'GP2', 1, 1, 'D')", ActionId)
+        Using f As frmProCfScreen = Sheet(False)
+            CloseDialogs(Sub() CType(f.DbConnection.Controls("cmdConnection"), Button).PerformClick())
+            Assert.True(f.treNodeList.Nodes("ProCfScreenGP2").Checked)
+        End Using
+        Dim r(,) As Object = Exec("SELECT StationName, Checked FROM A_CfScreenFileUpload WHERE ActionID = ?", ActionId)
+        Assert.Equal({"GP2", True}, {r(0, 0), CBool(r(0, 1))})
+    End Sub
+
 End Class
