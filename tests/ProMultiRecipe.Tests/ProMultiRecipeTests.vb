@@ -91,6 +91,33 @@ Public Class ProMultiRecipeTests
         Assert.Equal(p2 IsNot Nothing, IO.File.Exists(csv))
     End Sub
 
+    <Fact>
+    Public Sub ACsvTooLargeForTheCardLeavesNoStaleBytesInTheNextOne()
+        ' Recipe 1's CSV grown beyond a 100-byte card, then back to "P1,1" on the full-size card.
+        Dim project As String = IO.Path.Combine(World, "project.txt")
+        Dim text As String = IO.File.ReadAllText(project)
+        Dim d As modDbAccess = Db()
+        Exec(d, "UPDATE " & Table & " SET fromTextFile = ? WHERE ID = 1", "P1,1" & New String("x"c, 200))
+        d.DbClose()
+        Try
+            IO.File.WriteAllText(project, text.Replace("AGP01 AGP", "AGP01 AGP cfsize=100"))
+            IO.File.SetLastWriteTime(project, Now.AddMinutes(1))
+            Assert.Equal(-1062205950, Run(1, False))
+        Finally
+            IO.File.WriteAllText(project, text)
+            IO.File.SetLastWriteTime(project, Now.AddMinutes(2))
+            d = Db()
+            Exec(d, "UPDATE " & Table & " SET fromTextFile = 'P1,1' WHERE ID = 1")
+            d.DbClose()
+        End Try
+        Dim a As New ActionContent
+        a.Parameter = Params()
+        Assert.Equal(0, a.InitAction(1, "T006"))
+        Assert.Equal(0, a.WriteAction("", 0, Nothing, 0))
+        a.DeleteAction()
+        Assert.Equal("P1,1", IO.File.ReadAllText(IO.Path.Combine(World, "cf", "AGP01", "FILE", "R1.CSV")))
+    End Sub
+
     Private Function Sheet() As frmRecipeSetting
         Dim f As New frmRecipeSetting With {.SQLServerName = "(local)\SQLEXPRESS", .Attestation = True, .DatabaseName = "MESActionDB", .ConnectionTime = 5, .ActionId = ActionId, .SQLTimeout = 30}
         f.Show()
@@ -117,6 +144,26 @@ Public Class ProMultiRecipeTests
                          {f.cmbRecipeID.Text, f.txtRecipeTransfer.Text, f.txtRecipeTransferType.Text, f.txtRecipeTransferCount.Text, f.txtImageFileDownload.Text, f.txtCSVFileDownload.Text})
             Assert.True(f.chkImageFileDownload.Checked And Not f.chkTitleTransfer.Checked)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub ARecipeWithoutAnIndexIsListedAndShownByItsId()
+        Dim d As modDbAccess = Db()
+        Exec(d, "INSERT INTO " & Table & " VALUES (3, NULL, 'Title3', 'R3.CSV', 'P1,3', 'R3.JPG', ?, 30, 60), (4, 'B04', 'Title4', 'R4.CSV', 'P1,4', 'R4.JPG', ?, 40, 80)", New Byte() {3, 2, 3}, New Byte() {4, 2, 3})
+        d.DbClose()
+        Try
+            Using f As frmRecipeSetting = Sheet()
+                Assert.Empty(CloseDialogs(Sub()
+                                              f.cmbRecipeTable.Text = Table
+                                              f.cmbRecipeID.SelectedIndex = 2
+                                          End Sub))
+                Assert.Equal({"3 / ", "Title3", "4 / B04"}, {f.cmbRecipeID.Text, f.ctrlRecipeViewer.txtTitle.Text, CStr(f.cmbRecipeID.Items(3))})
+            End Using
+        Finally
+            d = Db()
+            Exec(d, "DELETE FROM " & Table & " WHERE ID > 2")
+            d.DbClose()
+        End Try
     End Sub
 
 End Class
