@@ -102,30 +102,36 @@ Public Class ProProcessTests
         Return f
     End Function
 
+    ' Clicks the button that opens the tag dialog while a timer fills the dialog, presses OK and
+    ' closes it.
+    Private Shared Sub Assign(ByVal button As Button, ByVal tag As String, ByVal type As SymbolIconLib.DataTypeTextBox.easyAppKind, ByVal symbol As String, ByVal count As Integer)
+        Dim t As New Timer With {.Interval = 300}
+        AddHandler t.Tick, Sub()
+                               For Each n As Form In Application.OpenForms
+                                   If TypeOf n Is frmTagAssign AndAlso n.Visible Then
+                                       t.Stop()
+                                       Dim a As frmTagAssign = CType(n, frmTagAssign)
+                                       a.cmbTagName.Text = tag
+                                       a.NodeListBox.NodeName = "GP1"
+                                       a.MachineListBox.MachineName = "PLC1"
+                                       a.DataTypeTextBox.DataType = type
+                                       a.SymbolTreeBox.SymbolText = symbol
+                                       a.NumericUpDown.Value = count
+                                       a.cmdOK.PerformClick()
+                                       If a.Visible Then a.cmdCancel.PerformClick()
+                                       Exit For
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
+        button.PerformClick()
+        t.Dispose()
+    End Sub
+
     <Fact>
     Public Sub TheTagTableSavesAddedTagsCacheAndTableNameAndShowsThemAgain()
         Using f As frmTagSelectTable = Sheet()
-            Dim t As New Timer With {.Interval = 300}
-            AddHandler t.Tick, Sub()
-                                   For Each n As Form In Application.OpenForms
-                                       If TypeOf n Is frmTagAssign AndAlso n.Visible Then
-                                           t.Stop()
-                                           Dim a As frmTagAssign = CType(n, frmTagAssign)
-                                           a.cmbTagName.Text = "P8Title"
-                                           a.NodeListBox.NodeName = "GP1"
-                                           a.MachineListBox.MachineName = "PLC1"
-                                           a.DataTypeTextBox.DataType = SymbolIconLib.DataTypeTextBox.easyAppKind.easyStr
-                                           a.SymbolTreeBox.SymbolText = "D120"
-                                           a.NumericUpDown.Value = 4
-                                           a.cmdOK.PerformClick()
-                                           a.cmdCancel.PerformClick()
-                                           Exit For
-                                       End If
-                                   Next
-                               End Sub
-            t.Start()
-            f.cmdAdd.PerformClick()
-            t.Dispose()
+            Assign(f.cmdAdd, "P8Title", SymbolIconLib.DataTypeTextBox.easyAppKind.easyStr, "D120", 4)
             f.optDeviceCache(0).Checked = True
             f.NumUdSampleRate.Text = "500"
             f.cmdOK.PerformClick()
@@ -146,27 +152,7 @@ Public Class ProProcessTests
     Public Sub ModifyOnAnEmptyTagTableAddsTheTagAndKeepsTheHeader()
         Using f As frmTagSelectTable = Sheet()
             Dim header As String = f.grdTagAssignTable.TextMatrix(0, 1)
-            Dim t As New Timer With {.Interval = 300}
-            AddHandler t.Tick, Sub()
-                                   For Each n As Form In Application.OpenForms
-                                       If TypeOf n Is frmTagAssign AndAlso n.Visible Then
-                                           t.Stop()
-                                           Dim a As frmTagAssign = CType(n, frmTagAssign)
-                                           a.cmbTagName.Text = "P8Speed"
-                                           a.NodeListBox.NodeName = "GP1"
-                                           a.MachineListBox.MachineName = "PLC1"
-                                           a.DataTypeTextBox.DataType = SymbolIconLib.DataTypeTextBox.easyAppKind.easySignedWord
-                                           a.SymbolTreeBox.SymbolText = "D100"
-                                           a.NumericUpDown.Value = 1
-                                           a.cmdOK.PerformClick()
-                                           If a.Visible Then a.cmdCancel.PerformClick()
-                                           Exit For
-                                       End If
-                                   Next
-                               End Sub
-            t.Start()
-            f.cmdModify.PerformClick()
-            t.Dispose()
+            Assign(f.cmdModify, "P8Speed", SymbolIconLib.DataTypeTextBox.easyAppKind.easySignedWord, "D100", 1)
             Assert.Equal(header, f.grdTagAssignTable.TextMatrix(0, 1))
             f.cmdOK.PerformClick()
             Assert.True(f.SheetResult)
