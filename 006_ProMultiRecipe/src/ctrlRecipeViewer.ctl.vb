@@ -365,7 +365,8 @@ PRC_ERR:
             ' CSV fields keep the values already set.
             objFileStream = New System.IO.FileStream(strFileName, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.Read)
             ' イメージコントロールへ転送
-            imgImageThumbnail.Image = System.Drawing.Image.FromStream(objFileStream)
+            ' The image is copied, because one read from a stream needs that stream while it lives.
+            imgImageThumbnail.Image = New System.Drawing.Bitmap(System.Drawing.Image.FromStream(objFileStream))
             ' FileStreamをClose
             If Not objFileStream Is Nothing Then
                 ' The stream is closed before Kill below so that the file is no longer held open.
@@ -388,6 +389,7 @@ PRC_ERR:
             ' イメージ高さ転送
             lblImageHeight.Text = imgImageThumbnail.Image.Height
 
+            SetRecipeParameter = True
             Exit Function
 
 ' On failure the image area is emptied, so stale sizes from an earlier recipe are not shown.

@@ -166,4 +166,25 @@ Public Class ProMultiRecipeTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub TheViewerReportsARecipeLoadedWithItsImage()
+        Dim png As New IO.MemoryStream
+        Using b As New Drawing.Bitmap(3, 2)
+            b.Save(png, Drawing.Imaging.ImageFormat.Png)
+        End Using
+        Dim d As modDbAccess = Db()
+        Exec(d, "INSERT INTO " & Table & " VALUES (5, 'B05', 'Title5', 'R5.CSV', 'P1,5', 'R5.PNG', ?, 50, 100)", png.ToArray())
+        Try
+            Dim r As New clsR_MultiRecipe With {.Con = d.Con, .TableName = Table, .SerchID = 5}
+            Assert.Equal(0, r.RecipeRead("", 30))
+            Using v As New ctrlRecipeViewer
+                Assert.True(v.SetRecipeParameter(r, ActionId))
+                Assert.Equal({"3", "2"}, {v.lblImageWidth.Text, v.lblImageHeight.Text})
+            End Using
+        Finally
+            Exec(d, "DELETE FROM " & Table & " WHERE ID = 5")
+            d.DbClose()
+        End Try
+    End Sub
+
 End Class
