@@ -638,7 +638,7 @@ ErrorHandler:
         ' 処理概要：キーアップイベント
         ' パラメータ説明：なし
         ' 戻り値：なし
-        If Len(Me.txtTableName.Text) = 0 Then
+        If Len(Me.txtTableName.Text) = 0 Or Not m_bDBConnectSuccess Then
             Me.cmdNext.Enabled = False
         Else
             Me.cmdNext.Enabled = True

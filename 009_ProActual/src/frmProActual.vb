@@ -522,11 +522,11 @@ ErrHandler:
 	End Sub
 	
 	''' <summary>
-	''' Next is enabled only when the name box is not empty.
+	''' Next is enabled only after a successful connection test and when the name box is not empty.
 	''' </summary>
 	Private Sub CheckTableNameLen()
 		
-		If Len(txtTableName.Text) = 0 Then
+		If Len(txtTableName.Text) = 0 Or Not m_bDBConnectSuccess Then
             cmdNext.Enabled = False
 		Else
 			cmdNext.Enabled = True

@@ -162,4 +162,14 @@ Public Class ProProcessTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ANamedTableOnFirstSetupLeavesNextOffUntilTheConnectionTest()
+        Using f As New frmProProcess With {.SQLServerName = "(local)\SQLEXPRESS", .Attestation = True, .DatabaseName = "MESActionDB", .ConnectionTime = 5, .ActionId = ActionId, .SQLTimeout = 30, .IsFirstSetup = True}
+            f.Show()
+            f.txtTableName.Text = "P8Table"
+            f.optTableUnit(4).Checked = True
+            Assert.False(f.cmdNext.Enabled)
+        End Using
+    End Sub
+
 End Class
